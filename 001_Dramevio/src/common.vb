@@ -519,6 +519,9 @@ Module Common
             Return -1000
         End Try
     End Function
+    Friend Enum ChildAction
+        RemoveFromChildrenArray = 1
+    End Enum
     Friend Sub ManageChildTag(ByVal mTag As String, ByVal mAction As Integer)
         Try
             If mTag.Length = 0 Then Exit Sub

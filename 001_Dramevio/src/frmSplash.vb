@@ -53,8 +53,7 @@ Public Class frmSplash
 
                 Me.Hide()
 
-                Dim _frm As New frmMain
-                _frm.Show()
+                frmMain.Show()
             Else
                 pCounter += 10
             End If

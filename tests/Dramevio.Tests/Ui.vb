@@ -1,0 +1,47 @@
+Imports System.Reflection
+
+''' <summary>
+''' Runs the program's forms under the test: pumps their messages and answers the message boxes
+''' they raise, keeping each box's caption and text.
+''' </summary>
+Friend Module Ui
+    Friend ReadOnly Messages As New List(Of String)
+    Private mWatcher As Timer
+
+    Friend Sub WatchDialogs()
+        Messages.Clear()
+        If mWatcher Is Nothing Then
+            mWatcher = New Timer With {.Interval = 100}
+            AddHandler mWatcher.Tick, AddressOf CloseMessageBoxes
+            mWatcher.Start()
+        End If
+    End Sub
+
+    Private Sub CloseMessageBoxes(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f As Form In New ArrayList(Application.OpenForms)
+            If f.GetType().Name.Contains("MessageBox") Then
+                Dim body As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                Messages.Add(f.Text & ": " & If(body Is Nothing, "", CStr(body.GetValue(f))))
+                f.Close()
+            End If
+        Next
+    End Sub
+
+    Friend Sub Pump(ByVal ms As Integer)
+        PumpUntil(Function() False, ms)
+    End Sub
+
+    Friend Function PumpUntil(ByVal done As Func(Of Boolean), ByVal ms As Integer) As Boolean
+        Dim stopAt As Date = Now.AddMilliseconds(ms)
+        Do
+            Application.DoEvents()
+            If done() Then Return True
+            Threading.Thread.Sleep(20)
+        Loop While Now < stopAt
+        Return done()
+    End Function
+
+    Friend Function Said(ByVal part As String) As Boolean
+        Return Messages.Exists(Function(m) m.Contains(part))
+    End Function
+End Module
