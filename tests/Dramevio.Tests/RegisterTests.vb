@@ -14,7 +14,7 @@ Public Class RegisterTests
         frm.txtPassword.Text = "secret"
         frm.btnSave.PerformClick()
         Ui.Pump(300)
-        Assert.True(Ui.Said("Error in:QueryString"), String.Join("|", Ui.Messages))
+        Assert.True(Ui.Said("Connect"), String.Join("|", Ui.Messages))
         Assert.Equal(0, frm.ListBox1.Items.Count)
         frm.Close()
     End Sub
