@@ -277,10 +277,10 @@ Module SaveDataGridToHTML
     Private Function SavedHtmlTableNew(ByVal dg As DataGridView) As String
         Dim ds As New DataSet
         ds.Locale = New CultureInfo("en-US", False)
-        ' Precondition: the grid's DataSource must be a DataSet. Any other source makes the cast
-        ' fail, the catch below returns String.Empty, and the file is written empty. The DataSet
-        ' created above, along with its locale, is replaced by this assignment.
-        ds = CType(dg.DataSource, DataSet)
+        ' The grid's DataSource is a DataSet, or a BindingSource whose rows as shown (User
+        ' Connections) are copied into the DataSet created above. Any other source makes the cast
+        ' fail, the catch below returns String.Empty, and the file is written empty.
+        If TypeOf dg.DataSource Is BindingSource Then ds.Tables.Add(CType(CType(dg.DataSource, BindingSource).List, DataView).ToTable()) Else ds = CType(dg.DataSource, DataSet)
 
         Dim myRow As DataRow = Nothing
         Dim myColumn As DataColumn = Nothing

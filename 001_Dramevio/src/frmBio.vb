@@ -207,10 +207,10 @@ Public Class frmBio
                         build.Append(mScriptObj.GenerateUDFScript(dbname, tableName, type) & vbNewLine)
                 End Select
                 ' Each mode writes this one item's script as soon as it is generated.
-                If mScriptObj.xSepFolders Then
+                If mScriptObj.xOneFile Then
                     mScriptObj.WriteScripts(build.ToString, savepath, dbname, True)
                 End If
-                If mScriptObj.xOneFile Then
+                If mScriptObj.xSepFolders Then
                     mScriptObj.WriteScripts2SepFolders(build.ToString, savepath, tableName, name)
                     build.Length = 0
                 End If
@@ -2268,8 +2268,8 @@ Public Class frmBio
                 End If
             Else
                 ds = mScriptObj.GenerateBoundColumnsReport(dbname)
-                ' Here the count is the number of rows in table 'dd' of the bound-columns report.
-                rCount = ds.Tables("dd").Rows.Count
+                ' Here the count is the number of rows in table 'boundcols' of the bound-columns report.
+                rCount = ds.Tables("boundcols").Rows.Count
                 If rCount > 0 Then
                     chkBoxRpt.Items.Add(rCount.ToString + " Items to report on")
                 End If

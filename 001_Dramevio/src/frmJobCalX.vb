@@ -307,7 +307,7 @@ Public Class frmJobCalX
                 If mDate.Length > 0 OrElse mDate IsNot Nothing Then
                     tempCaption = Replace(rdShowOverlappingJobs.Text, "/", "-")
                     dgJobs.DataMember = "jobdetail"
-                    dgJobs.DataSource = dsJobDetail
+                    dgJobs.DataSource = mJobOverlap.LoadRawDS(Replace(mDate, "\", "/"))
                 End If
             End If
             If rdMonthlyAvg.Checked Then
