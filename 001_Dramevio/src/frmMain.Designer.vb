@@ -4,6 +4,7 @@ Partial Class frmMain
 
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
     Friend WithEvents mnuFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuConnect As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuRegister As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuOptions As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuExit As System.Windows.Forms.ToolStripMenuItem
@@ -17,6 +18,7 @@ Partial Class frmMain
     Private Sub InitializeComponent()
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip
         Me.mnuFile = New System.Windows.Forms.ToolStripMenuItem
+        Me.mnuConnect = New System.Windows.Forms.ToolStripMenuItem
         Me.mnuRegister = New System.Windows.Forms.ToolStripMenuItem
         Me.mnuOptions = New System.Windows.Forms.ToolStripMenuItem
         Me.mnuExit = New System.Windows.Forms.ToolStripMenuItem
@@ -36,9 +38,14 @@ Partial Class frmMain
         '
         'mnuFile
         '
-        Me.mnuFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuRegister, Me.mnuOptions, New System.Windows.Forms.ToolStripSeparator, Me.mnuExit})
+        Me.mnuFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuConnect, Me.mnuRegister, Me.mnuOptions, New System.Windows.Forms.ToolStripSeparator, Me.mnuExit})
         Me.mnuFile.Name = "mnuFile"
         Me.mnuFile.Text = "&File"
+        '
+        'mnuConnect
+        '
+        Me.mnuConnect.Name = "mnuConnect"
+        Me.mnuConnect.Text = "&Connect"
         '
         'mnuRegister
         '
