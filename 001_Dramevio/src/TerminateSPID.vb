@@ -30,7 +30,7 @@ Module TerminateSPID
             If Not mTimerX.Enabled Then
                 mTimerX.Enabled = True
                 mTimerX.Start()
-                Dim myImage As Image = Image.FromFile(sAppPAth + "\images\servicepaused.ico")
+                Dim myImage As Image = Image.FromFile(sAppPAth + "/images/servicepaused.ico")
                 mButton.Image = myImage
                 mButton.ToolTipText = "Pause"
             End If

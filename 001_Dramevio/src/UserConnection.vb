@@ -1206,7 +1206,7 @@ Partial Public Class UserConn
                 ' resumes.
                 If hti.Type = DataGridViewHitTestType.RowHeader Then
                     tmrScan.Enabled = False
-                    Dim sImage As Image = Image.FromFile(Common.sAppPAth & "\images\servicerunning.ico")
+                    Dim sImage As Image = Image.FromFile(Common.sAppPAth & "/images/servicerunning.ico")
                     tbPause.Image = sImage
                     tbPause.ToolTipText = "Start"
                 End If
@@ -1389,7 +1389,7 @@ Partial Public Class UserConn
         Try
             If tmrScan.Enabled = True Then
                 tmrScan.Enabled = False
-                Dim sImage As Image = Image.FromFile(Common.sAppPAth & "\images\servicerunning.ico")
+                Dim sImage As Image = Image.FromFile(Common.sAppPAth & "/images/servicerunning.ico")
                 tbPause.Image = sImage
                 tbPause.ToolTipText = "Start"
                 Me.Text = Me.Text & " PAUSED!"
@@ -1398,7 +1398,7 @@ Partial Public Class UserConn
             If tmrScan.Enabled = False Then
                 tmrScan.Enabled = True
                 tmrScan.Start()
-                Dim sImage As Image = Image.FromFile(Common.sAppPAth & "\images\servicepaused.ico")
+                Dim sImage As Image = Image.FromFile(Common.sAppPAth & "/images/servicepaused.ico")
                 tbPause.Image = sImage
                 tbPause.ToolTipText = "Pause"
                 Me.Text = sServer.ToString() & ":User Connections"

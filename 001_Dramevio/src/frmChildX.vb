@@ -689,7 +689,7 @@ Public Class frmChildX
                             " Batch Date: " & strBatchDate.ToString & _
                             vbNewLine & LocalSrv & vbNewLine & "SQL: " & strSQL.ToString) Then
                             Dim myImage As Image = Image.FromFile _
-                                (Common.sAppPAth & "\images\TxTermLookup_201.ico")
+                                (Common.sAppPAth & "/images/TxTermLookup_201.ico")
                             Me.tbEnable.Image = myImage
                             Me.tbEnable.ToolTipText = "Keyword Scanning Stopped"
                             Me.tbEnable.Tag = "s"
@@ -1329,7 +1329,7 @@ Public Class frmChildX
             If Timer1.Enabled Then
                 Timer1.Enabled = False
                 Dim myImage As Image = Image.FromFile _
-                    (Common.sAppPAth & "\images\servicerunning.ico")
+                    (Common.sAppPAth & "/images/servicerunning.ico")
                 Me.tbPause.Image = myImage
                 Me.tbPause.ToolTipText = "Start"
                 Me.Text = Me.Text & " PAUSED!"
@@ -1337,7 +1337,7 @@ Public Class frmChildX
                 Timer1.Enabled = True
                 Timer1.Start()
                 Dim myImage As Image = Image.FromFile _
-                    (Common.sAppPAth & "\images\servicepaused.ico")
+                    (Common.sAppPAth & "/images/servicepaused.ico")
                 Me.tbPause.Image = myImage
                 Me.tbPause.ToolTipText = "Pause"
                 Me.Text = LocalSrv & "\" & sQName

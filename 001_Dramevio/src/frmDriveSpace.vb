@@ -320,7 +320,7 @@ Public Class frmDriveSpace
 
                 ' While paused, the button shows the running icon as a prompt to start. A missing
                 ' icon file is reported as 1961.
-                Dim bmp As System.Drawing.Image = Drawing.Image.FromFile(sAppPAth & "\images\servicerunning.ico")
+                Dim bmp As System.Drawing.Image = Drawing.Image.FromFile(sAppPAth & "/images/servicerunning.ico")
                 tbPause.Image = bmp
                 tbPause.ToolTipText = "Start"
                 ' The next tick after resuming rewrites the caption, which drops this suffix.
@@ -331,7 +331,7 @@ Public Class frmDriveSpace
             If Timer1.Enabled = False Then
                 Timer1.Enabled = True
                 Timer1.Start()
-                Dim bmp As System.Drawing.Image = Drawing.Image.FromFile(sAppPAth & "\images\servicepaused.ico")
+                Dim bmp As System.Drawing.Image = Drawing.Image.FromFile(sAppPAth & "/images/servicepaused.ico")
                 tbPause.Image = bmp
                 tbPause.ToolTipText = "Pause"
             End If

@@ -755,7 +755,7 @@ Public Class frmGraphPic
                 ' The timer is toggled before the icon file is loaded, so a missing file leaves
                 ' the new state in place with the old image.
                 tmrGraph.Enabled = False
-                Dim imgpath As String = Common.sAppPAth & "\images\servicerunning.ico"
+                Dim imgpath As String = Common.sAppPAth & "/images/servicerunning.ico"
                 Dim imgbtn As Image
                 imgbtn = Image.FromFile(imgpath)
                 tbPause.Image = imgbtn
@@ -763,7 +763,7 @@ Public Class frmGraphPic
             ElseIf Not tmrGraph.Enabled Then
                 tmrGraph.Enabled = True
                 tmrGraph.Start()
-                Dim imgpath As String = Common.sAppPAth & "\images\servicepaused.ico"
+                Dim imgpath As String = Common.sAppPAth & "/images/servicepaused.ico"
                 Dim imgbtn As Image
                 imgbtn = Image.FromFile(imgpath)
                 tbPause.Image = imgbtn
