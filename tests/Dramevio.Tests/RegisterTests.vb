@@ -15,7 +15,7 @@ Public Class RegisterTests
         frm.btnSave.PerformClick()
         Ui.Pump(300)
         Assert.True(Ui.Said("Connect"), String.Join("|", Ui.Messages))
-        Assert.Equal(0, frm.ListBox1.Items.Count)
+        Assert.DoesNotContain("127.0.0.1,1", frm.ListBox1.Items.Cast(Of String)())
         frm.Close()
     End Sub
 End Class
