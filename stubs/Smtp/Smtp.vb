@@ -1,5 +1,5 @@
 ' Stand-in for an SMTP server, written for this project's runs and tests (not part of the program).
-' SmtpStandIn.exe [--port 25] [--dir PATH]: listens on 127.0.0.1 (the SMTP work is done by the
+' SmtpStandIn.exe [--port 25] [--dir PATH] [--until-stdin-closes 1]: listens on 127.0.0.1 (the SMTP work is done by the
 ' netDumbster package) and writes each message it receives, raw, as one .eml file in PATH
 ' (default "mail" beside this exe). Prints "listening on 127.0.0.1:PORT" when ready, then runs
 ' until it is killed (exit code 1 when the port is taken).
@@ -19,6 +19,13 @@ Module Smtp
             Select Case args(i).ToLowerInvariant()
                 Case "--port" : port = Integer.Parse(args(i + 1))
                 Case "--dir" : mailDir = Path.GetFullPath(args(i + 1))
+                Case "--until-stdin-closes"
+                    ' Started by a test: ends when the test process, which holds stdin, is gone.
+                    Dim watch As New Threading.Thread(Sub()
+                                                          Console.In.ReadToEnd()
+                                                          Environment.Exit(0)
+                                                      End Sub) With {.IsBackground = True}
+                    watch.Start()
             End Select
         Next
         Directory.CreateDirectory(mailDir)

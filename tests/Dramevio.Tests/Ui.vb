@@ -2,14 +2,17 @@ Imports System.Reflection
 
 ''' <summary>
 ''' Runs the program's forms under the test: pumps their messages and answers the message boxes
-''' they raise, keeping each box's caption and text.
+''' they raise, keeping each box's caption and text, and the input boxes, with the next of Answers
+''' (Cancel when there is none).
 ''' </summary>
 Friend Module Ui
     Friend ReadOnly Messages As New List(Of String)
+    Friend ReadOnly Answers As New Queue(Of String)
     Private mWatcher As Timer
 
     Friend Sub WatchDialogs()
         Messages.Clear()
+        Answers.Clear()
         If mWatcher Is Nothing Then
             mWatcher = New Timer With {.Interval = 100}
             AddHandler mWatcher.Tick, AddressOf CloseMessageBoxes
@@ -23,6 +26,17 @@ Friend Module Ui
                 Dim body As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 Messages.Add(f.Text & ": " & If(body Is Nothing, "", CStr(body.GetValue(f))))
                 f.Close()
+            ElseIf f.Modal AndAlso f.GetType() Is GetType(Form) Then
+                Dim box As TextBox = f.Controls.OfType(Of TextBox)().FirstOrDefault()
+                If box IsNot Nothing Then
+                    Messages.Add(f.Text & ": " & String.Join(" ", f.Controls.OfType(Of Label)().Select(Function(l) l.Text)))
+                    If Answers.Count > 0 Then
+                        box.Text = Answers.Dequeue()
+                        f.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+                    Else
+                        f.Close()
+                    End If
+                End If
             End If
         Next
     End Sub

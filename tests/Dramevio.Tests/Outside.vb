@@ -1,0 +1,44 @@
+''' <summary>
+''' The SMTP and browser stand-ins (stubs/Smtp, stubs/Browser) for the tests. Mail to 127.0.0.1
+''' goes to port 2525 (this project's App.config), where the SMTP stand-in writes it to a folder;
+''' test.sh puts the browser on PATH, and it records each page in DRAMEVIO_BROWSER_DIR.
+''' </summary>
+Friend Module Outside
+    Private mMailDir As String
+    Private mSmtp As Process
+
+    ''' <summary>Points the program's e-mail settings at the SMTP stand-in, started once.</summary>
+    Friend Sub UseMail()
+        If mSmtp Is Nothing Then
+            mMailDir = Path.Combine(Path.GetTempPath(), "dramevio-mail-" & Process.GetCurrentProcess().Id)
+            Dim info As New ProcessStartInfo("mono", String.Format("""{0}"" --port 2525 --dir ""{1}"" --until-stdin-closes 1", Path.Combine(StandIn.RepoRoot, "stubs/Smtp/bin/Debug/net48/SmtpStandIn.exe"), mMailDir))
+            info.UseShellExecute = False
+            info.RedirectStandardOutput = True
+            info.RedirectStandardError = True
+            info.RedirectStandardInput = True
+            mSmtp = Process.Start(info)
+            mSmtp.BeginErrorReadLine()
+            Do Until mSmtp.StandardOutput.ReadLine().StartsWith("listening")
+            Loop
+        End If
+        With Dramevio.My.MySettings.Default
+            .smtp = "127.0.0.1"
+            .useemail = True
+            .eFrom = "dba@example.com"
+            .thSendTo = "oncall@example.com"
+        End With
+    End Sub
+
+    ''' <summary>The messages the SMTP stand-in has received, oldest first, each as its raw text.</summary>
+    Friend Function Mails() As String()
+        If mMailDir Is Nothing OrElse Not Directory.Exists(mMailDir) Then Return New String() {}
+        Return Directory.GetFiles(mMailDir, "*.eml").OrderBy(Function(f) f).Select(Function(f) File.ReadAllText(f)).ToArray()
+    End Function
+
+    ''' <summary>The lines of the browser stand-in's log: time, URL, and the file it found.</summary>
+    Friend Function Opened() As String()
+        Dim log As String = Path.Combine(Environment.GetEnvironmentVariable("DRAMEVIO_BROWSER_DIR"), "opened.log")
+        If Not File.Exists(log) Then Return New String() {}
+        Return File.ReadAllLines(log)
+    End Function
+End Module
