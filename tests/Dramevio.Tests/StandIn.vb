@@ -9,7 +9,7 @@ Imports Dramevio
 Friend Module StandIn
     Friend Const Login As String = "sa"
     Friend Const Password As String = "StandIn#2005"
-    Private ReadOnly Started As New List(Of Process) ' holds their stdin open until the tests end
+    Private ReadOnly Started As New Dictionary(Of String, Process) ' holds their stdin open until the tests end
     Private mShared As String
 
     Friend ReadOnly Property RepoRoot() As String
@@ -37,14 +37,20 @@ Friend Module StandIn
         info.RedirectStandardInput = True
         Dim p As Process = Process.Start(info)
         p.BeginErrorReadLine()
-        Started.Add(p)
         Do
             Dim line As String = p.StandardOutput.ReadLine()
             If line Is Nothing Then Throw New InvalidOperationException("the SQL Server stand-in did not start")
             If line.StartsWith("listening") Then Exit Do
         Loop
+        Started.Add("127.0.0.1," & port, p)
         Return "127.0.0.1," & port
     End Function
+
+    ''' <summary>Stops a stand-in this module started: it ends when its stdin closes.</summary>
+    Friend Sub [Stop](ByVal server As String)
+        Started(server).StandardInput.Close()
+        Started(server).WaitForExit(10000)
+    End Sub
 
     ''' <summary>Registers a server with registersql, as File > Register Server does.</summary>
     Friend Sub Register(ByVal server As String, Optional ByVal pwd As String = Password)
