@@ -1,0 +1,5 @@
+-- tbl_description.sql: extended properties of the table itself (@p1 owner, @p2 name).
+SELECT e.value AS "Table Level Extended Properties"
+FROM extended_properties e JOIN objects o ON o.id = e.object_id
+WHERE o.db = @db COLLATE NOCASE AND o.schema = @p1 COLLATE NOCASE AND o.name = @p2 COLLATE NOCASE
+  AND o.type = 'U' AND e.minor_id = 0;
