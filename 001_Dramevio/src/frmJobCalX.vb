@@ -287,8 +287,8 @@ Public Class frmJobCalX
                     ' "/" becomes "-" because the caption is used as the report name.
                     tempCaption = Replace(rdDurationByStep.Text, "/", "-")
                     dsJobDetail = QueryString("jobdetail", mScripts.JobDetails(mDate), "msdb", 30)
-                    dgJobs.DataMember = "jobdetail"
                     dgJobs.DataSource = dsJobDetail
+                    dgJobs.DataMember = "jobdetail"
                 End If
             End If
             If rdScheduledJobForDay.Checked Then
@@ -297,8 +297,8 @@ Public Class frmJobCalX
                 If mDate.Length > 0 OrElse mDate IsNot Nothing Then
                     tempCaption = Replace(rdScheduledJobForDay.Text, "/", "-")
                     dsJobDetail = QueryString("jobdetail", mScripts.JobsScheduledByDay(mDate), "msdb", 30)
-                    dgJobs.DataMember = "jobdetail"
                     dgJobs.DataSource = dsJobDetail
+                    dgJobs.DataMember = "jobdetail"
                 End If
             End If
             If rdShowOverlappingJobs.Checked Then
@@ -306,8 +306,8 @@ Public Class frmJobCalX
                 lblButtonDesc.Text = "Overlapping Jobs list jobs that’s end time is greater than or equal to another jobs start time. The 'Overlapped Job Number' column list job numbers that were lapped."
                 If mDate.Length > 0 OrElse mDate IsNot Nothing Then
                     tempCaption = Replace(rdShowOverlappingJobs.Text, "/", "-")
-                    dgJobs.DataMember = "jobdetail"
                     dgJobs.DataSource = mJobOverlap.LoadRawDS(Replace(mDate, "\", "/"))
+                    dgJobs.DataMember = "jobdetail"
                 End If
             End If
             If rdMonthlyAvg.Checked Then
@@ -320,8 +320,8 @@ Public Class frmJobCalX
                     tempCaption = Replace(rdMonthlyAvg.Text, "/", "-")
                     If mDate.Length > 0 OrElse mDate IsNot Nothing Then
                         dsJobDetail = QueryString("jobdetail", mScripts.JobMonthlyAvg(fd, lastDay), "msdb", 30)
-                        dgJobs.DataMember = "jobdetail"
                         dgJobs.DataSource = dsJobDetail
+                        dgJobs.DataMember = "jobdetail"
                     End If
                 End If
                 Cursor.Current = Cursors.Default
@@ -339,8 +339,8 @@ Public Class frmJobCalX
                         ' This report reads its script from a file and takes no date, so it
                         ' returns the same rows whichever day is selected.
                         dsJobDetail = QueryString("jobdetail", ReadSQLScript("Pass_Fail_by_Day.sql", "j"), "msdb", 30)
-                        dgJobs.DataMember = "jobdetail"
                         dgJobs.DataSource = dsJobDetail
+                        dgJobs.DataMember = "jobdetail"
                     End If
                 End If
                 Cursor.Current = Cursors.Default
@@ -363,8 +363,8 @@ Public Class frmJobCalX
                 tempCaption = Replace(rdHistoricalOutcome.Text, "/", "-")
                 If mDate.Length > 0 OrElse mDate IsNot Nothing Then
                     dsJobDetail = QueryString("jobdetail", ReadSQLScript("Pass_Fail_by_Day.sql", "j"), "msdb", 30)
-                    dgJobs.DataMember = "jobdetail"
                     dgJobs.DataSource = dsJobDetail
+                    dgJobs.DataMember = "jobdetail"
                 End If
             End If
             Cursor.Current = Cursors.Default
@@ -390,8 +390,8 @@ Public Class frmJobCalX
                 tempCaption = Replace(rdMonthlyAvg.Text, "/", "-")
                 If mDate.Length > 0 OrElse mDate IsNot Nothing Then
                     dsJobDetail = QueryString("jobdetail", mScripts.JobMonthlyAvg(fd, lastDay), "msdb", 30)
-                    dgJobs.DataMember = "jobdetail"
                     dgJobs.DataSource = dsJobDetail
+                    dgJobs.DataMember = "jobdetail"
                 End If
             End If
             Cursor.Current = Cursors.Default
@@ -413,8 +413,8 @@ Public Class frmJobCalX
             If rdDurationByStep.Checked Then
                 If mDate.Length > 0 OrElse mDate IsNot Nothing Then
                     dsJobDetail = QueryString("jobdetail", mScripts.JobDetails(mDate), "msdb", 30)
-                    dgJobs.DataMember = "jobdetail"
                     dgJobs.DataSource = dsJobDetail
+                    dgJobs.DataMember = "jobdetail"
                 End If
             End If
             Cursor.Current = Cursors.Default
@@ -449,8 +449,8 @@ Public Class frmJobCalX
                 If mDate.Length > 0 OrElse mDate IsNot Nothing Then
                     rdScheduledJobForDay.Text = "Remaining Scheduled Jobs for Today " & JobCal.SelectionStart.ToShortDateString
                     dsJobDetail = QueryString("jobdetail", str, "msdb", 30)
-                    dgJobs.DataMember = "jobdetail"
                     dgJobs.DataSource = dsJobDetail
+                    dgJobs.DataMember = "jobdetail"
                 End If
             End If
             Cursor.Current = Cursors.Default
@@ -471,10 +471,10 @@ Public Class frmJobCalX
             tempCaption = rdShowOverlappingJobs.Text.ToString
             If rdShowOverlappingJobs.Checked Then
                 If mDate.Length > 0 OrElse mDate IsNot Nothing Then
-                    dgJobs.DataMember = "jobdetail"
                     ' The overlapping report is built by mJobOverlap for the selected day rather
                     ' than by a query in this form; the grid binds to its "jobdetail" table.
                     dgJobs.DataSource = mJobOverlap.LoadRawDS(Replace(mDate, "\", "/"))
+                    dgJobs.DataMember = "jobdetail"
                 End If
             End If
             Cursor.Current = Cursors.Default

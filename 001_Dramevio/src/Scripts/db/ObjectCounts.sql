@@ -1,0 +1,12 @@
+-- Number of user objects of each type in the database.
+SELECT CASE xtype WHEN 'U' THEN 'user table' WHEN 'V' THEN 'view' WHEN 'P' THEN 'Stored Procedure'
+        WHEN 'D' THEN 'default' WHEN 'R' THEN 'rule' WHEN 'TR' THEN 'trigger'
+        WHEN 'IF' THEN 'Inlined Table-Function' WHEN 'TF' THEN 'Table Function' WHEN 'FN' THEN 'scalar function'
+        WHEN 'PK' THEN 'Primary Key' WHEN 'F' THEN 'Foreign Key' WHEN 'UQ' THEN 'Unique Constraint'
+        WHEN 'C' THEN 'Check Constraint' END AS [Object Type],
+    COUNT(*) AS [Count]
+FROM dbo.sysobjects
+WHERE xtype IN ('U', 'V', 'P', 'D', 'R', 'TR', 'IF', 'TF', 'FN', 'PK', 'F', 'UQ', 'C')
+    AND OBJECTPROPERTY(id, 'IsMSShipped') = 0
+GROUP BY xtype
+ORDER BY 1

@@ -1,0 +1,12 @@
+-- Every user connection with its last batch (SQL Server 2005).
+SELECT c.session_id AS [SPID], DB_NAME(p.dbid) AS [Database], s.login_name AS [Login],
+    s.host_name AS [Host], s.program_name AS [Program], c.client_net_address AS [Client Address],
+    c.net_transport AS [Transport], c.connect_time AS [Connected], s.status AS [Status],
+    s.cpu_time AS [CPU (ms)], s.reads AS [Reads], s.writes AS [Writes],
+    t.text AS [Query Text]
+FROM sys.dm_exec_connections c
+JOIN sys.dm_exec_sessions s ON s.session_id = c.session_id
+JOIN master.dbo.sysprocesses p ON p.spid = c.session_id AND p.ecid = 0
+CROSS APPLY sys.dm_exec_sql_text(c.most_recent_sql_handle) t
+WHERE c.session_id > 50 AND c.session_id <> @@SPID
+ORDER BY c.session_id

@@ -1,0 +1,1 @@
+EXEC master.dbo.sp_server_info

@@ -1,0 +1,7 @@
+-- Top10Writes.sql (2000: sysprocesses + fn_get_sql): the ten writing user sessions with the most physical I/O.
+SELECT spid AS "SPID:int", db AS "Database", login AS "Login", host AS "Host", program AS "Program",
+  status AS "Status", command AS "Command", cpu AS "CPU (ms):int", io AS "Physical IO:bigint",
+  login_time AS "Login Time:datetime", last_batch AS "Last Batch:datetime", sql_text AS "Query Text:nvarchar"
+FROM sessions
+WHERE spid > 50 AND spid <> @spid AND command NOT IN ('SELECT', 'AWAITING COMMAND')
+ORDER BY io DESC LIMIT 10;
