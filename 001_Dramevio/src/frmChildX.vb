@@ -910,7 +910,7 @@ Public Class frmChildX
                             Next
                             sqlCode = mScriptObj.AlterIndexScript(LocalDB, _
                                                                       ahost, _
-                                                                     sObjectType)
+                                                                     sAppName)
                         Case Is = LCase("Check Constraint")
                             Dim ahost As String = String.Empty
                             For Each dr As DataRow In _

@@ -191,7 +191,7 @@ Public Class BioTests
             Assert.True(Ui.PumpUntil(Function() grid.DataGridView1.Rows.Count > 20, 5000))
             Dim wanted() As String = {"dbo.Customers", "dbo.vCustomerOrders", "dbo.usp_AddOrder", "dbo.fn_OrderTotal", "dbo.fn_CustomerOrders",
                                       "dbo.dflt_Zero", "dbo.DF_Customers_CreatedOn", "dbo.r_PhoneFormat", "dbo.trg_Orders_Audit",
-                                      "dbo.PK_Customers", "dbo.FK_Orders_Customers", "dbo.CK_Orders_Status"}
+                                      "dbo.PK_Customers", "dbo.FK_Orders_Customers", "dbo.CK_Orders_Status", "dbo.UQ_Products_Name"}
             grid.DataGridView1.ClearSelection()
             For Each row As DataGridViewRow In grid.DataGridView1.Rows
                 If wanted.Contains(CStr(row.Cells("Object").Value).Trim()) Then row.Selected = True
@@ -205,7 +205,7 @@ Public Class BioTests
                                         "ALTER TABLE [dbo].[Customers] ADD " & vbCrLf & vbTab & "CONSTRAINT [DF_Customers_CreatedOn] DEFAULT (getdate()) FOR [CreatedOn]",
                                         "CREATE RULE dbo.r_PhoneFormat", "CREATE TRIGGER dbo.trg_Orders_Audit ON dbo.Orders",
                                         "CONSTRAINT [PK_Customers] PRIMARY KEY CLUSTERED", "CONSTRAINT [FK_Orders_Customers] FOREIGN KEY",
-                                        "REFERENCES [dbo].[Customers]", "CONSTRAINT [CK_Orders_Status] CHECK ([Status] >= 0 AND [Status] <= 3)"}
+                                        "REFERENCES [dbo].[Customers]", "CONSTRAINT [CK_Orders_Status] CHECK ([Status] >= 0 AND [Status] <= 3)", "[UQ_Products_Name]"}
                 Assert.True(code.Contains(part), "script lacks " & part)
             Next
             Assert.Empty(Ui.Messages)
