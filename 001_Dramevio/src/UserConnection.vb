@@ -97,7 +97,8 @@ Partial Public Class UserConn
     Private Sub SetColInfo()
         Try
             Dim mar As String = CStr(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\ucColOrder", "ucColOrder", ""))
-            If mar Is Nothing OrElse Not blnCol Then
+            ' Nothing saved yet (no key, or an empty value the first time) leaves the layout as is.
+            If String.IsNullOrEmpty(mar) OrElse Not blnCol Then
                 Exit Sub
             End If
             Dim sColName, sColWidth, sColPos As String
@@ -215,6 +216,13 @@ Partial Public Class UserConn
                 SuperTable.Clear()
                 SuperTable.Load(results)
                 GridBindingSource.DataSource = SuperTable
+                ' Under Mono the grid makes no columns for a source whose columns appear after it
+                ' was bound (the table is empty at Load), so it is bound again once the first scan
+                ' has given the table its columns.
+                If ucGrid.ColumnCount = 0 AndAlso SuperTable.Columns.Count > 0 Then
+                    ucGrid.DataSource = Nothing
+                    ucGrid.DataSource = GridBindingSource
+                End If
             End If
             If Not GridBindingSource.DataSource Is Nothing Then
                 If ucGrid.RowCount > 0 Then
@@ -479,17 +487,18 @@ Partial Public Class UserConn
             F = New StringFormat()
             R = CType(sbdevent.Bounds, RectangleF)
             p = sbdevent.Panel
-            ' Set some formatting properties.
-            p.Alignment = System.Windows.Forms.HorizontalAlignment.Right
-            p.Style = StatusBarPanelStyle.OwnerDraw
+            ' Set some formatting properties. Only when they differ: under Mono each set repaints the
+            ' bar at once, which would draw this panel again without end (stack overflow).
+            If p.Alignment <> System.Windows.Forms.HorizontalAlignment.Right Then p.Alignment = System.Windows.Forms.HorizontalAlignment.Right
+            If p.Style <> StatusBarPanelStyle.OwnerDraw Then p.Style = StatusBarPanelStyle.OwnerDraw
             F.Alignment = StringAlignment.Far ' Horizontal alignment
             F.LineAlignment = StringAlignment.Center ' Vertical alignment
             ' Fill the panel.
             G.FillRectangle(B, R)
             ' Draw the Text.
             G.DrawString(p.Text, StatusBar1.Font, Brushes.Blue, R, F)
-            ' Dispose of the most recently used GDI+ objects.
-            G.Dispose()
+            ' Dispose of the GDI+ objects made here. G belongs to the status bar, which draws on
+            ' with it after this handler (its sizing grip), so it is not disposed.
             B.Dispose()
             F.Dispose()
         Catch ex As Exception

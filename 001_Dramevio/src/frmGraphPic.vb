@@ -464,21 +464,22 @@ Public Class frmGraphPic
                 Select Case GraphStyle
                     Case 0 'normal line
                         YPen.Width = 1
-                        ' Each sample takes 2 px, and the newest ends 2 px left of the form's
-                        ' right edge. Y maps MaxValue to the top. With mBottom 254 and bottomVAlue
+                        ' Each sample takes 2 px, and the newest ends 2 px left of the graph's
+                        ' right edge (measured from the form's edge, which lies 40 px further
+                        ' right, the newest 20 samples were drawn outside the graph). Y maps MaxValue to the top. With mBottom 254 and bottomVAlue
                         ' 2, a value of 50 gives 254*50/98 = 129.6, which rounds to 130. The floor
                         ' value 3 gives 251, and anything over 100 lands above the top.
-                        e.Graphics.DrawLine(YPen, Me.Width - (2 * (values.Count - i)), CInt((mBottom * (MaxValue - CInt(values(i)))) / (MaxValue - bottomVAlue)), Me.Width - (2 * (values.Count - i + 1)), CInt((mBottom * (MaxValue - CInt(values(i - 1)))) / (MaxValue - bottomVAlue)))
+                        e.Graphics.DrawLine(YPen, picGraph.Width - (2 * (values.Count - i)), CInt((mBottom * (MaxValue - CInt(values(i)))) / (MaxValue - bottomVAlue)), picGraph.Width - (2 * (values.Count - i + 1)), CInt((mBottom * (MaxValue - CInt(values(i - 1)))) / (MaxValue - bottomVAlue)))
                     Case 1 'bezier 
                         YPen.Width = 2
-                        X1 = Me.Width - (2 * (values.Count - i + 1))
+                        X1 = picGraph.Width - (2 * (values.Count - i + 1))
                         Y1 = CInt((mBottom * (MaxValue - CInt(values(i - 1)))) / (MaxValue - bottomVAlue))
-                        X2 = Me.Width - (2 * (values.Count - i + 1))
+                        X2 = picGraph.Width - (2 * (values.Count - i + 1))
                         Y2 = (mBottom * (MaxValue - CInt(values(i - 1)))) * (MaxValue - bottomVAlue)
                         e.Graphics.DrawBezier(YPen, X1, Y1, X2, Y2, X1 + 3, Y1 - 3, X1 + 4, Y1 - 10)
                     Case Else 'normal system default
                         YPen.Width = 1
-                        e.Graphics.DrawLine(YPen, Me.Width - (2 * (values.Count - i)), CInt((mBottom * (MaxValue - CInt(values(i)))) / (MaxValue - bottomVAlue)), Me.Width - (2 * (values.Count - i + 1)), CInt((mBottom * (MaxValue - CInt(values(i - 1)))) / (MaxValue - bottomVAlue)))
+                        e.Graphics.DrawLine(YPen, picGraph.Width - (2 * (values.Count - i)), CInt((mBottom * (MaxValue - CInt(values(i)))) / (MaxValue - bottomVAlue)), picGraph.Width - (2 * (values.Count - i + 1)), CInt((mBottom * (MaxValue - CInt(values(i - 1)))) / (MaxValue - bottomVAlue)))
                 End Select
             Next
             ' The marker follows the sample taken when it was last reset and moves 2 px left per
