@@ -408,26 +408,8 @@ Public Class LiveTests
         Return m.Invoke(o, args)
     End Function
 
-    ''' <summary>The text body of a received message, decoded from base64 or quoted-printable.</summary>
+    ''' <summary>The body of a received message (the SMTP stand-in keeps it as sent: us-ascii HTML, no transfer encoding).</summary>
     Private Shared Function MailBody(ByVal mail As String) As String
-        Dim cut As Integer = mail.IndexOf(vbCrLf & vbCrLf)
-        Dim head As String = mail.Substring(0, cut)
-        Dim body As String = mail.Substring(cut + 4)
-        If Regex.IsMatch(head, "Content-Transfer-Encoding:\s*base64", RegexOptions.IgnoreCase) Then
-            Return System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(Regex.Replace(body, "\s", "")))
-        ElseIf Regex.IsMatch(head, "Content-Transfer-Encoding:\s*quoted-printable", RegexOptions.IgnoreCase) Then
-            body = Regex.Replace(body, "=\r?\n", "")
-            Dim bytes As New List(Of Byte)
-            Dim i As Integer = 0
-            Do While i < body.Length
-                If body(i) = "="c AndAlso i + 2 < body.Length AndAlso Uri.IsHexDigit(body(i + 1)) AndAlso Uri.IsHexDigit(body(i + 2)) Then
-                    bytes.Add(Convert.ToByte(body.Substring(i + 1, 2), 16)) : i += 3
-                Else
-                    bytes.AddRange(System.Text.Encoding.UTF8.GetBytes(body(i))) : i += 1
-                End If
-            Loop
-            Return System.Text.Encoding.UTF8.GetString(bytes.ToArray())
-        End If
-        Return body
+        Return mail.Substring(mail.IndexOf(vbCrLf & vbCrLf) + 4)
     End Function
 End Class
