@@ -40,4 +40,22 @@ Public Class OptionsTests
         Assert.True(CBool(back.Rows(1)("Exact Match")))
         again.Close()
     End Sub
+
+    <Fact>
+    Public Sub Restore_defaults_resets_the_values_and_backup_reports_a_missing_key()
+        Ui.WatchDialogs()
+        Dim frm As New frmOptions
+        frm.Show()
+        Ui.Pump(200)
+        frm.txtPort.Text = "2525"
+        frm.txtDriveSpace.Text = "750"
+        frm.btnDefaults.PerformClick()
+        Assert.Equal("25", frm.txtPort.Text)
+        Assert.Equal("500", frm.txtDriveSpace.Text)
+        Assert.Equal(1, CType(frm.DataGrid1.DataSource, DataTable).Rows.Count)
+        frm.btnBackupOpt.PerformClick()
+        Ui.Pump(300)
+        Assert.True(Ui.Said("Key not found"), String.Join("|", Ui.Messages))
+        frm.Close()
+    End Sub
 End Class
