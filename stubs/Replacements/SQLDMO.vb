@@ -32,33 +32,17 @@ Namespace SQLDMO
         SQLDMOScript_PrimaryObject = 4
         SQLDMOScript_ClusteredIndexes = 8
         SQLDMOScript_Triggers = 16
-        SQLDMOScript_DatabasePermissions = 32
-        SQLDMOScript_Permissions = 34
-        SQLDMOScript_ToFileOnly = 64
         SQLDMOScript_Bindings = 128
         SQLDMOScript_AppendToFile = 256
-        SQLDMOScript_NoDRI = 512
-        SQLDMOScript_UDDTsToBaseType = 1024
-        SQLDMOScript_IncludeIfNotExists = 4096
         SQLDMOScript_NonClusteredIndexes = 8192
-        SQLDMOScript_Aliases = 16384
-        SQLDMOScript_NoCommandTerm = 32768
         SQLDMOScript_DRIIndexes = 65536
         SQLDMOScript_Indexes = 73736
-        SQLDMOScript_IncludeHeaders = 131072
         SQLDMOScript_OwnerQualify = 262144
-        SQLDMOScript_TimestampToBinary = 524288
-        SQLDMOScript_SortedData = 1048576
-        SQLDMOScript_SortedDataReorg = 2097152
-        SQLDMOScript_DRI_NonClustered = 4194304
-        SQLDMOScript_DRI_Clustered = 8388608
         SQLDMOScript_DRI_Checks = 16777216
         SQLDMOScript_DRI_Defaults = 33554432
         SQLDMOScript_DRI_UniqueKeys = 67108864
         SQLDMOScript_DRI_ForeignKeys = 134217728
         SQLDMOScript_DRI_PrimaryKey = 268435456
-        SQLDMOScript_DRI_AllKeys = 469762048
-        SQLDMOScript_DRI_AllConstraints = 520093696
         SQLDMOScript_DRI_All = 532676608
         SQLDMOScript_DRIWithNoCheck = 536870912
         SQLDMOScript_NoIdentity = 1073741824
@@ -68,17 +52,9 @@ Namespace SQLDMO
     <Flags()>
     Public Enum SQLDMO_SCRIPT2_TYPE As Integer
         SQLDMOScript2_Default = 0
-        SQLDMOScript2_AnsiPadding = 1
         SQLDMOScript2_AnsiFile = 2
         SQLDMOScript2_UnicodeFile = 4
-        SQLDMOScript2_NonStop = 8
-        SQLDMOScript2_NoFG = 16
-        SQLDMOScript2_MarkTriggers = 32
-        SQLDMOScript2_OnlyUserTriggers = 64
-        SQLDMOScript2_EncryptPWD = 128
-        SQLDMOScript2_SeparateXPs = 256
         SQLDMOScript2_ExtendedProperty = 4194304
-        SQLDMOScript2_NoCollation = 8388608
     End Enum
 
 #End Region
@@ -97,6 +73,11 @@ Namespace SQLDMO
     ''' <summary>The queries this replacement sends, and the pieces of T-SQL its scripts are made of.</summary>
     Friend Module Catalog
         Friend Const Go As String = "GO" & vbCrLf
+        ''' <summary>Ends a statement: a line break, GO and an empty line.</summary>
+        Friend Const EndGo As String = vbCrLf & Go & vbCrLf
+        Private Const ObjectRows As String = "SELECT o.id, o.name, USER_NAME(o.uid) AS owner, o.xtype, o.parent_obj FROM dbo.sysobjects o "
+        Private Const ColumnRows As String = "SELECT USER_NAME(t.uid) AS owner, t.name AS table_name, c.name AS column_name FROM dbo.syscolumns c " &
+            "JOIN dbo.sysobjects t ON t.id = c.id "
 
         Friend Function ConnectionString(ByVal server As SQLServer, ByVal database As String) As String
             Dim b As New SqlConnectionStringBuilder()
@@ -113,22 +94,28 @@ Namespace SQLDMO
             Return b.ConnectionString
         End Function
 
-        ''' <summary>Runs a query in a database; args are name/value pairs bound as parameters.</summary>
-        Friend Function Query(ByVal db As Database, ByVal sql As String, ByVal ParamArray args() As Object) As DataTable
-            Using cn As New SqlConnection(ConnectionString(db.Server, db.Name))
+        ''' <summary>Runs a batch in a database and keeps every result set; args are name/value
+        ''' pairs bound as parameters.</summary>
+        Friend Function RunBatch(ByVal server As SQLServer, ByVal database As String, ByVal sql As String, ByVal ParamArray args() As Object) As DataSet
+            Using cn As New SqlConnection(ConnectionString(server, database))
                 Using cmd As New SqlCommand(sql, cn)
                     cmd.CommandTimeout = 60
                     For i As Integer = 0 To args.Length - 2 Step 2
                         cmd.Parameters.AddWithValue(CStr(args(i)), If(args(i + 1), DBNull.Value))
                     Next
-                    Dim t As New DataTable()
-                    t.Locale = Globalization.CultureInfo.InvariantCulture
+                    Dim ds As New DataSet()
+                    ds.Locale = Globalization.CultureInfo.InvariantCulture
                     Using a As New SqlDataAdapter(cmd)
-                        a.Fill(t)
+                        a.Fill(ds)
                     End Using
-                    Return t
+                    Return ds
                 End Using
             End Using
+        End Function
+
+        ''' <summary>The first result set of a query in the database.</summary>
+        Friend Function Query(ByVal db As Database, ByVal sql As String, ByVal ParamArray args() As Object) As DataTable
+            Return RunBatch(db.Server, db.Name, sql, args).Tables(0)
         End Function
 
         Friend Function Text(ByVal r As DataRow, ByVal column As String) As String
@@ -144,8 +131,7 @@ Namespace SQLDMO
         ''' <summary>The object of one of the given types by name, and by owner unless owner is empty;
         ''' Nothing when there is none.</summary>
         Friend Function FindObject(ByVal db As Database, ByVal name As String, ByVal owner As String, ByVal ParamArray types() As String) As ObjectInfo
-            Dim t As DataTable = Query(db,
-                "SELECT o.id, o.name, USER_NAME(o.uid) AS owner, o.xtype, o.parent_obj FROM dbo.sysobjects o " &
+            Dim t As DataTable = Query(db, ObjectRows &
                 "WHERE o.name = @name AND (@owner = N'' OR USER_NAME(o.uid) = @owner) AND o.xtype IN (@type1, @type2, @type3) ORDER BY o.id",
                 "@name", If(name, String.Empty), "@owner", If(owner, String.Empty),
                 "@type1", types(0), "@type2", types(Math.Min(1, types.Length - 1)), "@type3", types(types.Length - 1))
@@ -166,9 +152,7 @@ Namespace SQLDMO
 
         ''' <summary>The objects of one type that stand on their own (parent_obj 0), by name.</summary>
         Friend Function ListObjects(ByVal db As Database, ByVal xtype As String) As DataTable
-            Return Query(db,
-                "SELECT o.id, o.name, USER_NAME(o.uid) AS owner, o.xtype, o.parent_obj FROM dbo.sysobjects o " &
-                "WHERE o.xtype = @xtype AND o.parent_obj = 0 ORDER BY o.name", "@xtype", xtype)
+            Return Query(db, ObjectRows & "WHERE o.xtype = @xtype AND o.parent_obj = 0 ORDER BY o.name", "@xtype", xtype)
         End Function
 
         ''' <summary>Source text of an object (syscomments chunks joined).</summary>
@@ -245,16 +229,12 @@ Namespace SQLDMO
 
         ''' <summary>Table columns bound to a default or rule (by its id).</summary>
         Friend Function BoundColumns(ByVal db As Database, ByVal id As Integer) As DataTable
-            Return Query(db,
-                "SELECT USER_NAME(t.uid) AS owner, t.name AS table_name, c.name AS column_name FROM dbo.syscolumns c " &
-                "JOIN dbo.sysobjects t ON t.id = c.id WHERE t.xtype = 'U' AND (c.cdefault = @id OR c.domain = @id) " &
+            Return Query(db, ColumnRows & "WHERE t.xtype = 'U' AND (c.cdefault = @id OR c.domain = @id) " &
                 "ORDER BY t.name, c.colid", "@id", id)
         End Function
 
         Friend Function TypeColumns(ByVal db As Database, ByVal typeName As String) As DataTable
-            Return Query(db,
-                "SELECT USER_NAME(t.uid) AS owner, t.name AS table_name, c.name AS column_name FROM dbo.syscolumns c " &
-                "JOIN dbo.sysobjects t ON t.id = c.id JOIN dbo.systypes ty ON ty.xusertype = c.xusertype " &
+            Return Query(db, ColumnRows & "JOIN dbo.systypes ty ON ty.xusertype = c.xusertype " &
                 "WHERE t.xtype = 'U' AND ty.name = @typename ORDER BY t.name, c.colid", "@typename", typeName)
         End Function
 
@@ -288,7 +268,7 @@ Namespace SQLDMO
         ''' <summary>"if exists (...) drop ..." for an object; property is the OBJECTPROPERTY that tells its kind.</summary>
         Friend Function DropGuard(ByVal owner As String, ByVal name As String, ByVal flags As SQLDMO_SCRIPT_TYPE, ByVal test As String, ByVal kind As String) As String
             Return "if exists (select * from dbo.sysobjects where id = object_id(" & Lit(Q(owner) & "." & Q(name)) & ") and " & test & ")" & vbCrLf &
-                "drop " & kind & " " & Named(owner, name, flags) & vbCrLf & Go & vbCrLf
+                "drop " & kind & " " & Named(owner, name, flags) & EndGo
         End Function
 
         ''' <summary>Declared type of a column or user type: "nvarchar (100)", "decimal(10, 2)", "[Amount]".</summary>
@@ -330,7 +310,7 @@ Namespace SQLDMO
                 Dim verb As String = If(parts(0) = "206", "DENY", "GRANT")
                 sb.Append(verb & "  " & String.Join(" ,  ", actions(key).ToArray()) & "  ON " & Named(owner, name, flags Or SQLDMO_SCRIPT_TYPE.SQLDMOScript_OwnerQualify) & "  TO " & Q(parts(1)))
                 If parts(0) = "204" Then sb.Append(" WITH GRANT OPTION")
-                sb.Append(vbCrLf & Go & vbCrLf)
+                sb.Append(EndGo)
             Next
             Return sb.ToString()
         End Function
@@ -341,7 +321,7 @@ Namespace SQLDMO
             For Each r As DataRow In ExtendedProperties(db, owner, kind, name).Rows
                 sb.Append("exec sp_addextendedproperty " & Lit(Text(r, "name")) & ", " & Lit(Text(r, "value")) & ", N'user', " & Lit(owner) & ", " & Lit(kind) & ", " & Lit(name))
                 If Not r.IsNull("column_name") Then sb.Append(", N'column', " & Lit(Text(r, "column_name")))
-                sb.Append(vbCrLf & Go & vbCrLf)
+                sb.Append(EndGo)
             Next
             Return sb.ToString()
         End Function
@@ -372,11 +352,11 @@ Namespace SQLDMO
                     If Not wanted Then Continue For
                     sb.Append("ALTER TABLE " & Named(owner, name, flags) & " ADD " & vbCrLf & vbTab & "CONSTRAINT " & Q(idxName) & " " &
                               If(isPk, "PRIMARY KEY", "UNIQUE") & " " & If(clustered, "CLUSTERED", "NONCLUSTERED") & vbCrLf & vbTab & "(" & vbCrLf & vbTab & vbTab &
-                              String.Join("," & vbCrLf & vbTab & vbTab, keys.ToArray()) & vbCrLf & vbTab & ")" & withFill & "  ON [PRIMARY] " & vbCrLf & Go & vbCrLf)
+                              String.Join("," & vbCrLf & vbTab & vbTab, keys.ToArray()) & vbCrLf & vbTab & ")" & withFill & "  ON [PRIMARY] " & EndGo)
                 Else
                     If Not Has(flags, If(clustered, SQLDMO_SCRIPT_TYPE.SQLDMOScript_ClusteredIndexes, SQLDMO_SCRIPT_TYPE.SQLDMOScript_NonClusteredIndexes)) Then Continue For
                     sb.Append(" CREATE " & If(Int(r, "is_unique") = 1, "UNIQUE ", "") & If(clustered, "CLUSTERED ", "") & "INDEX " & Q(idxName) & " ON " &
-                              Named(owner, name, flags) & "(" & String.Join(", ", keys.ToArray()) & ")" & withFill & " ON [PRIMARY]" & vbCrLf & Go & vbCrLf)
+                              Named(owner, name, flags) & "(" & String.Join(", ", keys.ToArray()) & ")" & withFill & " ON [PRIMARY]" & EndGo)
                 End If
             Next
             Return sb.ToString()
@@ -400,7 +380,7 @@ Namespace SQLDMO
                 Next
                 sb.Append("ALTER TABLE " & Named(owner, name, flags) & If(Has(flags, SQLDMO_SCRIPT_TYPE.SQLDMOScript_DRIWithNoCheck), " WITH NOCHECK", "") & " ADD " & vbCrLf &
                           vbTab & "CONSTRAINT " & Q(fk) & " FOREIGN KEY " & vbCrLf & vbTab & "(" & vbCrLf & vbTab & vbTab & String.Join("," & vbCrLf & vbTab & vbTab, cols.ToArray()) & vbCrLf & vbTab & ") REFERENCES " &
-                          Named(Text(r, "ref_owner"), Text(r, "ref_table"), flags) & " (" & vbCrLf & vbTab & vbTab & String.Join("," & vbCrLf & vbTab & vbTab, refs.ToArray()) & vbCrLf & vbTab & ")" & vbCrLf & Go & vbCrLf)
+                          Named(Text(r, "ref_owner"), Text(r, "ref_table"), flags) & " (" & vbCrLf & vbTab & vbTab & String.Join("," & vbCrLf & vbTab & vbTab, refs.ToArray()) & vbCrLf & vbTab & ")" & EndGo)
             Next
             Return sb.ToString()
         End Function
@@ -409,17 +389,17 @@ Namespace SQLDMO
             Dim body As String = definition.Trim()
             If Not body.StartsWith("(") Then body = "(" & body & ")"
             Return "ALTER TABLE " & Named(owner, table, flags) & If(Has(flags, SQLDMO_SCRIPT_TYPE.SQLDMOScript_DRIWithNoCheck), " WITH NOCHECK", "") & " ADD " & vbCrLf &
-                vbTab & "CONSTRAINT " & Q(name) & " CHECK " & body & vbCrLf & Go & vbCrLf
+                vbTab & "CONSTRAINT " & Q(name) & " CHECK " & body & EndGo
         End Function
 
         Friend Function DefaultConstraintScript(ByVal owner As String, ByVal table As String, ByVal name As String, ByVal definition As String, ByVal column As String, ByVal flags As SQLDMO_SCRIPT_TYPE) As String
-            Return "ALTER TABLE " & Named(owner, table, flags) & " ADD " & vbCrLf & vbTab & "CONSTRAINT " & Q(name) & " DEFAULT " & definition.Trim() & " FOR " & Q(column) & vbCrLf & Go & vbCrLf
+            Return "ALTER TABLE " & Named(owner, table, flags) & " ADD " & vbCrLf & vbTab & "CONSTRAINT " & Q(name) & " DEFAULT " & definition.Trim() & " FOR " & Q(column) & EndGo
         End Function
 
         ''' <summary>A stored text (view, procedure, function, trigger) framed as SQL-DMO frames it.</summary>
         Friend Function TextScript(ByVal text As String) As String
-            Return "SET QUOTED_IDENTIFIER ON " & vbCrLf & Go & "SET ANSI_NULLS ON " & vbCrLf & Go & vbCrLf &
-                text.TrimEnd() & vbCrLf & vbCrLf & Go & "SET QUOTED_IDENTIFIER OFF " & vbCrLf & Go & "SET ANSI_NULLS ON " & vbCrLf & Go & vbCrLf
+            Return "SET QUOTED_IDENTIFIER ON " & vbCrLf & Go & "SET ANSI_NULLS ON " & EndGo &
+                text.TrimEnd() & vbCrLf & vbCrLf & Go & "SET QUOTED_IDENTIFIER OFF " & vbCrLf & Go & "SET ANSI_NULLS ON " & EndGo
         End Function
 
         ''' <summary>Writes the script to ScriptFilePath when one is given (Unicode or ANSI, appended
@@ -435,14 +415,14 @@ Namespace SQLDMO
         End Function
 
         ''' <summary>Views, procedures and functions: drop guard, stored text, permissions, properties.</summary>
-        Friend Function ModuleScript(ByVal db As Database, ByVal info As ObjectInfo, ByVal test As String, ByVal kind As String, ByVal propertyKind As String,
+        Friend Function ModuleScript(ByVal db As Database, ByVal info As ObjectInfo, ByVal test As String, ByVal kind As String,
                                      ByVal flags As SQLDMO_SCRIPT_TYPE, ByVal path As String, ByVal flags2 As SQLDMO_SCRIPT2_TYPE) As String
             Dim sb As New StringBuilder()
             If Has(flags, SQLDMO_SCRIPT_TYPE.SQLDMOScript_Drops) Then sb.Append(DropGuard(info.Owner, info.Name, flags, test, kind))
             If Has(flags, SQLDMO_SCRIPT_TYPE.SQLDMOScript_PrimaryObject) Then
                 sb.Append(TextScript(ObjectText(db, info.Id)))
                 If Has(flags, SQLDMO_SCRIPT_TYPE.SQLDMOScript_ObjectPermissions) Then sb.Append(Permissions(db, info.Id, info.Owner, info.Name, flags))
-                sb.Append(ExtendedProperties(db, info.Owner, propertyKind, info.Name, flags2))
+                sb.Append(ExtendedProperties(db, info.Owner, kind, info.Name, flags2))
                 If info.XType = "V" Then
                     sb.Append(Indexes(db, info.Id, info.Owner, info.Name, flags, Nothing))
                     If Has(flags, SQLDMO_SCRIPT_TYPE.SQLDMOScript_Triggers) Then
@@ -454,6 +434,7 @@ Namespace SQLDMO
             End If
             Return Finish(sb.ToString(), path, flags, flags2)
         End Function
+
         ''' <summary>Column objects (with their tables as Parent) for rows of owner, table_name, column_name.</summary>
         Friend Function ToColumnList(ByVal db As Database, ByVal rows As DataTable) As SQLObjectList
             Dim items As New ArrayList()
@@ -465,6 +446,19 @@ Namespace SQLDMO
             Next
             Return New SQLObjectList(items)
         End Function
+
+        ''' <summary>EXEC sp_bindefault or sp_bindrule of an object (already bracketed) to a target.</summary>
+        Friend Function BindScript(ByVal proc As String, ByVal obj As String, ByVal target As String) As String
+            Return "EXEC " & proc & " " & Lit(obj) & ", " & Lit(target) & EndGo
+        End Function
+
+        ''' <summary>The row whose name matches (case ignored); throws as collection does when there is none.</summary>
+        Friend Function RowNamed(ByVal rows As DataTable, ByVal name As String, ByVal collection As String) As DataRow
+            For Each r As DataRow In rows.Rows
+                If String.Compare(Text(r, "name"), name, True) = 0 Then Return r
+            Next
+            Throw NotFound(collection, name, Nothing)
+        End Function
     End Module
 
 #End Region
@@ -474,71 +468,32 @@ Namespace SQLDMO
     ''' <summary>A connection to one server. Connect(server) uses Windows authentication when
     ''' LoginSecure is True; Connect(server, login, password) uses a SQL login.</summary>
     Public Class SQLServer
-        Private mLoginSecure As Boolean
-        Private mServerName As String = String.Empty
-        Private mLogin As String = String.Empty
-        Private mPassword As String = String.Empty
-        Private mDatabases As Databases
-        Private mConnected As Boolean
-
         Public Property LoginSecure As Boolean
-            Get
-                Return mLoginSecure
-            End Get
-            Set(value As Boolean)
-                mLoginSecure = value
-            End Set
-        End Property
+        ''' <summary>Server name and login given to the last Connect.</summary>
+        Friend ServerName As String = String.Empty
+        Friend LoginName As String = String.Empty
+        Friend LoginPassword As String = String.Empty
+        Friend Connected As Boolean
 
-        ''' <summary>Server name given to the last Connect.</summary>
-        Friend ReadOnly Property ServerName As String
-            Get
-                Return mServerName
-            End Get
-        End Property
-
-        Friend ReadOnly Property LoginName As String
-            Get
-                Return mLogin
-            End Get
-        End Property
-
-        Friend ReadOnly Property LoginPassword As String
-            Get
-                Return mPassword
-            End Get
-        End Property
+        Public ReadOnly Property Databases As New Databases(Me)
 
         ''' <summary>Opens a connection to master to check the server and login, then closes it.</summary>
         Public Sub Connect(Optional ByVal ServerName As String = Nothing, Optional ByVal Login As String = Nothing, Optional ByVal Password As String = Nothing)
-            mServerName = If(ServerName, String.Empty)
-            mLogin = If(Login, String.Empty)
-            mPassword = If(Password, String.Empty)
+            Me.ServerName = If(ServerName, String.Empty)
+            LoginName = If(Login, String.Empty)
+            LoginPassword = If(Password, String.Empty)
             Using cn As New SqlConnection(Catalog.ConnectionString(Me, "master"))
                 cn.Open()
             End Using
-            mConnected = True
+            Connected = True
         End Sub
 
-        Friend ReadOnly Property Connected As Boolean
-            Get
-                Return mConnected
-            End Get
-        End Property
-
-        Public ReadOnly Property Databases As Databases
-            Get
-                If mDatabases Is Nothing Then mDatabases = New Databases(Me)
-                Return mDatabases
-            End Get
-        End Property
-
         Public Sub DisConnect()
-            mConnected = False
+            Connected = False
         End Sub
 
         Public Sub Close()
-            mConnected = False
+            Connected = False
         End Sub
     End Class
 
@@ -550,12 +505,6 @@ Namespace SQLDMO
         Friend Sub New(ByVal server As SQLServer)
             mServer = server
         End Sub
-
-        Friend ReadOnly Property Server As SQLServer
-            Get
-                Return mServer
-            End Get
-        End Property
 
         Default Public ReadOnly Property Item(ByVal Name As String) As Database
             Get
@@ -576,107 +525,38 @@ Namespace SQLDMO
 
     ''' <summary>One database of a server.</summary>
     Public Class Database
-        Private ReadOnly mServer As SQLServer
-        Private ReadOnly mName As String
-        Private mTables As Tables
-        Private mViews As Views
-        Private mStoredProcedures As StoredProcedures
-        Private mDefaults As Defaults
-        Private mRules As Rules
-        Private mUserDefinedDatatypes As UserDefinedDatatypes
+        Friend ReadOnly Server As SQLServer
+        Friend ReadOnly Name As String
 
         Friend Sub New(ByVal server As SQLServer, ByVal name As String)
-            mServer = server
-            mName = name
+            Me.Server = server
+            Me.Name = name
         End Sub
-
-        Public ReadOnly Property Name As String
-            Get
-                Return mName
-            End Get
-        End Property
-
-        Friend ReadOnly Property Server As SQLServer
-            Get
-                Return mServer
-            End Get
-        End Property
 
         ''' <summary>Runs a batch in this database; every result set it returns is kept.</summary>
         Public Function ExecuteWithResults(ByVal Command As String) As QueryResults
-            Dim ds As New DataSet()
-            ds.Locale = Globalization.CultureInfo.InvariantCulture
-            Using cn As New SqlConnection(Catalog.ConnectionString(mServer, mName))
-                Using cmd As New SqlCommand(Command, cn)
-                    cmd.CommandTimeout = 60
-                    Using a As New SqlDataAdapter(cmd)
-                        a.Fill(ds)
-                    End Using
-                End Using
-            End Using
-            Return New QueryResults(ds)
+            Return New QueryResults(Catalog.RunBatch(Server, Name, Command))
         End Function
 
-        Public ReadOnly Property Tables As Tables
-            Get
-                If mTables Is Nothing Then mTables = New Tables(Me)
-                Return mTables
-            End Get
-        End Property
-
-        Public ReadOnly Property Views As Views
-            Get
-                If mViews Is Nothing Then mViews = New Views(Me)
-                Return mViews
-            End Get
-        End Property
-
-        Public ReadOnly Property StoredProcedures As StoredProcedures
-            Get
-                If mStoredProcedures Is Nothing Then mStoredProcedures = New StoredProcedures(Me)
-                Return mStoredProcedures
-            End Get
-        End Property
-
-        Public ReadOnly Property Defaults As Defaults
-            Get
-                If mDefaults Is Nothing Then mDefaults = New Defaults(Me)
-                Return mDefaults
-            End Get
-        End Property
-
-        Public ReadOnly Property Rules As Rules
-            Get
-                If mRules Is Nothing Then mRules = New Rules(Me)
-                Return mRules
-            End Get
-        End Property
-
-        Public ReadOnly Property UserDefinedDatatypes As UserDefinedDatatypes
-            Get
-                If mUserDefinedDatatypes Is Nothing Then mUserDefinedDatatypes = New UserDefinedDatatypes(Me)
-                Return mUserDefinedDatatypes
-            End Get
-        End Property
+        Public ReadOnly Property Tables As New Tables(Me)
+        Public ReadOnly Property Views As New Views(Me)
+        Public ReadOnly Property StoredProcedures As New StoredProcedures(Me)
+        Public ReadOnly Property Defaults As New Defaults(Me)
+        Public ReadOnly Property Rules As New Rules(Me)
+        Public ReadOnly Property UserDefinedDatatypes As New UserDefinedDatatypes(Me)
     End Class
 
     ''' <summary>The SQL Server 2000 database interface: adds UserDefinedFunctions.</summary>
     Public Class Database2
         Inherits Database
 
-        Private mUserDefinedFunctions As UserDefinedFunctions
-
         Friend Sub New(ByVal server As SQLServer, ByVal name As String)
             MyBase.New(server, name)
         End Sub
 
-        Public ReadOnly Property UserDefinedFunctions As UserDefinedFunctions
-            Get
-                If mUserDefinedFunctions Is Nothing Then mUserDefinedFunctions = New UserDefinedFunctions(Me)
-                Return mUserDefinedFunctions
-            End Get
-        End Property
+        Public ReadOnly Property UserDefinedFunctions As New UserDefinedFunctions(Me)
     End Class
+
     ''' <summary>
     ''' The result sets of ExecuteWithResults. Result sets, rows and columns are numbered from 1.
     ''' Rows and GetColumnString read the set chosen by CurrentResultSet (1 at the start).
@@ -730,30 +610,74 @@ Namespace SQLDMO
         End Function
     End Class
 
-    ''' <summary>A list of objects handed back by ListBoundColumns (Column objects), numbered from 1.</summary>
+    ''' <summary>A list of objects handed back by ListBoundColumns (Column objects).</summary>
     Public Class SQLObjectList
         Implements IEnumerable
 
         Private ReadOnly mItems As IList
 
         Friend Sub New(ByVal items As IList)
-            mItems = If(items, New ArrayList())
+            mItems = items
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return mItems.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Index As Integer) As Object
-            Get
-                Return mItems(Index - 1)
-            End Get
-        End Property
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return mItems.GetEnumerator()
+        End Function
+    End Class
+
+    ''' <summary>Shared body of the objects found by name in sysobjects: their database and row.</summary>
+    Public MustInherit Class CatalogObject
+        Friend ReadOnly Db As Database
+        Friend ReadOnly Info As ObjectInfo
+
+        Friend Sub New(ByVal database As Database, ByVal info As ObjectInfo)
+            Db = database
+            Me.Info = info
+        End Sub
+
+        Public ReadOnly Property Name As String
+            Get
+                Return Info.Name
+            End Get
+        End Property
+
+        Friend ReadOnly Property Owner As String
+            Get
+                Return Info.Owner
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>Shared body of the collections that find objects of some types by name and owner.
+    ''' Defaults and Rules also list theirs.</summary>
+    Public MustInherit Class CatalogObjects(Of T As CatalogObject)
+        Private ReadOnly mDatabase As Database
+        Private ReadOnly mCollection As String
+        Private ReadOnly mCreate As Func(Of Database, ObjectInfo, T)
+        Private ReadOnly mTypes() As String
+
+        Friend Sub New(ByVal database As Database, ByVal collection As String, ByVal create As Func(Of Database, ObjectInfo, T), ByVal ParamArray types() As String)
+            mDatabase = database
+            mCollection = collection
+            mCreate = create
+            mTypes = types
+        End Sub
+
+        ''' <summary>Only objects that stand on their own (no parent) are found.</summary>
+        Default Public ReadOnly Property Item(ByVal Name As String, Optional ByVal Owner As String = Nothing) As T
+            Get
+                Dim info As ObjectInfo = Catalog.FindObject(mDatabase, Name, Owner, mTypes)
+                If info Is Nothing OrElse info.ParentId <> 0 Then Throw Catalog.NotFound(mCollection, Name, Owner)
+                Return mCreate(mDatabase, info)
+            End Get
+        End Property
+
+        Friend Function ListAll() As IEnumerator
+            Dim items As New ArrayList()
+            For Each r As DataRow In Catalog.ListObjects(mDatabase, mTypes(0)).Rows
+                items.Add(mCreate(mDatabase, Catalog.ToInfo(r)))
+            Next
+            Return items.GetEnumerator()
         End Function
     End Class
 
@@ -762,62 +686,23 @@ Namespace SQLDMO
 #Region "Tables, columns, checks, keys"
 
     Public Class Tables
-        Private ReadOnly mDatabase As Database
+        Inherits CatalogObjects(Of Table)
 
         Friend Sub New(ByVal database As Database)
-            mDatabase = database
+            MyBase.New(database, "Tables", Function(d, i) New Table(d, i), "U")
         End Sub
-
-        Friend ReadOnly Property Database As Database
-            Get
-                Return mDatabase
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Name As String, Optional ByVal Owner As String = Nothing) As Table
-            Get
-                Dim info As ObjectInfo = Catalog.FindObject(mDatabase, Name, Owner, "U")
-                If info Is Nothing Then Throw Catalog.NotFound("Tables", Name, Owner)
-                Return New Table(mDatabase, info)
-            End Get
-        End Property
     End Class
 
     Public Class Table
-        Private ReadOnly mDatabase As Database
-        Private ReadOnly mInfo As ObjectInfo
-        Private mColumns As Columns
-        Private mChecks As Checks
-        Private mKeys As Keys
+        Inherits CatalogObject
 
         Friend Sub New(ByVal database As Database, ByVal info As ObjectInfo)
-            mDatabase = database
-            mInfo = info
+            MyBase.New(database, info)
         End Sub
 
-        Public ReadOnly Property Name As String
-            Get
-                Return mInfo.Name
-            End Get
-        End Property
-
-        Public ReadOnly Property Owner As String
-            Get
-                Return mInfo.Owner
-            End Get
-        End Property
-
-        Friend ReadOnly Property Database As Database
-            Get
-                Return mDatabase
-            End Get
-        End Property
-
-        Friend ReadOnly Property Id As Integer
-            Get
-                Return mInfo.Id
-            End Get
-        End Property
+        Public ReadOnly Property Columns As New Columns(Me)
+        Public ReadOnly Property Checks As New Checks(Me)
+        Public ReadOnly Property Keys As New Keys(Me)
 
         ''' <summary>Table.Script has NewName before Script2Type: called as Script(flags, , , flags2).</summary>
         Public Function Script(Optional ByVal ScriptType As SQLDMO_SCRIPT_TYPE = SQLDMO_SCRIPT_TYPE.SQLDMOScript_Default,
@@ -825,15 +710,15 @@ Namespace SQLDMO
                                Optional ByVal NewName As String = Nothing,
                                Optional ByVal Script2Type As SQLDMO_SCRIPT2_TYPE = SQLDMO_SCRIPT2_TYPE.SQLDMOScript2_Default) As String
             Dim f As SQLDMO_SCRIPT_TYPE = ScriptType
-            Dim name As String = If(String.IsNullOrEmpty(NewName), mInfo.Name, NewName)
-            Dim owner As String = mInfo.Owner
+            Dim name As String = If(String.IsNullOrEmpty(NewName), Info.Name, NewName)
+            Dim owner As String = Info.Owner
             Dim sb As New StringBuilder()
             If Catalog.Has(f, SQLDMO_SCRIPT_TYPE.SQLDMOScript_Drops) Then
                 sb.Append(Catalog.DropGuard(owner, name, f, "OBJECTPROPERTY(id, N'IsUserTable') = 1", "table"))
             End If
             Dim cols As DataTable = Nothing
             If Catalog.Has(f, SQLDMO_SCRIPT_TYPE.SQLDMOScript_PrimaryObject) Then
-                cols = Catalog.Columns(mDatabase, mInfo.Id)
+                cols = Catalog.Columns(Db, Info.Id)
                 Dim defs As New List(Of String)
                 For Each r As DataRow In cols.Rows
                     Dim d As String = Catalog.Q(Catalog.Text(r, "name")) & " " &
@@ -843,12 +728,12 @@ Namespace SQLDMO
                     d &= If(Catalog.Int(r, "isnullable") = 1, " NULL", " NOT NULL")
                     defs.Add(vbTab & d)
                 Next
-                sb.Append("CREATE TABLE " & Catalog.Named(owner, name, f) & " (" & vbCrLf & String.Join(" ," & vbCrLf, defs.ToArray()) & vbCrLf & ") ON [PRIMARY]" & vbCrLf & Catalog.Go & vbCrLf)
+                sb.Append("CREATE TABLE " & Catalog.Named(owner, name, f) & " (" & vbCrLf & String.Join(" ," & vbCrLf, defs.ToArray()) & vbCrLf & ") ON [PRIMARY]" & Catalog.EndGo)
             End If
             ' Primary and unique keys, then the other indexes.
-            sb.Append(Catalog.Indexes(mDatabase, mInfo.Id, owner, name, f, Nothing))
+            sb.Append(Catalog.Indexes(Db, Info.Id, owner, name, f, Nothing))
             If Catalog.Has(f, SQLDMO_SCRIPT_TYPE.SQLDMOScript_DRI_Defaults) Then
-                If cols Is Nothing Then cols = Catalog.Columns(mDatabase, mInfo.Id)
+                If cols Is Nothing Then cols = Catalog.Columns(Db, Info.Id)
                 For Each r As DataRow In cols.Rows
                     If Catalog.Int(r, "default_is_constraint") = 1 Then
                         sb.Append(Catalog.DefaultConstraintScript(owner, name, Catalog.Text(r, "default_name"), Catalog.Text(r, "default_text"), Catalog.Text(r, "name"), f))
@@ -856,57 +741,36 @@ Namespace SQLDMO
                 Next
             End If
             If Catalog.Has(f, SQLDMO_SCRIPT_TYPE.SQLDMOScript_DRI_Checks) Then
-                For Each r As DataRow In Catalog.Children(mDatabase, mInfo.Id, "C").Rows
+                For Each r As DataRow In Catalog.Children(Db, Info.Id, "C").Rows
                     sb.Append(Catalog.CheckScript(owner, name, Catalog.Text(r, "name"), Catalog.Text(r, "text"), f))
                 Next
             End If
             If Catalog.Has(f, SQLDMO_SCRIPT_TYPE.SQLDMOScript_DRI_ForeignKeys) Then
-                sb.Append(Catalog.ForeignKeyScript(mDatabase, mInfo.Id, owner, name, f, Nothing))
+                sb.Append(Catalog.ForeignKeyScript(Db, Info.Id, owner, name, f, Nothing))
             End If
             If Catalog.Has(f, SQLDMO_SCRIPT_TYPE.SQLDMOScript_Bindings) Then
-                If cols Is Nothing Then cols = Catalog.Columns(mDatabase, mInfo.Id)
+                If cols Is Nothing Then cols = Catalog.Columns(Db, Info.Id)
                 For Each r As DataRow In cols.Rows
-                    Dim target As String = Catalog.Lit(Catalog.Q(name) & "." & Catalog.Q(Catalog.Text(r, "name")))
+                    Dim target As String = Catalog.Q(name) & "." & Catalog.Q(Catalog.Text(r, "name"))
                     If Catalog.Text(r, "default_name").Length > 0 AndAlso Catalog.Int(r, "default_is_constraint") = 0 Then
-                        sb.Append("EXEC sp_bindefault " & Catalog.Lit(Catalog.Q(Catalog.Text(r, "default_owner")) & "." & Catalog.Q(Catalog.Text(r, "default_name"))) & ", " & target & vbCrLf & Catalog.Go & vbCrLf)
+                        sb.Append(Catalog.BindScript("sp_bindefault", Catalog.Q(Catalog.Text(r, "default_owner")) & "." & Catalog.Q(Catalog.Text(r, "default_name")), target))
                     End If
                     If Catalog.Text(r, "rule_name").Length > 0 Then
-                        sb.Append("EXEC sp_bindrule " & Catalog.Lit(Catalog.Q(Catalog.Text(r, "rule_owner")) & "." & Catalog.Q(Catalog.Text(r, "rule_name"))) & ", " & target & vbCrLf & Catalog.Go & vbCrLf)
+                        sb.Append(Catalog.BindScript("sp_bindrule", Catalog.Q(Catalog.Text(r, "rule_owner")) & "." & Catalog.Q(Catalog.Text(r, "rule_name")), target))
                     End If
                 Next
             End If
             If Catalog.Has(f, SQLDMO_SCRIPT_TYPE.SQLDMOScript_Triggers) Then
-                For Each r As DataRow In Catalog.Children(mDatabase, mInfo.Id, "TR").Rows
-                    sb.Append(Catalog.TextScript(Catalog.ObjectText(mDatabase, Catalog.Int(r, "id"))))
+                For Each r As DataRow In Catalog.Children(Db, Info.Id, "TR").Rows
+                    sb.Append(Catalog.TextScript(Catalog.ObjectText(Db, Catalog.Int(r, "id"))))
                 Next
             End If
             If Catalog.Has(f, SQLDMO_SCRIPT_TYPE.SQLDMOScript_PrimaryObject) Then
-                If Catalog.Has(f, SQLDMO_SCRIPT_TYPE.SQLDMOScript_ObjectPermissions) Then sb.Append(Catalog.Permissions(mDatabase, mInfo.Id, owner, name, f))
-                sb.Append(Catalog.ExtendedProperties(mDatabase, owner, "table", mInfo.Name, Script2Type))
+                If Catalog.Has(f, SQLDMO_SCRIPT_TYPE.SQLDMOScript_ObjectPermissions) Then sb.Append(Catalog.Permissions(Db, Info.Id, owner, name, f))
+                sb.Append(Catalog.ExtendedProperties(Db, owner, "table", Info.Name, Script2Type))
             End If
             Return Catalog.Finish(sb.ToString(), ScriptFilePath, f, Script2Type)
         End Function
-
-        Public ReadOnly Property Columns As Columns
-            Get
-                If mColumns Is Nothing Then mColumns = New Columns(Me)
-                Return mColumns
-            End Get
-        End Property
-
-        Public ReadOnly Property Checks As Checks
-            Get
-                If mChecks Is Nothing Then mChecks = New Checks(Me)
-                Return mChecks
-            End Get
-        End Property
-
-        Public ReadOnly Property Keys As Keys
-            Get
-                If mKeys Is Nothing Then mKeys = New Keys(Me)
-                Return mKeys
-            End Get
-        End Property
     End Class
 
     Public Class Columns
@@ -916,64 +780,38 @@ Namespace SQLDMO
             mTable = table
         End Sub
 
-        Friend ReadOnly Property Table As Table
-            Get
-                Return mTable
-            End Get
-        End Property
-
         Default Public ReadOnly Property Item(ByVal Name As String) As Column
             Get
-                For Each r As DataRow In Catalog.Columns(mTable.Database, mTable.Id).Rows
-                    If String.Compare(Catalog.Text(r, "name"), Name, True) = 0 Then Return New Column(mTable, r)
-                Next
-                Throw Catalog.NotFound("Columns", Name, Nothing)
+                Return New Column(mTable, Catalog.RowNamed(Catalog.Columns(mTable.Db, mTable.Info.Id), Name, "Columns"))
             End Get
         End Property
     End Class
 
     Public Class Column
-        Private ReadOnly mTable As Table
-        Private ReadOnly mRow As DataRow
-        Private mDRIDefault As DRIDefault
+        Friend ReadOnly Table As Table
+        Friend ReadOnly Row As DataRow
 
         Friend Sub New(ByVal table As Table, ByVal row As DataRow)
-            mTable = table
-            mRow = row
+            Me.Table = table
+            Me.Row = row
+            DRIDefault = New DRIDefault(Me)
         End Sub
 
         Public ReadOnly Property Name As String
             Get
-                Return Catalog.Text(mRow, "name")
-            End Get
-        End Property
-
-        Friend ReadOnly Property Row As DataRow
-            Get
-                Return mRow
+                Return Catalog.Text(Row, "name")
             End Get
         End Property
 
         ''' <summary>The table that holds the column.</summary>
         Public ReadOnly Property Parent As Object
             Get
-                Return mTable
-            End Get
-        End Property
-
-        Friend ReadOnly Property Table As Table
-            Get
-                Return mTable
+                Return Table
             End Get
         End Property
 
         ''' <summary>The DEFAULT constraint on this column.</summary>
         Public ReadOnly Property DRIDefault As DRIDefault
-            Get
-                If mDRIDefault Is Nothing Then mDRIDefault = New DRIDefault(Me)
-                Return mDRIDefault
-            End Get
-        End Property
     End Class
 
     Public Class DRIDefault
@@ -983,28 +821,16 @@ Namespace SQLDMO
             mColumn = column
         End Sub
 
-        Friend ReadOnly Property Column As Column
-            Get
-                Return mColumn
-            End Get
-        End Property
-
-        ''' <summary>The constraint's name; empty when the column has no DEFAULT constraint.</summary>
-        Public ReadOnly Property Name As String
-            Get
-                If Catalog.Int(mColumn.Row, "default_is_constraint") = 0 Then Return String.Empty
-                Return Catalog.Text(mColumn.Row, "default_name")
-            End Get
-        End Property
-
-        ''' <summary>ALTER TABLE ... ADD CONSTRAINT ... DEFAULT ... FOR column; empty when there is no constraint.</summary>
+        ''' <summary>ALTER TABLE ... ADD CONSTRAINT ... DEFAULT ... FOR column; empty when the column
+        ''' has no DEFAULT constraint.</summary>
         Public Function Script(Optional ByVal ScriptType As SQLDMO_SCRIPT_TYPE = SQLDMO_SCRIPT_TYPE.SQLDMOScript_Default,
                                Optional ByVal ScriptFilePath As String = Nothing,
                                Optional ByVal Script2Type As SQLDMO_SCRIPT2_TYPE = SQLDMO_SCRIPT2_TYPE.SQLDMOScript2_Default) As String
-            If Name.Length = 0 Then Return Catalog.Finish(String.Empty, ScriptFilePath, ScriptType, Script2Type)
-            Dim t As Table = mColumn.Table
-            Return Catalog.Finish(Catalog.DefaultConstraintScript(t.Owner, t.Name, Name, Catalog.Text(mColumn.Row, "default_text"), mColumn.Name, ScriptType),
-                                  ScriptFilePath, ScriptType, Script2Type)
+            Dim r As DataRow = mColumn.Row
+            Dim name As String = If(Catalog.Int(r, "default_is_constraint") = 0, String.Empty, Catalog.Text(r, "default_name"))
+            Dim s As String = String.Empty
+            If name.Length > 0 Then s = Catalog.DefaultConstraintScript(mColumn.Table.Owner, mColumn.Table.Name, name, Catalog.Text(r, "default_text"), mColumn.Name, ScriptType)
+            Return Catalog.Finish(s, ScriptFilePath, ScriptType, Script2Type)
         End Function
     End Class
 
@@ -1015,49 +841,27 @@ Namespace SQLDMO
             mTable = table
         End Sub
 
-        Friend ReadOnly Property Table As Table
-            Get
-                Return mTable
-            End Get
-        End Property
-
         Default Public ReadOnly Property Item(ByVal Name As String) As Check
             Get
-                For Each r As DataRow In Catalog.Children(mTable.Database, mTable.Id, "C").Rows
-                    If String.Compare(Catalog.Text(r, "name"), Name, True) = 0 Then Return New Check(mTable, Catalog.Text(r, "name"), Catalog.Text(r, "text"))
-                Next
-                Throw Catalog.NotFound("Checks", Name, Nothing)
+                Return New Check(mTable, Catalog.RowNamed(Catalog.Children(mTable.Db, mTable.Info.Id, "C"), Name, "Checks"))
             End Get
         End Property
     End Class
 
     Public Class Check
         Private ReadOnly mTable As Table
-        Private ReadOnly mName As String
-        Private ReadOnly mText As String
+        Private ReadOnly mRow As DataRow
 
-        Friend Sub New(ByVal table As Table, ByVal name As String, ByVal text As String)
+        Friend Sub New(ByVal table As Table, ByVal row As DataRow)
             mTable = table
-            mName = name
-            mText = text
+            mRow = row
         End Sub
-
-        Public ReadOnly Property Name As String
-            Get
-                Return mName
-            End Get
-        End Property
-
-        Friend ReadOnly Property Table As Table
-            Get
-                Return mTable
-            End Get
-        End Property
 
         Public Function Script(Optional ByVal ScriptType As SQLDMO_SCRIPT_TYPE = SQLDMO_SCRIPT_TYPE.SQLDMOScript_Default,
                                Optional ByVal ScriptFilePath As String = Nothing,
                                Optional ByVal Script2Type As SQLDMO_SCRIPT2_TYPE = SQLDMO_SCRIPT2_TYPE.SQLDMOScript2_Default) As String
-            Return Catalog.Finish(Catalog.CheckScript(mTable.Owner, mTable.Name, mName, mText, ScriptType), ScriptFilePath, ScriptType, Script2Type)
+            Return Catalog.Finish(Catalog.CheckScript(mTable.Owner, mTable.Name, Catalog.Text(mRow, "name"), Catalog.Text(mRow, "text"), ScriptType),
+                                  ScriptFilePath, ScriptType, Script2Type)
         End Function
     End Class
 
@@ -1068,17 +872,11 @@ Namespace SQLDMO
             mTable = table
         End Sub
 
-        Friend ReadOnly Property Table As Table
-            Get
-                Return mTable
-            End Get
-        End Property
-
         Default Public ReadOnly Property Item(ByVal Name As String) As Key
             Get
-                Dim info As ObjectInfo = Catalog.FindObject(mTable.Database, Name, Nothing, "PK", "UQ", "F")
-                If info Is Nothing OrElse info.ParentId <> mTable.Id Then Throw Catalog.NotFound("Keys", Name, Nothing)
-                Return New Key(mTable, info.Name, info.XType)
+                Dim info As ObjectInfo = Catalog.FindObject(mTable.Db, Name, Nothing, "PK", "UQ", "F")
+                If info Is Nothing OrElse info.ParentId <> mTable.Info.Id Then Throw Catalog.NotFound("Keys", Name, Nothing)
+                Return New Key(mTable, info)
             End Get
         End Property
     End Class
@@ -1086,35 +884,22 @@ Namespace SQLDMO
     ''' <summary>A PRIMARY KEY, UNIQUE or FOREIGN KEY constraint of a table.</summary>
     Public Class Key
         Private ReadOnly mTable As Table
-        Private ReadOnly mName As String
-        Private ReadOnly mXType As String
+        Private ReadOnly mInfo As ObjectInfo
 
-        Friend Sub New(ByVal table As Table, ByVal name As String, ByVal xtype As String)
+        Friend Sub New(ByVal table As Table, ByVal info As ObjectInfo)
             mTable = table
-            mName = name
-            mXType = xtype
+            mInfo = info
         End Sub
-
-        Public ReadOnly Property Name As String
-            Get
-                Return mName
-            End Get
-        End Property
-
-        Friend ReadOnly Property Table As Table
-            Get
-                Return mTable
-            End Get
-        End Property
 
         Public Function Script(Optional ByVal ScriptType As SQLDMO_SCRIPT_TYPE = SQLDMO_SCRIPT_TYPE.SQLDMOScript_Default,
                                Optional ByVal ScriptFilePath As String = Nothing,
                                Optional ByVal Script2Type As SQLDMO_SCRIPT2_TYPE = SQLDMO_SCRIPT2_TYPE.SQLDMOScript2_Default) As String
+            Dim t As Table = mTable
             Dim s As String
-            If mXType = "F" Then
-                s = Catalog.ForeignKeyScript(mTable.Database, mTable.Id, mTable.Owner, mTable.Name, ScriptType, mName)
+            If mInfo.XType = "F" Then
+                s = Catalog.ForeignKeyScript(t.Db, t.Info.Id, t.Owner, t.Name, ScriptType, mInfo.Name)
             Else
-                s = Catalog.Indexes(mTable.Database, mTable.Id, mTable.Owner, mTable.Name, ScriptType, mName)
+                s = Catalog.Indexes(t.Db, t.Info.Id, t.Owner, t.Name, ScriptType, mInfo.Name)
             End If
             Return Catalog.Finish(s, ScriptFilePath, ScriptType, Script2Type)
         End Function
@@ -1124,172 +909,73 @@ Namespace SQLDMO
 
 #Region "Views, procedures, functions"
 
-    Public Class Views
-        Private ReadOnly mDatabase As Database
+    ''' <summary>Shared body of View, StoredProcedure and UserDefinedFunction: objects scripted from
+    ''' their stored text. test is the drop guard's check of the kind.</summary>
+    Public MustInherit Class ModuleObject
+        Inherits CatalogObject
 
-        Friend Sub New(ByVal database As Database)
-            mDatabase = database
+        Private ReadOnly mTest As String
+        Private ReadOnly mKind As String
+
+        Friend Sub New(ByVal database As Database, ByVal info As ObjectInfo, ByVal test As String, ByVal kind As String)
+            MyBase.New(database, info)
+            mTest = test
+            mKind = kind
         End Sub
 
-        Friend ReadOnly Property Database As Database
-            Get
-                Return mDatabase
-            End Get
-        End Property
+        Public Function Script(Optional ByVal ScriptType As SQLDMO_SCRIPT_TYPE = SQLDMO_SCRIPT_TYPE.SQLDMOScript_Default,
+                               Optional ByVal ScriptFilePath As String = Nothing,
+                               Optional ByVal Script2Type As SQLDMO_SCRIPT2_TYPE = SQLDMO_SCRIPT2_TYPE.SQLDMOScript2_Default) As String
+            Return Catalog.ModuleScript(Db, Info, mTest, mKind, ScriptType, ScriptFilePath, Script2Type)
+        End Function
+    End Class
 
-        Default Public ReadOnly Property Item(ByVal Name As String, Optional ByVal Owner As String = Nothing) As View
-            Get
-                Dim info As ObjectInfo = Catalog.FindObject(mDatabase, Name, Owner, "V")
-                If info Is Nothing Then Throw Catalog.NotFound("Views", Name, Owner)
-                Return New View(mDatabase, info)
-            End Get
-        End Property
+    Public Class Views
+        Inherits CatalogObjects(Of View)
+
+        Friend Sub New(ByVal database As Database)
+            MyBase.New(database, "Views", Function(d, i) New View(d, i), "V")
+        End Sub
     End Class
 
     Public Class View
-        Private ReadOnly mDatabase As Database
-        Private ReadOnly mInfo As ObjectInfo
+        Inherits ModuleObject
 
         Friend Sub New(ByVal database As Database, ByVal info As ObjectInfo)
-            mDatabase = database
-            mInfo = info
+            MyBase.New(database, info, "OBJECTPROPERTY(id, N'IsView') = 1", "view")
         End Sub
-
-        Public ReadOnly Property Name As String
-            Get
-                Return mInfo.Name
-            End Get
-        End Property
-
-        Public ReadOnly Property Owner As String
-            Get
-                Return mInfo.Owner
-            End Get
-        End Property
-
-        Friend ReadOnly Property Database As Database
-            Get
-                Return mDatabase
-            End Get
-        End Property
-
-        Public Function Script(Optional ByVal ScriptType As SQLDMO_SCRIPT_TYPE = SQLDMO_SCRIPT_TYPE.SQLDMOScript_Default,
-                               Optional ByVal ScriptFilePath As String = Nothing,
-                               Optional ByVal Script2Type As SQLDMO_SCRIPT2_TYPE = SQLDMO_SCRIPT2_TYPE.SQLDMOScript2_Default) As String
-            Return Catalog.ModuleScript(mDatabase, mInfo, "OBJECTPROPERTY(id, N'IsView') = 1", "view", "view", ScriptType, ScriptFilePath, Script2Type)
-        End Function
     End Class
 
     Public Class StoredProcedures
-        Private ReadOnly mDatabase As Database
+        Inherits CatalogObjects(Of StoredProcedure)
 
         Friend Sub New(ByVal database As Database)
-            mDatabase = database
+            MyBase.New(database, "StoredProcedures", Function(d, i) New StoredProcedure(d, i), "P")
         End Sub
-
-        Friend ReadOnly Property Database As Database
-            Get
-                Return mDatabase
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Name As String, Optional ByVal Owner As String = Nothing) As StoredProcedure
-            Get
-                Dim info As ObjectInfo = Catalog.FindObject(mDatabase, Name, Owner, "P")
-                If info Is Nothing Then Throw Catalog.NotFound("StoredProcedures", Name, Owner)
-                Return New StoredProcedure(mDatabase, info)
-            End Get
-        End Property
     End Class
 
     Public Class StoredProcedure
-        Private ReadOnly mDatabase As Database
-        Private ReadOnly mInfo As ObjectInfo
+        Inherits ModuleObject
 
         Friend Sub New(ByVal database As Database, ByVal info As ObjectInfo)
-            mDatabase = database
-            mInfo = info
+            MyBase.New(database, info, "OBJECTPROPERTY(id, N'IsProcedure') = 1", "procedure")
         End Sub
-
-        Public ReadOnly Property Name As String
-            Get
-                Return mInfo.Name
-            End Get
-        End Property
-
-        Public ReadOnly Property Owner As String
-            Get
-                Return mInfo.Owner
-            End Get
-        End Property
-
-        Friend ReadOnly Property Database As Database
-            Get
-                Return mDatabase
-            End Get
-        End Property
-
-        Public Function Script(Optional ByVal ScriptType As SQLDMO_SCRIPT_TYPE = SQLDMO_SCRIPT_TYPE.SQLDMOScript_Default,
-                               Optional ByVal ScriptFilePath As String = Nothing,
-                               Optional ByVal Script2Type As SQLDMO_SCRIPT2_TYPE = SQLDMO_SCRIPT2_TYPE.SQLDMOScript2_Default) As String
-            Return Catalog.ModuleScript(mDatabase, mInfo, "OBJECTPROPERTY(id, N'IsProcedure') = 1", "procedure", "procedure", ScriptType, ScriptFilePath, Script2Type)
-        End Function
     End Class
 
     Public Class UserDefinedFunctions
-        Private ReadOnly mDatabase As Database2
+        Inherits CatalogObjects(Of UserDefinedFunction)
 
         Friend Sub New(ByVal database As Database2)
-            mDatabase = database
+            MyBase.New(database, "UserDefinedFunctions", Function(d, i) New UserDefinedFunction(d, i), "FN", "IF", "TF")
         End Sub
-
-        Friend ReadOnly Property Database As Database2
-            Get
-                Return mDatabase
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Name As String, Optional ByVal Owner As String = Nothing) As UserDefinedFunction
-            Get
-                Dim info As ObjectInfo = Catalog.FindObject(mDatabase, Name, Owner, "FN", "IF", "TF")
-                If info Is Nothing Then Throw Catalog.NotFound("UserDefinedFunctions", Name, Owner)
-                Return New UserDefinedFunction(mDatabase, info)
-            End Get
-        End Property
     End Class
 
     Public Class UserDefinedFunction
-        Private ReadOnly mDatabase As Database2
-        Private ReadOnly mInfo As ObjectInfo
+        Inherits ModuleObject
 
-        Friend Sub New(ByVal database As Database2, ByVal info As ObjectInfo)
-            mDatabase = database
-            mInfo = info
+        Friend Sub New(ByVal database As Database, ByVal info As ObjectInfo)
+            MyBase.New(database, info, "xtype in (N'FN', N'IF', N'TF')", "function")
         End Sub
-
-        Public ReadOnly Property Name As String
-            Get
-                Return mInfo.Name
-            End Get
-        End Property
-
-        Public ReadOnly Property Owner As String
-            Get
-                Return mInfo.Owner
-            End Get
-        End Property
-
-        Friend ReadOnly Property Database As Database2
-            Get
-                Return mDatabase
-            End Get
-        End Property
-
-        Public Function Script(Optional ByVal ScriptType As SQLDMO_SCRIPT_TYPE = SQLDMO_SCRIPT_TYPE.SQLDMOScript_Default,
-                               Optional ByVal ScriptFilePath As String = Nothing,
-                               Optional ByVal Script2Type As SQLDMO_SCRIPT2_TYPE = SQLDMO_SCRIPT2_TYPE.SQLDMOScript2_Default) As String
-            Return Catalog.ModuleScript(mDatabase, mInfo, "xtype in (N'FN', N'IF', N'TF')", "function", "function", ScriptType, ScriptFilePath, Script2Type)
-        End Function
     End Class
 
 #End Region
@@ -1298,80 +984,43 @@ Namespace SQLDMO
 
     ''' <summary>The bound defaults (CREATE DEFAULT objects) of a database.</summary>
     Public Class Defaults
+        Inherits CatalogObjects(Of [Default])
         Implements IEnumerable
 
-        Private ReadOnly mDatabase As Database
-
         Friend Sub New(ByVal database As Database)
-            mDatabase = database
+            MyBase.New(database, "Defaults", Function(d, i) New [Default](d, i), "D")
         End Sub
 
-        Friend ReadOnly Property Database As Database
-            Get
-                Return mDatabase
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Name As String, Optional ByVal Owner As String = Nothing) As [Default]
-            Get
-                Dim info As ObjectInfo = Catalog.FindObject(mDatabase, Name, Owner, "D")
-                If info Is Nothing OrElse info.ParentId <> 0 Then Throw Catalog.NotFound("Defaults", Name, Owner)
-                Return New [Default](mDatabase, info)
-            End Get
-        End Property
-
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Dim items As New ArrayList()
-            For Each r As DataRow In Catalog.ListObjects(mDatabase, "D").Rows
-                items.Add(New [Default](mDatabase, Catalog.ToInfo(r)))
-            Next
-            Return items.GetEnumerator()
+            Return ListAll()
         End Function
     End Class
 
-    ''' <summary>Shared body of Default and Rule: CREATE DEFAULT / CREATE RULE objects.</summary>
+    ''' <summary>Shared body of Default and Rule: CREATE DEFAULT / CREATE RULE objects. kind is
+    ''' "default" or "rule".</summary>
     Public MustInherit Class BindableObject
-        Private ReadOnly mDatabase As Database
-        Private ReadOnly mInfo As ObjectInfo
+        Inherits CatalogObject
 
-        Friend Sub New(ByVal database As Database, ByVal info As ObjectInfo)
-            mDatabase = database
-            mInfo = info
+        Private ReadOnly mKind As String
+
+        Friend Sub New(ByVal database As Database, ByVal info As ObjectInfo, ByVal kind As String)
+            MyBase.New(database, info)
+            mKind = kind
         End Sub
-
-        Public ReadOnly Property Name As String
-            Get
-                Return mInfo.Name
-            End Get
-        End Property
-
-        Public ReadOnly Property Owner As String
-            Get
-                Return mInfo.Owner
-            End Get
-        End Property
-
-        Friend ReadOnly Property Database As Database
-            Get
-                Return mDatabase
-            End Get
-        End Property
-
-        Friend MustOverride ReadOnly Property Kind As String
 
         Public Function Script(Optional ByVal ScriptType As SQLDMO_SCRIPT_TYPE = SQLDMO_SCRIPT_TYPE.SQLDMOScript_Default,
                                Optional ByVal ScriptFilePath As String = Nothing,
                                Optional ByVal Script2Type As SQLDMO_SCRIPT2_TYPE = SQLDMO_SCRIPT2_TYPE.SQLDMOScript2_Default) As String
             Dim f As SQLDMO_SCRIPT_TYPE = ScriptType
             Dim sb As New StringBuilder()
-            Dim prop As String = If(Kind = "default", "IsDefault", "IsRule")
-            If Catalog.Has(f, SQLDMO_SCRIPT_TYPE.SQLDMOScript_Drops) Then sb.Append(Catalog.DropGuard(mInfo.Owner, mInfo.Name, f, "OBJECTPROPERTY(id, N'" & prop & "') = 1", Kind))
+            Dim prop As String = If(mKind = "default", "IsDefault", "IsRule")
+            If Catalog.Has(f, SQLDMO_SCRIPT_TYPE.SQLDMOScript_Drops) Then sb.Append(Catalog.DropGuard(Info.Owner, Info.Name, f, "OBJECTPROPERTY(id, N'" & prop & "') = 1", mKind))
             If Catalog.Has(f, SQLDMO_SCRIPT_TYPE.SQLDMOScript_PrimaryObject) Then
-                sb.Append(Catalog.ObjectText(mDatabase, mInfo.Id).TrimEnd() & vbCrLf & Catalog.Go & vbCrLf)
+                sb.Append(Catalog.ObjectText(Db, Info.Id).TrimEnd() & Catalog.EndGo)
                 If Catalog.Has(f, SQLDMO_SCRIPT_TYPE.SQLDMOScript_Bindings) Then
-                    For Each r As DataRow In Catalog.BoundColumns(mDatabase, mInfo.Id).Rows
-                        sb.Append("EXEC " & If(Kind = "default", "sp_bindefault ", "sp_bindrule ") & Catalog.Lit(Catalog.Q(mInfo.Owner) & "." & Catalog.Q(mInfo.Name)) & ", " &
-                                  Catalog.Lit(Catalog.Q(Catalog.Text(r, "table_name")) & "." & Catalog.Q(Catalog.Text(r, "column_name"))) & vbCrLf & Catalog.Go & vbCrLf)
+                    For Each r As DataRow In Catalog.BoundColumns(Db, Info.Id).Rows
+                        sb.Append(Catalog.BindScript(If(mKind = "default", "sp_bindefault", "sp_bindrule"), Catalog.Q(Info.Owner) & "." & Catalog.Q(Info.Name),
+                                                     Catalog.Q(Catalog.Text(r, "table_name")) & "." & Catalog.Q(Catalog.Text(r, "column_name"))))
                     Next
                 End If
             End If
@@ -1380,7 +1029,7 @@ Namespace SQLDMO
 
         ''' <summary>The table columns this object is bound to (Column objects).</summary>
         Public Function ListBoundColumns() As SQLObjectList
-            Return Catalog.ToColumnList(mDatabase, Catalog.BoundColumns(mDatabase, mInfo.Id))
+            Return Catalog.ToColumnList(Db, Catalog.BoundColumns(Db, Info.Id))
         End Function
     End Class
 
@@ -1388,45 +1037,20 @@ Namespace SQLDMO
         Inherits BindableObject
 
         Friend Sub New(ByVal database As Database, ByVal info As ObjectInfo)
-            MyBase.New(database, info)
+            MyBase.New(database, info, "default")
         End Sub
-
-        Friend Overrides ReadOnly Property Kind As String
-            Get
-                Return "default"
-            End Get
-        End Property
     End Class
 
     Public Class Rules
+        Inherits CatalogObjects(Of Rule)
         Implements IEnumerable
 
-        Private ReadOnly mDatabase As Database
-
         Friend Sub New(ByVal database As Database)
-            mDatabase = database
+            MyBase.New(database, "Rules", Function(d, i) New Rule(d, i), "R")
         End Sub
 
-        Friend ReadOnly Property Database As Database
-            Get
-                Return mDatabase
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Name As String, Optional ByVal Owner As String = Nothing) As Rule
-            Get
-                Dim info As ObjectInfo = Catalog.FindObject(mDatabase, Name, Owner, "R")
-                If info Is Nothing Then Throw Catalog.NotFound("Rules", Name, Owner)
-                Return New Rule(mDatabase, info)
-            End Get
-        End Property
-
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Dim items As New ArrayList()
-            For Each r As DataRow In Catalog.ListObjects(mDatabase, "R").Rows
-                items.Add(New Rule(mDatabase, Catalog.ToInfo(r)))
-            Next
-            Return items.GetEnumerator()
+            Return ListAll()
         End Function
     End Class
 
@@ -1434,14 +1058,8 @@ Namespace SQLDMO
         Inherits BindableObject
 
         Friend Sub New(ByVal database As Database, ByVal info As ObjectInfo)
-            MyBase.New(database, info)
+            MyBase.New(database, info, "rule")
         End Sub
-
-        Friend Overrides ReadOnly Property Kind As String
-            Get
-                Return "rule"
-            End Get
-        End Property
     End Class
 
     Public Class UserDefinedDatatypes
@@ -1452,12 +1070,6 @@ Namespace SQLDMO
         Friend Sub New(ByVal database As Database)
             mDatabase = database
         End Sub
-
-        Friend ReadOnly Property Database As Database
-            Get
-                Return mDatabase
-            End Get
-        End Property
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Dim items As New ArrayList()
@@ -1483,18 +1095,6 @@ Namespace SQLDMO
             End Get
         End Property
 
-        Public ReadOnly Property Owner As String
-            Get
-                Return Catalog.Text(mRow, "owner")
-            End Get
-        End Property
-
-        Friend ReadOnly Property Database As Database
-            Get
-                Return mDatabase
-            End Get
-        End Property
-
         ''' <summary>EXEC sp_addtype, then with Bindings the default and rule bound to the type.</summary>
         Public Function Script(Optional ByVal ScriptType As SQLDMO_SCRIPT_TYPE = SQLDMO_SCRIPT_TYPE.SQLDMOScript_Default,
                                Optional ByVal ScriptFilePath As String = Nothing,
@@ -1502,10 +1102,10 @@ Namespace SQLDMO
             Dim baseType As String = Catalog.TypeText(Name, Catalog.Text(mRow, "base_type"), False, Catalog.Int(mRow, "length"), Catalog.Int(mRow, "xprec"), Catalog.Int(mRow, "xscale"))
             baseType = baseType.Replace("[", "").Replace("]", "")
             Dim sb As New StringBuilder()
-            sb.Append("EXEC sp_addtype " & Catalog.Lit(Name) & ", " & Catalog.Lit(baseType) & ", " & If(Catalog.Int(mRow, "allownulls") = 1, "N'null'", "N'not null'") & vbCrLf & Catalog.Go & vbCrLf)
+            sb.Append("EXEC sp_addtype " & Catalog.Lit(Name) & ", " & Catalog.Lit(baseType) & ", " & If(Catalog.Int(mRow, "allownulls") = 1, "N'null'", "N'not null'") & Catalog.EndGo)
             If Catalog.Has(ScriptType, SQLDMO_SCRIPT_TYPE.SQLDMOScript_Bindings) Then
-                If Catalog.Text(mRow, "default_name").Length > 0 Then sb.Append("EXEC sp_bindefault " & Catalog.Lit(Catalog.Q(Catalog.Text(mRow, "default_name"))) & ", " & Catalog.Lit(Catalog.Q(Name)) & vbCrLf & Catalog.Go & vbCrLf)
-                If Catalog.Text(mRow, "rule_name").Length > 0 Then sb.Append("EXEC sp_bindrule " & Catalog.Lit(Catalog.Q(Catalog.Text(mRow, "rule_name"))) & ", " & Catalog.Lit(Catalog.Q(Name)) & vbCrLf & Catalog.Go & vbCrLf)
+                If Catalog.Text(mRow, "default_name").Length > 0 Then sb.Append(Catalog.BindScript("sp_bindefault", Catalog.Q(Catalog.Text(mRow, "default_name")), Catalog.Q(Name)))
+                If Catalog.Text(mRow, "rule_name").Length > 0 Then sb.Append(Catalog.BindScript("sp_bindrule", Catalog.Q(Catalog.Text(mRow, "rule_name")), Catalog.Q(Name)))
             End If
             Return Catalog.Finish(sb.ToString(), ScriptFilePath, ScriptType, Script2Type)
         End Function

@@ -14,101 +14,44 @@
 Imports System.Collections.Specialized
 Imports System.Data
 Imports System.Data.SqlClient
-Imports System.Runtime.Serialization
 
 Namespace Microsoft.SqlServer.Management.Common
 
     ''' <summary>Connection details of one server, and the connection itself once Connect ran.</summary>
     Public Class ServerConnection
-        Private mServerInstance As String = String.Empty
-        Private mConnectTimeout As Integer = 15
-        Private mNonPooledConnection As Boolean
-        Private mLoginSecure As Boolean = True
-        Private mLogin As String = String.Empty
-        Private mPassword As String = String.Empty
         Private mSqlConnection As SqlConnection
 
-        Public Sub New()
-        End Sub
-
         ''' <summary>Server name (host, host\instance or host,port).</summary>
-        Public Property ServerInstance As String
-            Get
-                Return mServerInstance
-            End Get
-            Set(value As String)
-                mServerInstance = value
-            End Set
-        End Property
-
+        Public Property ServerInstance As String = String.Empty
         ''' <summary>Seconds to wait for the connection.</summary>
-        Public Property ConnectTimeout As Integer
-            Get
-                Return mConnectTimeout
-            End Get
-            Set(value As Integer)
-                mConnectTimeout = value
-            End Set
-        End Property
-
+        Public Property ConnectTimeout As Integer = 15
         ''' <summary>True: the connection is not taken from or returned to a pool.</summary>
         Public Property NonPooledConnection As Boolean
-            Get
-                Return mNonPooledConnection
-            End Get
-            Set(value As Boolean)
-                mNonPooledConnection = value
-            End Set
-        End Property
-
         ''' <summary>True: Windows authentication; False: SQL login with Login and Password.</summary>
-        Public Property LoginSecure As Boolean
-            Get
-                Return mLoginSecure
-            End Get
-            Set(value As Boolean)
-                mLoginSecure = value
-            End Set
-        End Property
-
-        Public Property Login As String
-            Get
-                Return mLogin
-            End Get
-            Set(value As String)
-                mLogin = value
-            End Set
-        End Property
-
-        Public Property Password As String
-            Get
-                Return mPassword
-            End Get
-            Set(value As String)
-                mPassword = value
-            End Set
-        End Property
+        Public Property LoginSecure As Boolean = True
+        Public Property Login As String = String.Empty
+        Public Property Password As String = String.Empty
 
         ''' <summary>Opens the connection to master; a failure is raised as SmoException.</summary>
         Public Sub Connect()
             If mSqlConnection IsNot Nothing AndAlso mSqlConnection.State = ConnectionState.Open Then Exit Sub
             Dim csb As New SqlConnectionStringBuilder()
-            csb.DataSource = mServerInstance
+            csb.DataSource = ServerInstance
             csb.InitialCatalog = "master"
-            If mLoginSecure Then
+            If LoginSecure Then
                 csb.IntegratedSecurity = True
             Else
-                csb.UserID = mLogin
-                csb.Password = mPassword
+                csb.UserID = Login
+                csb.Password = Password
             End If
-            csb.ConnectTimeout = mConnectTimeout
-            csb.Pooling = Not mNonPooledConnection
+            csb.ConnectTimeout = ConnectTimeout
+            csb.Pooling = Not NonPooledConnection
             Dim conn As New SqlConnection(csb.ConnectionString)
             Try
                 conn.Open()
             Catch ex As Exception
                 conn.Dispose()
-                Throw New Microsoft.SqlServer.Management.Smo.SmoException("Failed to connect to server " & mServerInstance & ". " & ex.Message, ex)
+                Throw New Microsoft.SqlServer.Management.Smo.SmoException("Failed to connect to server " & ServerInstance & ". " & ex.Message, ex)
             End Try
             mSqlConnection = conn
         End Sub
@@ -149,8 +92,7 @@ Namespace Microsoft.SqlServer.Management.Smo
 
     ''' <summary>A server reached through a ServerConnection.</summary>
     Public Class Server
-        Private ReadOnly mConnection As Microsoft.SqlServer.Management.Common.ServerConnection
-        Private mLogins As LoginCollection
+        Friend ReadOnly Connection As Microsoft.SqlServer.Management.Common.ServerConnection
         Private mDatabases As List(Of String)
 
         ' The databases the connected login can use, by name (SQL Server 2000 and 2005).
@@ -158,28 +100,17 @@ Namespace Microsoft.SqlServer.Management.Smo
 
         Public Sub New(ByVal serverConnection As Microsoft.SqlServer.Management.Common.ServerConnection)
             If serverConnection Is Nothing Then Throw New ArgumentNullException(NameOf(serverConnection))
-            mConnection = serverConnection
+            Connection = serverConnection
         End Sub
 
-        Friend ReadOnly Property Connection As Microsoft.SqlServer.Management.Common.ServerConnection
-            Get
-                Return mConnection
-            End Get
-        End Property
-
         ''' <summary>The server's logins.</summary>
-        Public ReadOnly Property Logins As LoginCollection
-            Get
-                If mLogins Is Nothing Then mLogins = New LoginCollection(Me)
-                Return mLogins
-            End Get
-        End Property
+        Public ReadOnly Property Logins As New LoginCollection(Me)
 
         ''' <summary>Names of the databases the connected login can use, read once.</summary>
         Friend Function AccessibleDatabases() As List(Of String)
             If mDatabases Is Nothing Then
                 Dim names As New List(Of String)
-                For Each dr As DataRow In mConnection.ExecuteWithResults(DatabasesSql).Rows
+                For Each dr As DataRow In Connection.ExecuteWithResults(DatabasesSql).Rows
                     names.Add(CStr(dr(0)))
                 Next
                 mDatabases = names
@@ -191,8 +122,6 @@ Namespace Microsoft.SqlServer.Management.Smo
     ''' <summary>The logins of a server, numbered from 0 in the order of their names. Read from the
     ''' server the first time they are asked for.</summary>
     Public Class LoginCollection
-        Implements IEnumerable
-
         Private ReadOnly mServer As Server
         Private mItems As List(Of Login)
 
@@ -202,12 +131,6 @@ Namespace Microsoft.SqlServer.Management.Smo
         Friend Sub New(ByVal server As Server)
             mServer = server
         End Sub
-
-        Friend ReadOnly Property Server As Server
-            Get
-                Return mServer
-            End Get
-        End Property
 
         Private Function Items() As List(Of Login)
             If mItems Is Nothing Then
@@ -231,10 +154,6 @@ Namespace Microsoft.SqlServer.Management.Smo
                 Return Items()(index)
             End Get
         End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Items().GetEnumerator()
-        End Function
     End Class
 
     ''' <summary>How a login authenticates.</summary>
@@ -242,8 +161,6 @@ Namespace Microsoft.SqlServer.Management.Smo
         WindowsUser = 0
         WindowsGroup = 1
         SqlLogin = 2
-        Certificate = 3
-        AsymmetricKey = 4
     End Enum
 
     ''' <summary>One server login. The plain properties are filled by the code that lists the
@@ -290,12 +207,6 @@ Namespace Microsoft.SqlServer.Management.Smo
             If v Is Nothing Then Throw New PropertyCannotBeRetrievedException("Property " & propertyName & " of login '" & mName & "' cannot be retrieved: the server gives no value.")
             Return v
         End Function
-
-        Friend ReadOnly Property Server As Server
-            Get
-                Return mServer
-            End Get
-        End Property
 
         Public ReadOnly Property Name As String
             Get
@@ -364,102 +275,42 @@ Namespace Microsoft.SqlServer.Management.Smo
     ''' <summary>A login mapped to a user in one database. ToString gives
     ''' "Login=[login];Database=[database];User=[user]", the text common.vb picks apart.</summary>
     Public Class DatabaseMapping
-        Private ReadOnly mLoginName As String
-        Private ReadOnly mDBName As String
-        Private ReadOnly mUserName As String
+        Private ReadOnly mText As String
 
-        Public Sub New(ByVal loginName As String, ByVal dbName As String, ByVal userName As String)
-            mLoginName = loginName
-            mDBName = dbName
-            mUserName = userName
+        Friend Sub New(ByVal loginName As String, ByVal dbName As String, ByVal userName As String)
+            mText = "Login=[" & loginName & "];Database=[" & dbName & "];User=[" & userName & "]"
         End Sub
 
-        Public ReadOnly Property LoginName As String
-            Get
-                Return mLoginName
-            End Get
-        End Property
-
-        Public ReadOnly Property DBName As String
-            Get
-                Return mDBName
-            End Get
-        End Property
-
-        Public ReadOnly Property UserName As String
-            Get
-                Return mUserName
-            End Get
-        End Property
-
         Public Overrides Function ToString() As String
-            Return "Login=[" & mLoginName & "];Database=[" & mDBName & "];User=[" & mUserName & "]"
+            Return mText
         End Function
     End Class
 
     ''' <summary>Base of the errors this library raises.</summary>
-    <Serializable()>
     Public Class SmoException
         Inherits Exception
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(ByVal message As String)
-            MyBase.New(message)
-        End Sub
-
-        Public Sub New(ByVal message As String, ByVal innerException As Exception)
+        Public Sub New(ByVal message As String, Optional ByVal innerException As Exception = Nothing)
             MyBase.New(message, innerException)
-        End Sub
-
-        Protected Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
-            MyBase.New(info, context)
         End Sub
     End Class
 
     ''' <summary>A property of an object could not be read from the server.</summary>
-    <Serializable()>
     Public Class PropertyCannotBeRetrievedException
         Inherits SmoException
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
         Public Sub New(ByVal message As String)
             MyBase.New(message)
-        End Sub
-
-        Public Sub New(ByVal message As String, ByVal innerException As Exception)
-            MyBase.New(message, innerException)
-        End Sub
-
-        Protected Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
-            MyBase.New(info, context)
         End Sub
     End Class
 
-    ''' <summary>An operation is not valid for the object in its present state.</summary>
-    <Serializable()>
+    ''' <summary>An operation is not valid for the object in its present state (common.vb catches
+    ''' it; this replacement never raises it).</summary>
     Public Class InvalidSmoOperationException
         Inherits SmoException
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
         Public Sub New(ByVal message As String)
             MyBase.New(message)
-        End Sub
-
-        Public Sub New(ByVal message As String, ByVal innerException As Exception)
-            MyBase.New(message, innerException)
-        End Sub
-
-        Protected Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
-            MyBase.New(info, context)
         End Sub
     End Class
 
