@@ -465,8 +465,7 @@ Public Class frmGraphPic
                     Case 0 'normal line
                         YPen.Width = 1
                         ' Each sample takes 2 px, and the newest ends 2 px left of the graph's
-                        ' right edge (measured from the form's edge, which lies 40 px further
-                        ' right, the newest 20 samples were drawn outside the graph). Y maps MaxValue to the top. With mBottom 254 and bottomVAlue
+                        ' right edge. Y maps MaxValue to the top. With mBottom 254 and bottomVAlue
                         ' 2, a value of 50 gives 254*50/98 = 129.6, which rounds to 130. The floor
                         ' value 3 gives 251, and anything over 100 lands above the top.
                         e.Graphics.DrawLine(YPen, picGraph.Width - (2 * (values.Count - i)), CInt((mBottom * (MaxValue - CInt(values(i)))) / (MaxValue - bottomVAlue)), picGraph.Width - (2 * (values.Count - i + 1)), CInt((mBottom * (MaxValue - CInt(values(i - 1)))) / (MaxValue - bottomVAlue)))
