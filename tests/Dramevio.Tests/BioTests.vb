@@ -197,8 +197,8 @@ Public Class BioTests
                 If wanted.Contains(CStr(row.Cells("Object").Value).Trim()) Then row.Selected = True
             Next
             grid.mnuShowCode.PerformClick()
-            Assert.True(Ui.PumpUntil(Function() BioDialogs.Scripts.Count > 0, 5000), String.Join("|", Ui.Messages))
-            Dim code As String = BioDialogs.Scripts(0)
+            Assert.True(Ui.PumpUntil(Function() Ui.Scripts.Count > 0, 5000), String.Join("|", Ui.Messages))
+            Dim code As String = Ui.Scripts(0)
             For Each part As String In {"CREATE TABLE [dbo].[Customers]", "exec sp_addextendedproperty N'MS_Description', N'One row per customer'",
                                         "CREATE VIEW dbo.vCustomerOrders", "CREATE PROCEDURE dbo.usp_AddOrder", "CREATE FUNCTION dbo.fn_OrderTotal",
                                         "CREATE FUNCTION dbo.fn_CustomerOrders", "CREATE DEFAULT dbo.dflt_Zero AS 0",
@@ -270,19 +270,17 @@ End Class
 
 ''' <summary>
 ''' Answers the dialogs of the Biography window: the script options (filled by ScriptOptions, then
-''' OK; Cancel when none is set), the folder picker (FolderAnswer, or Cancel), and frmScript (its
-''' text is kept in Scripts, then it is closed).
+''' OK; Cancel when none is set), the folder picker (FolderAnswer, or Cancel); Ui keeps the text of
+''' frmScript.
 ''' </summary>
 Friend Module BioDialogs
     Friend FolderAnswer As String
     Friend ScriptOptions As Action(Of frmScriptOptions)
-    Friend ReadOnly Scripts As New List(Of String)
     Private mTimer As Timer
 
     Friend Sub Watch()
         FolderAnswer = Nothing
         ScriptOptions = Nothing
-        Scripts.Clear()
         If mTimer Is Nothing Then
             mTimer = New Timer With {.Interval = 100}
             AddHandler mTimer.Tick, AddressOf Answer
@@ -320,9 +318,6 @@ Friend Module BioDialogs
                     fill(o)
                     o.btnOK.PerformClick()
                 End If
-            ElseIf TypeOf f Is frmScript Then
-                Scripts.Add(CType(f, frmScript).txtScript.Text)
-                f.Close()
             ElseIf f.GetType().Name = "DialogForm" Then
                 Dim owner As Object = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
                 If TypeOf owner Is FolderBrowserDialog Then

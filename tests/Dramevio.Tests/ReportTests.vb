@@ -376,26 +376,12 @@ Public Class ReportTests
         Return cal.gbxControls.Controls.OfType(Of RadioButton)().First(Function(r) r.Text.StartsWith(text))
     End Function
 
-    ''' <summary>Double-clicks a row of the grid; returns the text of the script window it shows (closed here).</summary>
+    ''' <summary>Double-clicks a row of the grid; returns the text of the script window it shows (Ui closes it).</summary>
     Private Shared Function DoubleClickRow(ByVal grid As DataGridView, ByVal row As Integer) As String
         grid.CurrentCell = grid.Rows(row).Cells.Cast(Of DataGridViewCell)().First(Function(c) c.Visible)
-        Dim shown As String = Nothing
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               Dim fs As frmScript = Application.OpenForms.OfType(Of frmScript)().FirstOrDefault()
-                               If fs IsNot Nothing Then
-                                   shown = fs.txtScript.Text
-                                   fs.Close()
-                               End If
-                           End Sub
-        t.Start()
-        Try
-            GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, New Object() {EventArgs.Empty})
-        Finally
-            t.Stop()
-            t.Dispose()
-        End Try
-        Return shown
+        Dim before As Integer = Ui.Scripts.Count
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, New Object() {EventArgs.Empty})
+        Return If(Ui.Scripts.Count > before, Ui.Scripts.Last(), Nothing)
     End Function
 
     ''' <summary>The main window connected to the shared stand-in, without windows left by an earlier test.</summary>

@@ -1,18 +1,21 @@
 Imports System.Reflection
+Imports Dramevio
 
 ''' <summary>
 ''' Runs the program's forms under the test: pumps their messages and answers the message boxes
-''' they raise, keeping each box's caption and text, and the input boxes, with the next of Answers
-''' (Cancel when there is none).
+''' they raise, keeping each box's caption and text, the input boxes, with the next of Answers
+''' (Cancel when there is none), and the script windows (frmScript), keeping their text in Scripts.
 ''' </summary>
 Friend Module Ui
     Friend ReadOnly Messages As New List(Of String)
     Friend ReadOnly Answers As New Queue(Of String)
+    Friend ReadOnly Scripts As New List(Of String)
     Private mWatcher As Timer
 
     Friend Sub WatchDialogs()
         Messages.Clear()
         Answers.Clear()
+        Scripts.Clear()
         If mWatcher Is Nothing Then
             mWatcher = New Timer With {.Interval = 100}
             AddHandler mWatcher.Tick, AddressOf CloseMessageBoxes
@@ -25,6 +28,9 @@ Friend Module Ui
             If f.GetType().Name.Contains("MessageBox") Then
                 Dim body As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 Messages.Add(f.Text & ": " & If(body Is Nothing, "", CStr(body.GetValue(f))))
+                f.Close()
+            ElseIf TypeOf f Is frmScript AndAlso f.Visible Then
+                Scripts.Add(CType(f, frmScript).txtScript.Text)
                 f.Close()
             ElseIf f.Modal AndAlso f.GetType() Is GetType(Form) Then
                 Dim box As TextBox = f.Controls.OfType(Of TextBox)().FirstOrDefault()
