@@ -11,15 +11,7 @@ Friend Module Outside
     Friend Sub UseMail()
         If mSmtp Is Nothing Then
             mMailDir = Path.Combine(Path.GetTempPath(), "dramevio-mail-" & Process.GetCurrentProcess().Id)
-            Dim info As New ProcessStartInfo("mono", String.Format("""{0}"" --port 2525 --dir ""{1}"" --until-stdin-closes 1", Path.Combine(StandIn.RepoRoot, "stubs/Smtp/bin/Debug/net48/SmtpStandIn.exe"), mMailDir))
-            info.UseShellExecute = False
-            info.RedirectStandardOutput = True
-            info.RedirectStandardError = True
-            info.RedirectStandardInput = True
-            mSmtp = Process.Start(info)
-            mSmtp.BeginErrorReadLine()
-            Do Until mSmtp.StandardOutput.ReadLine().StartsWith("listening")
-            Loop
+            mSmtp = StandIn.Launch("stubs/Smtp/bin/Debug/net48/SmtpStandIn.exe", String.Format("--port 2525 --dir ""{0}""", mMailDir))
         End If
         With Dramevio.My.MySettings.Default
             .smtp = "127.0.0.1"

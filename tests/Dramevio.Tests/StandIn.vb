@@ -30,7 +30,17 @@ Friend Module StandIn
         probe.Start()
         Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
         probe.Stop()
-        Dim info As New ProcessStartInfo("mono", String.Format("""{0}"" --port {1} --seed ""{2}"" --until-stdin-closes 1", Path.Combine(RepoRoot, "stubs/SqlServer/bin/Debug/net48/SqlServerStandIn.exe"), port, seed))
+        Dim p As Process = Launch("stubs/SqlServer/bin/Debug/net48/SqlServerStandIn.exe", String.Format("--port {0} --seed ""{1}""", port, seed))
+        Started.Add("127.0.0.1," & port, p)
+        Return "127.0.0.1," & port
+    End Function
+
+    ''' <summary>
+    ''' Runs a stand-in of stubs/ under mono until it says it is listening. It ends when this
+    ''' process, which holds its stdin, is gone.
+    ''' </summary>
+    Friend Function Launch(ByVal exe As String, ByVal args As String) As Process
+        Dim info As New ProcessStartInfo("mono", String.Format("""{0}"" {1} --until-stdin-closes 1", Path.Combine(RepoRoot, exe), args))
         info.UseShellExecute = False
         info.RedirectStandardOutput = True
         info.RedirectStandardError = True
@@ -39,11 +49,9 @@ Friend Module StandIn
         p.BeginErrorReadLine()
         Do
             Dim line As String = p.StandardOutput.ReadLine()
-            If line Is Nothing Then Throw New InvalidOperationException("the SQL Server stand-in did not start")
-            If line.StartsWith("listening") Then Exit Do
+            If line Is Nothing Then Throw New InvalidOperationException(exe & " did not start")
+            If line.StartsWith("listening") Then Return p
         Loop
-        Started.Add("127.0.0.1," & port, p)
-        Return "127.0.0.1," & port
     End Function
 
     ''' <summary>Stops a stand-in this module started: it ends when its stdin closes.</summary>
