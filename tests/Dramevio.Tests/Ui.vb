@@ -12,7 +12,12 @@ Friend Module Ui
     Friend ReadOnly Scripts As New List(Of String)
     Private mWatcher As Timer
 
+    ''' <summary>
+    ''' Begins a test where the program begins, with the state the splash's LoadAMX leaves (the key
+    ''' phrase of the stored passwords), and watches its dialogs.
+    ''' </summary>
     Friend Sub WatchDialogs()
+        Common.LoadAMX()
         Messages.Clear()
         Answers.Clear()
         Scripts.Clear()
