@@ -24,7 +24,7 @@ Module mEmail
             ' A blank server or the placeholder from the settings sends nothing, yet the function
             ' still returns True.
             If sC.Length > 0 And sC <> "my.smtpserver.com" Then
-                Dim s As SmtpClient = New SmtpClient(sC)
+                Dim s As SmtpClient = New SmtpClient(sC, My.Settings.smtpport)
                 ' SmtpClient.Timeout is in milliseconds, so a send has 100 ms to finish.
                 s.Timeout = 100
                 ' Send the message 

@@ -1,6 +1,6 @@
 ''' <summary>
-''' The SMTP and browser stand-ins (stubs/Smtp, stubs/Browser) for the tests. Mail to 127.0.0.1
-''' goes to port 2525 (this project's App.config), where the SMTP stand-in writes it to a folder;
+''' The SMTP and browser stand-ins (stubs/Smtp, stubs/Browser) for the tests. The program's mail
+''' goes to 127.0.0.1, port 2525, as saved in Options, where the SMTP stand-in writes it to a folder;
 ''' test.sh puts the browser on PATH, and it records each page in DRAMEVIO_BROWSER_DIR.
 ''' </summary>
 Friend Module Outside
@@ -15,6 +15,7 @@ Friend Module Outside
         End If
         With Dramevio.My.MySettings.Default
             .smtp = "127.0.0.1"
+            .smtpport = 2525
             .useemail = True
             .eFrom = "dba@example.com"
             .thSendTo = "oncall@example.com"
