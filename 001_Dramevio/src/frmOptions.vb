@@ -115,6 +115,9 @@ Public Class frmOptions
 			Else
 				AddDefaultWord()
 			End If
+			' Ends the check-box column's edit of row 0, which Mono starts unset, so that the
+			' row shows its own value.
+			DataGrid1.EndEdit(DataGrid1.TableStyles("words").GridColumnStyles(1), 0, True)
 
 			SetBrowserBioButtons()
 			If Me.chkActivateEmail.CheckState = CheckState.Checked Then
@@ -208,9 +211,9 @@ Public Class frmOptions
 			ColStyleExactMatch.Alignment = HorizontalAlignment.Center
 			ColStyleExactMatch.AllowNull = False
 			ColStyleExactMatch.ReadOnly = False
-			' Convert.ToBoolean(0) is False, so NullValue is True and a null cell shows as
-			' checked.
-			ColStyleExactMatch.NullValue = Not Convert.ToBoolean(0) ' this value gets set as null
+			' The column allows no nulls. A NullValue equal to TrueValue made every tick be
+			' written as a null, which the table refuses, so only a null maps to null.
+			ColStyleExactMatch.NullValue = DBNull.Value
 			ColStyleExactMatch.TrueValue = True
 			ColStyleExactMatch.FalseValue = False
 			ColStyleExactMatch.Width = 30
@@ -461,7 +464,7 @@ Public Class frmOptions
 			' This schema must stay identical to the one in ReadWords: Word is a non-null string
 			' of at most 25 characters, and Exact Match is a non-null Boolean defaulting to False.
 			' One row with an empty word is added and replaces whatever list the grid held.
-			Dim CustomersDataTable As DataTable = New DataTable()
+			Dim CustomersDataTable As DataTable = New DataTable("words")
 			Dim myCustomerRow As DataRow = CustomersDataTable.NewRow()
 
 			Dim DCID As DataColumn = New DataColumn()
@@ -531,7 +534,7 @@ Public Class frmOptions
 		Try
 			Dim bExactMatch As Boolean
 			If System.IO.File.Exists(Common.sAppPAth & "\words.txt") Then
-				Dim pCustsDataTable As DataTable = New DataTable()
+				Dim pCustsDataTable As DataTable = New DataTable("words")
 				Dim pCustDataRow As DataRow
 
 				Dim DCWord As DataColumn = New DataColumn()
@@ -768,7 +771,10 @@ Public Class frmOptions
 
 			If hti.Column = 1 Then
 				' One click anywhere in column 1 flips the value. Index 1 is Exact Match because
-				' of the order the column styles are added in DataGridStyle.
+				' of the order the column styles are added in DataGridStyle. The grid's own edit of
+				' the cell is ended first, so that it neither flips the value again nor writes its
+				' older value back over this one.
+				DataGrid1.EndEdit(DataGrid1.TableStyles("words").GridColumnStyles(hti.Column), hti.Row, False)
 				DataGrid1(hti.Row, hti.Column) = Not Convert.ToBoolean(DataGrid1(hti.Row, hti.Column))
 
 			End If

@@ -1,3 +1,5 @@
+Imports System.Drawing
+Imports System.Reflection
 Imports Dramevio
 
 Public Class OptionsTests
@@ -19,10 +21,16 @@ Public Class OptionsTests
         frm.txtBlockThreshold.Text = "3"
         Dim words As DataTable = CType(frm.DataGrid1.DataSource, DataTable)
         words.Rows(0)("Word") = "DROP"
-        words.Rows.Add("TRUNCATE", True)
+        words.Rows.Add("xp_cmdshell", False)
+        words.Rows.Add("TRUNCATE", False)
+        ClickExactMatch(frm.DataGrid1, 0)
+        ClickExactMatch(frm.DataGrid1, 2)
+        ClickExactMatch(frm.DataGrid1, 1)
+        ClickExactMatch(frm.DataGrid1, 1)
         frm.btnSave.PerformClick()
         Ui.Pump(300)
         Assert.True(Ui.Said("Options Saved"), String.Join("|", Ui.Messages))
+        Assert.Equal({"DROP~True", "xp_cmdshell~False", "TRUNCATE~True"}, File.ReadAllLines(Path.Combine(Common.sAppPAth, "words.txt")))
         frm.Close()
 
         Dim again As New frmOptions
@@ -35,11 +43,35 @@ Public Class OptionsTests
         Assert.True(again.chkDriveSpace.Checked)
         Assert.Equal("oncall@example.com", again.txtSendTo.Text)
         Dim back As DataTable = CType(again.DataGrid1.DataSource, DataTable)
-        Assert.Equal(2, back.Rows.Count)
-        Assert.Equal("TRUNCATE", back.Rows(1)("Word"))
-        Assert.True(CBool(back.Rows(1)("Exact Match")))
+        Assert.Equal({True, False, True}, back.Rows.Cast(Of DataRow)().Select(Function(r) CBool(r("Exact Match"))).ToArray())
+        ' The first row's tick is drawn as the third's (rows of the same colour).
+        Assert.Equal(CellPixels(again.DataGrid1, 2), CellPixels(again.DataGrid1, 0))
         again.Close()
     End Sub
+
+    ''' <summary>A mouse click on a row's Exact Match cell, as the grid receives it.</summary>
+    Private Sub ClickExactMatch(ByVal grid As DataGrid, ByVal row As Integer)
+        Dim cell As Rectangle = grid.GetCellBounds(row, 1)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)
+        For Each name As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {e})
+        Next
+        Ui.Pump(50)
+    End Sub
+
+    Private Function CellPixels(ByVal grid As DataGrid, ByVal row As Integer) As String
+        Dim cell As Rectangle = grid.GetCellBounds(row, 1)
+        Using shot As New Bitmap(grid.Width, grid.Height)
+            grid.DrawToBitmap(shot, New Rectangle(Point.Empty, grid.Size))
+            Dim pixels As New System.Text.StringBuilder
+            For y As Integer = cell.Top To cell.Bottom - 1
+                For x As Integer = cell.Left To cell.Right - 1
+                    pixels.Append(shot.GetPixel(x, y).ToArgb()).Append(" ")
+                Next
+            Next
+            Return pixels.ToString()
+        End Using
+    End Function
 
     <Fact>
     Public Sub Restore_defaults_resets_the_values_and_backup_reports_a_missing_key()
