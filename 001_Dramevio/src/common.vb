@@ -1489,10 +1489,11 @@ Module Common
             ElseIf IO.File.Exists(SavePath) = True Then
                 Kill(SavePath)
             End If
-            ' The whole path is lowercased and spaces become %20 before it is passed on as a
-            ' single argument.
+            ' The whole path is lowercased, and spaces, apostrophes and quotes are encoded before
+            ' it is passed on as a single argument, which Mono splits as a shell does.
             SavePath = LCase(SavePath)
             SavePath = Replace(SavePath, " ", "%20")
+            SavePath = Replace(Replace(SavePath, "'", "%27"), """", "%22")
             ' Any name other than the two listed starts the same executable as the empty case.
             Select Case BioBrowserName
                 Case String.Empty

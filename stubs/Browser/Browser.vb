@@ -35,9 +35,9 @@ Module Browser
         Return code
     End Function
 
-    ' "file:///a/b%20c\d.html" or "file:////a/b..." -> "/a/b c/d.html"
+    ' "file:///a/b%20c%27\d.html" or "file:////a/b..." -> "/a/b c'/d.html"
     Function ToLocalPath(url As String) As String
-        Dim p = url.Substring(5).Replace("%20", " ").Replace("\"c, "/"c)
+        Dim p = Uri.UnescapeDataString(url.Substring(5)).Replace("\"c, "/"c)
         Return "/" & p.TrimStart("/"c)
     End Function
 

@@ -23,7 +23,6 @@ Public Class ReportTests
         {"SQL Server Attribute Settings", "attribute_name", "DBMS_NAME"},
         {"Scheduled Jobs", "Job Name", "ETL Load - Sales"},
         {"Cache Statistics", "Counter", "Page life expectancy"},
-        {"Objects Added in the Last N'Hours", "Object", "OrderAudit"},
         {"Database IO Statistics", "File", "SalesDB_Data"},
         {"Objects in Cache", "Object Name", "usp_GetCustomerOrders"},
         {"Transaction Log Sizes", "Database Name", "SalesDB"},
@@ -62,8 +61,6 @@ Public Class ReportTests
                 Case "Login Information"
                     Assert.Equal("<Empty>", CStr(grid.Item(1, row).Value))
                     Assert.NotEqual("<Empty>", CStr(grid.Item(1, FindRow(grid, "Login Name", "sa")).Value))
-                Case "Objects Added in the Last N'Hours"
-                    Assert.Equal(2, grid.RowCount) ' the audit table and its trigger, made 5 hours ago
                 Case "Database Status"
                     Assert.Equal("READ_ONLY", CStr(grid.Item("Updateability", row).Value))
             End Select
@@ -89,6 +86,7 @@ Public Class ReportTests
                     Dim webapp As Integer = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = "dbo.Customers" AndAlso CStr(r.Cells(1).Value) = "webapp").Index
                     Assert.Equal("Grant", CStr(grid.Item("Select", webapp).Value))
                     Assert.Equal("Deny", CStr(grid.Item("Delete", webapp).Value))
+                    Assert.Equal("", CStr(grid.Item("Execute", webapp).Value)) ' never set
                 Case "Object Counts"
                     Assert.Equal("5", CStr(grid.Item("Count", FindRow(grid, "Object Type", "user table")).Value))
             End Select
@@ -120,6 +118,32 @@ Public Class ReportTests
         Assert.Contains("oncall@example.com", mail)
         Assert.Contains("Nightly 02:00", mail)
         Assert.True(Ui.PumpUntil(Function() Ui.Said("Email Sent"), 3000), String.Join("|", Ui.Messages))
+        CloseAll(main)
+    End Sub
+
+    <Fact>
+    Public Sub Objects_added_asks_for_its_hours_and_its_report_opens_in_the_browser()
+        Ui.WatchDialogs()
+        Dim main As frmMain = Connected()
+        Dim node As TreeNode = StandIn.Node(main, "Server Level", "Objects Added in the Last N'Hours")
+        main.OpenLeaf(node) ' Cancel
+        Ui.Pump(300)
+        Assert.True(Ui.Said("Objects Added in the Last N'Hours: Number of hours:"), String.Join("|", Ui.Messages))
+        Assert.Empty(main.MdiChildren)
+        Assert.True(Common.SearchChildArray(Common.sSRX & "\" & node.Text) < 0)
+
+        Ui.Answers.Enqueue("6") ' the audit table and its trigger were made 5 hours ago
+        Dim frm As frmChildX = OpenReport(main, "Server Level", node.Text)
+        Assert.Equal({"OrderAudit", "trg_Orders_Audit"}, frm.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("Object").Value)).OrderBy(Function(o) o).ToArray())
+        Dim opened As Integer = Outside.Opened().Length
+        frm.tbSaveAs.PerformClick()
+        Assert.True(Ui.PumpUntil(Function() Outside.Opened().Length > opened, 10000), "the browser was not started | " & String.Join("|", Ui.Messages))
+        Assert.EndsWith("Objects Added in the Last N'Hours.htm", Outside.Opened().Last())
+        CloseAll(main)
+
+        Ui.Answers.Enqueue("4")
+        main.OpenLeaf(node)
+        Assert.True(Ui.PumpUntil(Function() Ui.Said("No Results Found"), 5000), String.Join("|", Ui.Messages))
         CloseAll(main)
     End Sub
 
@@ -319,7 +343,7 @@ Public Class ReportTests
         Dim opened As Integer = Outside.Opened().Length
         frm.btnGoggleIT.PerformClick()
         Assert.True(Ui.PumpUntil(Function() Outside.Opened().Length > opened, 10000), "the browser was not started")
-        Assert.Contains("http://www.google.com/search?ggld:en&q=sql+error+208+invalid%20object%20name", Outside.Opened().Last())
+        Assert.Contains("http://www.google.com/search?ggld:en&q=sql+error+208+invalid%20object%20name%20%27%.*ls%27." & vbTab, Outside.Opened().Last())
         Assert.Empty(Ui.Messages)
         CloseAll(main)
     End Sub
