@@ -677,7 +677,7 @@ Public Class frmChildX
                     capture = False
                 End If
                 If capture Then
-                    dValue = arrDT.BinarySearch(strSpid & "-" & _
+                    dValue = arrDT.IndexOf(strSpid & "-" & _
                         strBatchDate)
                     If arrDT.Count = 0 OrElse dValue < 0 Then
 

@@ -73,7 +73,7 @@ Public Class frmDriveSpace
 
                     ' The key joins drive name and free space, so the same drive alerts again only
                     ' when its free-space value changes.
-                    iFound = arrDT.BinarySearch(sDriveName & "-" & sDriveSpace)
+                    iFound = arrDT.IndexOf(sDriveName & "-" & sDriveSpace)
                     If arrDT.Count = 0 OrElse iFound < 0 Then
                         ' A drive exactly at the threshold also alerts, for example free space 500
                         ' with threshold 500. A value CInt cannot convert throws, and the Catch

@@ -630,6 +630,10 @@ Public Class frmGraphPic
         Try
             ' The combo stays disabled until SetVals enables it on the first tick.
             FlatComboBox1.Enabled = False
+            ' The status-bar label is added after the list and its help icon; Mono would draw it
+            ' over them.
+            FlatComboBox1.BringToFront()
+            picHelp.BringToFront()
             GphKillSwitch = 6
             ' In DropDownList style this selects item "3" and raises SelectedIndexChanged, which
             ' keeps the interval at 3000 ms.

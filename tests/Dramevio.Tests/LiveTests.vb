@@ -200,6 +200,12 @@ Public Class LiveTests
         Dim main As frmMain = StandIn.Connect()
         Dim graph As frmGraphPic = Open(Of frmGraphPic)(main, "Live Monitoring", "Overall Workload")
         Try
+            ' The refresh-rate list is on the screen, not covered by the status bar.
+            Dim list As Rectangle = graph.RectangleToScreen(graph.FlatComboBox1.Bounds)
+            Using seen As New Bitmap(list.Width, list.Height)
+                Graphics.FromImage(seen).CopyFromScreen(list.Location, Point.Empty, list.Size)
+                Assert.Equal(SystemColors.Window.ToArgb(), seen.GetPixel(list.Width \ 3, list.Height \ 2).ToArgb())
+            End Using
             graph.FlatComboBox1.Text = "2"
             Assert.Equal(2000, graph.tmrGraph.Interval)
             Assert.True(Ui.PumpUntil(Function() CSng(Member(graph, "GraphPoint")) = 37 AndAlso CType(Member(graph, "values"), ArrayList).Count >= 3, 10000),
@@ -266,25 +272,37 @@ Public Class LiveTests
     ' ---------- Drive Space Monitor ----------
 
     <Fact>
-    Public Sub Drive_space_lists_the_drives_mails_the_one_under_the_threshold_and_reports()
+    Public Sub Drive_space_mails_each_drive_under_the_threshold_once_per_value_and_reports()
         Ui.WatchDialogs()
         Outside.UseMail()
         Dramevio.My.MySettings.Default.chkDS = True
         Dramevio.My.MySettings.Default.thDriveSpace = 2000
-        Dim main As frmMain = StandIn.Connect()
+        ' A stand-in of its own, where drive G is under the threshold too and E has less free space
+        ' once session 55 has ended.
+        Dim server As String = StandIn.Start(9, "INSERT INTO drives VALUES ('G', 1500, 20480); ALTER TABLE drives RENAME TO drive_list; " &
+            "CREATE VIEW drives AS SELECT drive, CASE WHEN drive = 'E' AND NOT EXISTS (SELECT 1 FROM sessions WHERE spid = 55) THEN 1700 ELSE free_mb END AS free_mb, total_mb FROM drive_list;")
+        StandIn.Register(server)
+        Dim main As frmMain = Dramevio.My.MyProject.Forms.frmMain
+        main.Show()
+        main.ConnectTo(server)
         Dim before As Integer = Outside.Mails().Length
         Dim ds As frmDriveSpace = Open(Of frmDriveSpace)(main, "Live Monitoring", "Drive Space Monitor")
         Try
-            Assert.True(Ui.PumpUntil(Function() ds.DSMDG.RowCount = 4, 10000), "rows: " & ds.DSMDG.RowCount)
-            Assert.Equal({"C", "D", "E", "F"}, ds.DSMDG.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)).ToArray())
+            Assert.True(Ui.PumpUntil(Function() ds.DSMDG.RowCount = 5, 10000), "rows: " & ds.DSMDG.RowCount)
+            Assert.Equal({"C", "D", "E", "F", "G"}, ds.DSMDG.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)).ToArray())
             Assert.Equal(1890, CInt(ds.DSMDG.Rows(2).Cells(2).Value))
             Assert.True(ds.chkTH.Enabled)
             ds.chkTH.Checked = True
-            Assert.True(Ui.PumpUntil(Function() Outside.Mails().Length > before, 8000), "no threshold mail")
+            Assert.True(Ui.PumpUntil(Function() Outside.Mails().Length >= before + 2, 8000), "no threshold mail")
+            ' E's new value comes with the next refresh (the minute's countdown cut short) and is
+            ' mailed once; the checks of every second mail nothing more.
+            Common.QueryString("kill", mScripts.KillSPID(55), "master", 15)
+            ds.GetType().GetField("iCounter", Flags).SetValue(ds, 1)
+            Assert.True(Ui.PumpUntil(Function() Outside.Mails().Length >= before + 3, 8000), "no mail for the new value")
+            Ui.Pump(3000)
             Dim mails() As String = Outside.Mails().Skip(before).ToArray()
-            Assert.Single(mails)
-            Assert.Contains("Drive Space is below threshold", mails(0))
-            Assert.Contains("Drive: E", MailBody(mails(0)))
+            Assert.All(mails, Sub(m) Assert.Contains("Drive Space is below threshold", m))
+            Assert.Equal({"E 1890", "G 1500", "E 1700"}, mails.Select(Function(m) Regex.Match(m, "Drive: (\w)").Groups(1).Value & " " & Regex.Match(m, "Free Space: (\d+)").Groups(1).Value).ToArray())
 
             before = Outside.Mails().Length
             Ui.Answers.Enqueue("oncall@example.com")
@@ -296,7 +314,7 @@ Public Class LiveTests
             Dim opened As Integer = Outside.Opened().Length
             ds.tbSaveAs.PerformClick()
             Assert.True(Ui.PumpUntil(Function() Outside.Opened().Length > opened, 15000), "the report was not opened")
-            Assert.Contains(">1890<", File.ReadAllText(Outside.Opened()(opened).Split(ControlChars.Tab)(2)))
+            Assert.Contains(">1700<", File.ReadAllText(Outside.Opened()(opened).Split(ControlChars.Tab)(2)))
 
             ds.tbPause.PerformClick()
             Assert.False(ds.Timer1.Enabled)

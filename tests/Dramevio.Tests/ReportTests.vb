@@ -186,7 +186,8 @@ Public Class ReportTests
     Public Sub Incoming_SQL_mails_a_keyword_alert_pauses_and_shows_a_batch()
         Ui.WatchDialogs()
         Outside.UseMail()
-        File.WriteAllText(Path.Combine(Common.sAppPAth, "words.txt"), "BACKUP DATABASE~True" & vbCrLf)
+        ' "select" is sought in any case, "backup database" (exact match) only in that case.
+        File.WriteAllText(Path.Combine(Common.sAppPAth, "words.txt"), "select~False" & vbCrLf & "backup database~True" & vbCrLf)
         Dramevio.My.MySettings.Default.CHKiSQL = True
         Dim main As frmMain = Connected()
         Dim frm As frmChildX = OpenReport(main, "Live Monitoring", "Incoming SQL")
@@ -201,11 +202,11 @@ Public Class ReportTests
 
         Dim mails As Integer = Outside.Mails().Length
         frm.tbEnable.PerformClick() ' start keyword scanning
-        Assert.True(Ui.PumpUntil(Function() Outside.Mails().Length > mails, 12000), String.Join("|", Ui.Messages))
-        Dim alert As String = Outside.Mails().Last()
-        Assert.Contains("Keyword Found", alert)
-        Assert.Contains("SPID: 56", alert)
-        Assert.DoesNotContain("SPID: 54", alert)
+        Assert.True(Ui.PumpUntil(Function() Outside.Mails().Length >= mails + 2, 12000), String.Join("|", Ui.Messages))
+        Ui.Pump(7000) ' two more scans mail no batch again
+        Dim alerts() As String = Outside.Mails().Skip(mails).ToArray()
+        Assert.All(alerts, Sub(a) Assert.Contains("Keyword Found", a))
+        Assert.Equal({"54", "53"}, alerts.Select(Function(a) Text.RegularExpressions.Regex.Match(a, "SPID: (\d+)").Groups(1).Value).ToArray())
 
         frm.tbPause.PerformClick()
         Assert.False(frm.Timer1.Enabled)

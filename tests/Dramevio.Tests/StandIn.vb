@@ -22,10 +22,13 @@ Friend Module StandIn
         End Get
     End Property
 
-    ''' <summary>Starts a stand-in with its own copy of the seed, at the given major version; returns its server name.</summary>
-    Friend Function Start(Optional ByVal version As Integer = 9) As String
+    ''' <summary>
+    ''' Starts a stand-in with its own copy of the seed, at the given major version and with more
+    ''' seed SQL after it; returns its server name.
+    ''' </summary>
+    Friend Function Start(Optional ByVal version As Integer = 9, Optional ByVal moreSeed As String = "") As String
         Dim seed As String = Path.GetTempFileName()
-        File.WriteAllText(seed, File.ReadAllText(Path.Combine(RepoRoot, "stubs/SqlServer/seed.sql")).Replace("VALUES ('SQLSTANDIN', 9,", "VALUES ('SQLSTANDIN', " & version & ","))
+        File.WriteAllText(seed, File.ReadAllText(Path.Combine(RepoRoot, "stubs/SqlServer/seed.sql")).Replace("VALUES ('SQLSTANDIN', 9,", "VALUES ('SQLSTANDIN', " & version & ",") & vbLf & moreSeed)
         Dim probe As New TcpListener(IPAddress.Loopback, 0)
         probe.Start()
         Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
