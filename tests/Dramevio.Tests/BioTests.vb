@@ -221,10 +221,7 @@ Public Class BioTests
     Public Sub Version_8_lists_and_bound_columns_report()
         Ui.WatchDialogs()
         Dim server As String = StandIn.Start(8)
-        StandIn.Register(server)
-        Dim main As frmMain = Dramevio.My.MyProject.Forms.frmMain
-        main.Show()
-        main.ConnectTo(server)
+        Dim main As frmMain = StandIn.Connect(server)
         Assert.Equal(8, mScriptObj.MajorVersionSQL)
         Dim bio As frmBio = OpenBio(main)
         Dim folder As String = BioDialogs.NewFolder()

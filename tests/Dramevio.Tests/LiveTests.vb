@@ -148,10 +148,7 @@ Public Class LiveTests
     Public Sub User_connections_double_click_reports_a_session_and_terminate_ends_it()
         Ui.WatchDialogs()
         Dim server As String = StandIn.Start(8)
-        StandIn.Register(server)
-        Dim main As frmMain = Dramevio.My.MyProject.Forms.frmMain
-        main.Show()
-        main.ConnectTo(server)
+        Dim main As frmMain = StandIn.Connect(server)
         Assert.Equal(8, mScriptObj.MajorVersionSQL)
         Dim uc As UserConn = Open(Of UserConn)(main, "Live Monitoring", "User Connections")
         Try
@@ -203,7 +200,9 @@ Public Class LiveTests
             ' The refresh-rate list is on the screen, not covered by the status bar.
             Dim list As Rectangle = graph.RectangleToScreen(graph.FlatComboBox1.Bounds)
             Using seen As New Bitmap(list.Width, list.Height)
-                Graphics.FromImage(seen).CopyFromScreen(list.Location, Point.Empty, list.Size)
+                Using g As Graphics = Graphics.FromImage(seen)
+                    g.CopyFromScreen(list.Location, Point.Empty, list.Size)
+                End Using
                 Assert.Equal(SystemColors.Window.ToArgb(), seen.GetPixel(list.Width \ 3, list.Height \ 2).ToArgb())
             End Using
             graph.FlatComboBox1.Text = "2"
@@ -281,10 +280,7 @@ Public Class LiveTests
         ' once session 55 has ended.
         Dim server As String = StandIn.Start(9, "INSERT INTO drives VALUES ('G', 1500, 20480); ALTER TABLE drives RENAME TO drive_list; " &
             "CREATE VIEW drives AS SELECT drive, CASE WHEN drive = 'E' AND NOT EXISTS (SELECT 1 FROM sessions WHERE spid = 55) THEN 1700 ELSE free_mb END AS free_mb, total_mb FROM drive_list;")
-        StandIn.Register(server)
-        Dim main As frmMain = Dramevio.My.MyProject.Forms.frmMain
-        main.Show()
-        main.ConnectTo(server)
+        Dim main As frmMain = StandIn.Connect(server)
         Dim before As Integer = Outside.Mails().Length
         Dim ds As frmDriveSpace = Open(Of frmDriveSpace)(main, "Live Monitoring", "Drive Space Monitor")
         Try

@@ -37,10 +37,7 @@ Public Class LoginReportTests
     Public Sub With_the_server_stopped_the_login_report_says_unable_to_connect()
         Ui.WatchDialogs()
         Dim server As String = StandIn.Start()
-        StandIn.Register(server)
-        Dim main As frmMain = Dramevio.My.MyProject.Forms.frmMain
-        main.Show()
-        main.ConnectTo(server)
+        Dim main As frmMain = StandIn.Connect(server)
         Assert.Equal(server, main.XTree.Nodes(0).Text)
         StandIn.Stop(server)
         main.OpenLeaf(StandIn.Node(main, "Server Level", "Login Report"))

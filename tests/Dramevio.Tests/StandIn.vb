@@ -78,15 +78,20 @@ Friend Module StandIn
         Ui.Pump(100)
     End Sub
 
-    ''' <summary>The main window, connected to a shared stand-in of version 9.</summary>
-    Friend Function Connect() As frmMain
-        If mShared Is Nothing Then
+    ''' <summary>
+    ''' The main window, connected to a stand-in that Start gave (registered first), or else to a
+    ''' shared stand-in of version 9.
+    ''' </summary>
+    Friend Function Connect(Optional ByVal server As String = Nothing) As frmMain
+        If server IsNot Nothing Then
+            Register(server)
+        ElseIf mShared Is Nothing Then
             mShared = Start()
             Register(mShared)
         End If
         Dim main As frmMain = Dramevio.My.MyProject.Forms.frmMain
         main.Show()
-        main.ConnectTo(mShared)
+        main.ConnectTo(If(server, mShared))
         Return main
     End Function
 
