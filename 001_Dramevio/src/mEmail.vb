@@ -9,10 +9,11 @@ Module mEmail
         Try
             ' The parameter names are crossed here and again in the constructor, so the first
             ' argument ends up as the sender and the second as the recipient.
-            Dim fromAddress As New MailAddress(sendTo)
+            ' The recipients may be a ';'-separated list; MailMessage takes them separated by ','.
+            Dim fromAddress As String = sendTo.Replace(";", ",")
             Dim toAddress As New MailAddress([From])
             ' Create the message 
-            Dim m As New MailMessage(toAddress, fromAddress)
+            Dim m As New MailMessage(toAddress.ToString(), fromAddress)
             With m
                 .Subject = Subject
                 .Body = Body

@@ -111,13 +111,14 @@ Public Class ReportTests
         Assert.Contains("DBCC CHECKDB", File.ReadAllText(page))
 
         Dim mails As Integer = Outside.Mails().Length
-        Ui.Answers.Enqueue("oncall@example.com")
+        Ui.Answers.Enqueue("oncall@example.com;dba@example.com") ' issue 19: a ';'-separated list
         frm.tbEmail.PerformClick()
         Assert.True(Ui.PumpUntil(Function() Outside.Mails().Length > mails, 10000), String.Join("|", Ui.Messages))
         Dim mail As String = Outside.Mails().Last()
-        Assert.Contains("oncall@example.com", mail)
+        Assert.Matches("(?m)^To: oncall@example.com, dba@example.com\r?$", mail)
         Assert.Contains("Nightly 02:00", mail)
         Assert.True(Ui.PumpUntil(Function() Ui.Said("Email Sent"), 3000), String.Join("|", Ui.Messages))
+        Assert.Equal(mails + 1, Outside.Mails().Length)
         CloseAll(main)
     End Sub
 
