@@ -217,6 +217,8 @@ Friend Class Session
 
     Private Sub Answer(key As String, values As Dictionary(Of String, Object), w As TokenWriter, doneToken As Byte)
         Dim file = Path.Combine(Program.AnswersDir, key)
+        ' A SQL Server 2005 script (05-<name>) without an answer file of its own is answered as <name> is.
+        If Not IO.File.Exists(file) Then file = Path.Combine(Program.AnswersDir, key.Replace("/05-", "/"))
         Dim outcomes As List(Of Outcome)
         If IO.File.Exists(file) Then
             outcomes = State.RunAnswer(IO.File.ReadAllText(file), values, "answers/" & key)

@@ -1,4 +1,4 @@
--- PermissionsbyObject.sql (2000: sysprotects): per object and grantee, 1 = granted, 0 = denied, NULL = not set.
+-- PermissionsbyObject.sql (2000: sysprotects) and 05-PermissionsbyObject.sql (2005: sysprotects, owner = schema): per object and grantee, 1 = granted, 0 = denied, NULL = not set.
 SELECT o.schema || '.' || o.name AS "Object", p.grantee AS "User",
   CASE WHEN sum(p.permission = 'SELECT' AND p.state = 'D') > 0 THEN 0 WHEN sum(p.permission = 'SELECT') > 0 THEN 1 END AS "Select:int",
   CASE WHEN sum(p.permission = 'INSERT' AND p.state = 'D') > 0 THEN 0 WHEN sum(p.permission = 'INSERT') > 0 THEN 1 END AS "Insert:int",

@@ -1,4 +1,4 @@
--- AnalysisReport.sql: the settings the script checks, with the suggested values the script lists.
+-- AnalysisReport.sql and 05-AnalysisReport.sql (2005: sys.configurations): the settings the script checks, with the suggested values the script lists.
 WITH s(name, suggested, reason) AS (VALUES
   ('allow updates', 0, 'Direct updates of the system tables should stay off'),
   ('cross db ownership chaining', 0, 'Ownership chains across databases open security holes'),

@@ -1,4 +1,4 @@
--- ScheduledJobs.sql (2000: sysjobschedules): jobs with their schedules and next run.
+-- ScheduledJobs.sql (2000: sysjobschedules) and 05-ScheduledJobs.sql (2005: sysjobschedules + sysschedules): jobs with their schedules and next run.
 SELECT j.name AS "Job Name", CASE j.enabled WHEN 1 THEN 'Yes' ELSE 'No' END AS "Job Enabled",
   s.name AS "Schedule", CASE s.enabled WHEN 1 THEN 'Yes' ELSE 'No' END AS "Schedule Enabled",
   CASE s.freq_type WHEN 1 THEN 'Once' WHEN 4 THEN 'Daily' WHEN 8 THEN 'Weekly' WHEN 16 THEN 'Monthly'
