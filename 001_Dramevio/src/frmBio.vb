@@ -68,12 +68,11 @@ Public Class frmBio
             ' dbname is already set here because the constructor runs before Load.
             Me.Text = sSRX & "\" & dbname
             ResizeStuff()
-            ' This fires rbTables_CheckedChanged, which fills the list at once. That happens
-            ' before MajorVersionSQL is refreshed on the next line, so the first listing picks its
-            ' script by whatever version value mScriptObj already holds.
-            rbTables.Checked = True
+            ' MajorVersionSQL is refreshed first: rbTables.Checked fires rbTables_CheckedChanged,
+            ' which fills the list at once with the listing script of that version.
             '0.24
             mScriptObj.MajorVersionSQL = mScripts.GetSQLVersion()
+            rbTables.Checked = True
 
             ToolTip1.ToolTipTitle = "Filter Help"
             ToolTip1.ToolTipIcon = ToolTipIcon
@@ -175,12 +174,13 @@ Public Class frmBio
                 tabl = Replace(tabl, "?", tableName.ToString)
                 ds = QueryString("xtype", tabl, dbname, 30)
                 ' A failed lookup ends the whole run, not just this item; the items after it get
-                ' no script.
+                ' no script, and blnCancel stops the caller's drop and biography steps.
                 If ds Is Nothing Then
                     If Not ds Is Nothing Then
                         ds.Dispose()
                         ds = Nothing
                     End If
+                    blnCancel = True
                     Return String.Empty
                 End If
 
@@ -826,8 +826,8 @@ Public Class frmBio
                     Application.DoEvents()
                     sql = ReadSQLScript("GetObjectXtype.sql", "db")
                     sql = Replace(sql, "?", tableName.ToString)
-                    ' This lookup runs against sDBx, while the page sections query dbname.
-                    ds = QueryString("xtype", sql, sDBx, 30)
+                    ' This lookup runs against dbname, as the page sections do.
+                    ds = QueryString("xtype", sql, dbname, 30)
                     For Each row As DataRow In ds.Tables(0).Rows
                         name = LTrim(RTrim(row(0)))
                     Next
@@ -2387,6 +2387,7 @@ Public Class frmBio
             If mScriptObj.xBios Then
                 If Not System.IO.Directory.Exists(SavePath) Then System.IO.Directory.CreateDirectory(SavePath)
             End If
+            blnCancel = False
             GenerateSQLScripts(dbpath, mScriptObj.xSepFolders)
             ' blnCancel stays set after a cancelled script run, which is what stops the drop and
             ' biography steps here.

@@ -312,6 +312,7 @@ Public Class frmChildX
                     Common.dgs.RowHeadersVisible = True
                     DataGridView1.Text = sQName & mQueryDef
                     panel2.Text = "Rows:" & DataGridView1.RowCount.ToString
+                    ToolStrip1.ResumeLayout()
                 End If
                 If ErrCode = 170 Then Close()
                 Return I
@@ -473,7 +474,7 @@ Public Class frmChildX
 
             Dim conn As New SqlClient.SqlConnection
             ds.Locale = New Globalization.CultureInfo("", True)
-            If nt Then
+            If LocalNT Then
                 conn.ConnectionString = mSQLConnWinAuth(LocalSrv, LocalDB)
             Else
                 conn.ConnectionString = mSQLConnSQLAuth(LocalSrv, LocalDB, LocalUID, LocalPWD)
@@ -806,6 +807,7 @@ Public Class frmChildX
             pbForm.ProgressBar1.Step = 1
             pbVal = 0
             For Each x In arr
+                sqlCode = String.Empty
                 indx = 0
                 indx = InStr(x.ToString, "~")
                 sObjectType = Mid(x.ToString, 1, indx - 1)

@@ -296,7 +296,7 @@ Public Class frmJobCalX
                 lblButtonDesc.Text = "Displays the remaining scheduled jobs for the day. This report is only valid when the date selected in the calendar control is today."
                 If mDate.Length > 0 OrElse mDate IsNot Nothing Then
                     tempCaption = Replace(rdScheduledJobForDay.Text, "/", "-")
-                    dsJobDetail = QueryString("jobdetail", mScripts.JobsScheduledByDay(mDate), "msdb", 30)
+                    dsJobDetail = QueryString("jobdetail", If(mScriptObj.MajorVersionSQL = 9, mScripts.XJobsScheduledByDay(mDate), mScripts.JobsScheduledByDay(mDate)), "msdb", 30)
                     dgJobs.DataSource = dsJobDetail
                     dgJobs.DataMember = "jobdetail"
                 End If
@@ -443,9 +443,9 @@ Public Class frmJobCalX
                 str = mScripts.JobsScheduledByDay(Replace(mDate, "\", "/"))
             End If
 
-            ' And evaluates both sides, so CDate(mDate) always runs, even when the button is not
+            ' And evaluates both sides, so mDate is always parsed, even when the button is not
             ' checked.
-            If rdScheduledJobForDay.Checked And JobCal.SelectionStart.Date = CDate(mDate) Then
+            If rdScheduledJobForDay.Checked And JobCal.SelectionStart.Date = Date.ParseExact(mDate, "MM/dd/yyyy", Nothing) Then
                 If mDate.Length > 0 OrElse mDate IsNot Nothing Then
                     rdScheduledJobForDay.Text = "Remaining Scheduled Jobs for Today " & JobCal.SelectionStart.ToShortDateString
                     dsJobDetail = QueryString("jobdetail", str, "msdb", 30)

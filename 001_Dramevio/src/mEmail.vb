@@ -13,30 +13,34 @@ Module mEmail
             Dim fromAddress As String = sendTo.Replace(";", ",")
             Dim toAddress As New MailAddress([From])
             ' Create the message 
-            Dim m As New MailMessage(toAddress.ToString(), fromAddress)
-            With m
-                .Subject = Subject
-                .Body = Body
-                .IsBodyHtml = True
-            End With
+            Using m As New MailMessage(toAddress.ToString(), fromAddress)
+                With m
+                    .Subject = Subject
+                    .Body = Body
+                    .IsBodyHtml = True
+                End With
 
-            ' Create the client using the server in the settings 
-            Dim sC As String = My.Settings.smtp
-            ' A blank server or the placeholder from the settings sends nothing, yet the function
-            ' still returns True.
-            If sC.Length > 0 And sC <> "my.smtpserver.com" Then
-                Dim s As SmtpClient = New SmtpClient(sC, My.Settings.smtpport)
-                ' SmtpClient.Timeout is in milliseconds, so a send has 100 ms to finish.
-                s.Timeout = 100
-                ' Send the message 
-                s.Send(m)
-            End If
+                ' Create the client using the server in the settings 
+                Dim sC As String = My.Settings.smtp
+                ' A blank server or the placeholder from the settings sends nothing and returns
+                ' False.
+                If sC.Length > 0 And sC <> "my.smtpserver.com" Then
+                    Using s As SmtpClient = New SmtpClient(sC, My.Settings.smtpport)
+                        ' SmtpClient.Timeout is in milliseconds, so a send has 100 seconds to finish.
+                        s.Timeout = 100000
+                        ' Send the message 
+                        s.Send(m)
+                    End Using
+                Else
+                    Return False
+                End If
+            End Using
  
             If Err.Number = 0 Then Return True
 
         Catch ex As SmtpException
-            ' Only this message text turns off the keyword checks and returns False. Any other
-            ' SmtpException leaves the Catch and the function returns the default False.
+            ' Only this message text turns off the keyword checks. Any other SmtpException is
+            ' reported below and the function returns the default False.
             If Err.Number <> 0 And ex.Message = "Failure sending mail." Then
                 blnCheck4Keywords = False
                 My.Settings.CHKiSQL = False
@@ -46,6 +50,7 @@ Module mEmail
 
                 Return False
             End If
+            If Err.Number <> 0 Then Call ErrHandler(Err.Number, ex.Message, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
         Catch ex As Exception
             If Err.Number <> 0 Then
                 blnCheck4Keywords = False
@@ -56,7 +61,7 @@ Module mEmail
                 Do While exToCheck IsNot Nothing
                     ' Inner exceptions are walked so the root cause reaches the error report along
                     ' with the outer message.
-                    message &= exToCheck.Message & "\n"
+                    message &= exToCheck.Message & vbCrLf
                     exToCheck = exToCheck.InnerException
                 Loop
                 Call ErrHandler(Err.Number, "Check for invalid SMTP name or From email address - " & message, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)

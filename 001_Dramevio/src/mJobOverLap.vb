@@ -47,12 +47,12 @@ Module mJobOverlap
             Dim newRow As DataRow
             For Each objRow As DataRow In myDS.Tables(0).Rows
                 ' Keeps only the date part so the run time can be appended to it.
-                myStartDate = CDate(Format(CDate(objRow("Run Date")), "MM/dd/yyyy"))
+                myStartDate = CDate(objRow("Run Date")).Date
                 MyStarttime = CStr(objRow("Run Time"))
                 'Now we have startdate and starttime and we can calculate start and end time using run duration.
 
 
-                startDateTime = CDate(Format(CDate(CStr(myStartDate) & " " & MyStarttime), "MM/dd/yyyy HH:mm:ss"))
+                startDateTime = CDate(CStr(myStartDate) & " " & MyStarttime)
                 endDateTime = startDateTime
                 Dim arrDuration As Array
                 ' Run Duration must have three colon-separated parts, hours:minutes:seconds;
@@ -70,8 +70,8 @@ Module mJobOverlap
                 ' contiguous over the kept rows.
                 If String.Compare(objRow(5).ToString, "1", True) = 0 Then
                     newRow = datTable.NewRow
-                    ' Times are stored as text and parsed back with CDate when checking
-                    ' overlaps.
+                    ' Times are stored as text and parsed back with the same format when
+                    ' checking overlaps.
                     newRow("StartTime") = Format(startDateTime, "MM/dd/yyyy HH:mm:ss")
                     newRow("Job") = objRow("job")
                     newRow("EndTime") = Format(endDateTime, "MM/dd/yyyy HH:mm:ss")
@@ -116,11 +116,11 @@ Module mJobOverlap
                 ' The last row has no following run to compare against.
                 If CurrentRowid + 1 >= dv.Table.Rows.Count Then Exit For
                 'Check if current job endtime insert into nextjob's starttime else nothing to do 
-                If CDate(dv(CurrentRowid)(3)) >= CDate(dv(CurrentRowid + 1)(2)) Then  'row(3)EndTime
+                If Date.ParseExact(CStr(dv(CurrentRowid)(3)), "MM/dd/yyyy HH:mm:ss", Nothing) >= Date.ParseExact(CStr(dv(CurrentRowid + 1)(2)), "MM/dd/yyyy HH:mm:ss", Nothing) Then  'row(3)EndTime
                     i = CurrentRowid + 1
                     ' Marks every following run that starts at or before this run's end,
                     ' stopping at the first that starts later.
-                    While CurrentRowid + 1 < dv.Table.Rows.Count AndAlso i < dv.Table.Rows.Count AndAlso CDate(dv(CurrentRowid)(3)) >= CDate(dv(i)(2)) 'row(2) Starttime
+                    While CurrentRowid + 1 < dv.Table.Rows.Count AndAlso i < dv.Table.Rows.Count AndAlso Date.ParseExact(CStr(dv(CurrentRowid)(3)), "MM/dd/yyyy HH:mm:ss", Nothing) >= Date.ParseExact(CStr(dv(i)(2)), "MM/dd/yyyy HH:mm:ss", Nothing) 'row(2) Starttime
                         ' Prepends the overlapped row's ID, so entries read newest first: if
                         ' ID 1 overlaps IDs 2 and 3, it ends up as "#3 #2".
                         dv(CurrentRowid)(4) = "#" & Trim(CStr(i + 1).ToString & " " & dv(CurrentRowid)(4).ToString)

@@ -34,6 +34,7 @@ Public Class BioTests
             ' Options > biography folder, so the report does not ask for one.
             settings.biosave = True
             settings.biosavepath = folder
+            Common.sDBx = "msdb" ' another window's database: the types are still looked up in SalesDB
             bio.tbGenerateRpt.PerformClick()
             Ui.Pump(300)
 

@@ -103,6 +103,10 @@ Public Class ReportTests
         Outside.UseMail()
         Dim main As frmMain = Connected()
         Dim frm As frmChildX = OpenReport(main, "Server Level", "Scheduled Jobs")
+        Common.nt = True ' another server's Windows login: this window keeps its SQL login
+        frm.tbRefresh.PerformClick()
+        Common.nt = False
+        Assert.True(Ui.Messages.Count = 0 AndAlso FindRow(frm.DataGridView1, "Job Name", "ETL Load - Sales") >= 0, String.Join("|", Ui.Messages))
         Dim opened As Integer = Outside.Opened().Length
         frm.tbSaveAs.PerformClick()
         Assert.True(Ui.PumpUntil(Function() Outside.Opened().Length > opened, 10000), "the browser was not started")
@@ -119,6 +123,13 @@ Public Class ReportTests
         Assert.Contains("Nightly 02:00", mail)
         Assert.True(Ui.PumpUntil(Function() Ui.Said("Email Sent"), 3000), String.Join("|", Ui.Messages))
         Assert.Equal(mails + 1, Outside.Mails().Length)
+
+        Dramevio.My.MySettings.Default.smtp = "" ' no SMTP server: nothing is sent, and "Email Sent" is not said
+        Ui.Messages.Clear()
+        Ui.Answers.Enqueue("oncall@example.com")
+        frm.tbEmail.PerformClick()
+        Ui.Pump(1000)
+        Assert.False(Ui.Said("Email Sent"), String.Join("|", Ui.Messages))
         CloseAll(main)
     End Sub
 
@@ -296,6 +307,13 @@ Public Class ReportTests
         Ui.Pump(200)
         Assert.True(grid.RowCount > 0)
         Assert.All(grid.Rows.Cast(Of DataGridViewRow)(), Sub(r) Assert.Equal(yesterday, CDate(r.Cells("StartTime").Value).Date))
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB") ' day first
+        cal.JobCal.SetDate(twoDaysAgo)
+        Ui.Pump(200)
+        Threading.Thread.CurrentThread.CurrentCulture = culture
+        etl = JobRow(grid, "ETL Load - Sales", twoDaysAgo.AddMinutes(70))
+        Assert.Contains("#" & CStr(etl.Cells("ID").Value), CStr(JobRow(grid, "Backup - Full (all databases)", twoDaysAgo.AddHours(1)).Cells("Overlapped Job Number").Value))
 
         Radio(cal, "Job Information by Time of Day").PerformClick()
         Ui.Pump(200)
@@ -308,8 +326,10 @@ Public Class ReportTests
         Assert.Equal(Date.Today, CDate(grid.Item("Run Date", 0).Value))
         cal.JobCal.SetDate(Date.Today)
         Ui.Pump(100)
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
         Radio(cal, "Remaining Scheduled Jobs").PerformClick()
         Ui.Pump(200)
+        Threading.Thread.CurrentThread.CurrentCulture = culture
         Assert.True(FindRow(grid, "Schedule", "Afternoon refresh 15:30") >= 0)
 
         Dim opened As Integer = Outside.Opened().Length
