@@ -297,25 +297,18 @@ Public Class frmBarGraph
                     strSQL = Common.ReadSQLScript("db_size_bargraph.sql", "srv")
             End Select
 
-            ' Set right before each query so Common uses this window's server, login and database
-            ' at query time.
-            Common.sSRX = mServer
-            Common.sUIDx = mLogin
-            Common.sPWDX = mPWD
-            Common.sDBx = mDB
-            Common.nt = mUseWinNT
             ' Rnd is in [0, 1), so the suffix is from 1 to 10656. Values can repeat.
             Dim mRand As Integer = CInt(Int((10656 * Rnd()) + 1))
-            ' The last argument is passed as 0 for every report type.
-            ds = Common.QueryString("xxc" & mRand.ToString, strSQL, mDB, 0)
+            ' The last argument is passed as 0 for every report type. This window's server, login
+            ' and database go as arguments: this runs on the worker thread, where the module's
+            ' shared connection fields could be changed by another window between setting and use.
+            ds = Common.QueryString("xxc" & mRand.ToString, strSQL, mDB, 0, mServer, mLogin, mPWD, mUseWinNT)
             xDate = Now.ToString
-            mObjHashTable.Clear()
-            mObjHashTable.BeginLoadData()
             ' The table becomes a copy of the query's first result, so its columns come from the
             ' script, not from CreateDataTable. drawBarChart reads column 0 as the label and
-            ' column 1 as the value by position.
+            ' column 1 as the value by position. The copy replaces the table in one step, so a
+            ' redraw on the UI thread reads the old table or the new one, never one being cleared.
             mObjHashTable = ds.Tables(0).Copy
-            mObjHashTable.EndLoadData()
             If ds IsNot Nothing Then
                 ds.Dispose()
                 ds = Nothing
@@ -421,24 +414,25 @@ Public Class frmBarGraph
         Dim iMaxVal As Integer = 1
         Dim i As Integer = 1
         Dim txt As String = String.Empty
+        Dim g2 As Graphics = Nothing
         Try
             ' A zero row count shows a message per report type at (50, 50). Any other mQueryType
             ' draws nothing here.
             If intItemCount <= 0 Then
-                Dim g As Graphics = Me.CreateGraphics
-                If mQueryType = 0 Then g.DrawString("Currently there are no connections to monitor. Waiting...", New Font("VERDANA", 8, FontStyle.Regular, GraphicsUnit.Point), Brushes.Black, 50, 50)
-                If mQueryType = 1 Then g.DrawString("Two or more tables are needed to report on", New Font("VERDANA", 8, FontStyle.Regular, GraphicsUnit.Point), Brushes.Black, 50, 50)
-                If mQueryType = 2 Then g.DrawString("Two or more databases are needed to report on", New Font("VERDANA", 8, FontStyle.Regular, GraphicsUnit.Point), Brushes.Black, 50, 50)
-                g.Dispose()
+                Using g As Graphics = Me.CreateGraphics, msgFont As New Font("VERDANA", 8, FontStyle.Regular, GraphicsUnit.Point)
+                    If mQueryType = 0 Then g.DrawString("Currently there are no connections to monitor. Waiting...", msgFont, Brushes.Black, 50, 50)
+                    If mQueryType = 1 Then g.DrawString("Two or more tables are needed to report on", msgFont, Brushes.Black, 50, 50)
+                    If mQueryType = 2 Then g.DrawString("Two or more databases are needed to report on", msgFont, Brushes.Black, 50, 50)
+                End Using
                 Exit Sub
             End If
 
             ' This text stays visible only until the clear below, because DrawIt always passes
             ' True for clearForm.
-            Dim g1 As Graphics = Me.CreateGraphics
-            g1.DrawString("Loading... Please Wait!", New Font("VERDANA", 8, FontStyle.Regular, GraphicsUnit.Point), Brushes.Black, 50, 50)
-            g1.Dispose()
-            Dim g2 As Graphics = Me.CreateGraphics
+            Using g1 As Graphics = Me.CreateGraphics, loadFont As New Font("VERDANA", 8, FontStyle.Regular, GraphicsUnit.Point)
+                g1.DrawString("Loading... Please Wait!", loadFont, Brushes.Black, 50, 50)
+            End Using
+            g2 = Me.CreateGraphics
             g2.CompositingQuality = Drawing2D.CompositingQuality.Default
             g2.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
             If clearForm Then
@@ -454,7 +448,9 @@ Public Class frmBarGraph
                 barHt = 1
             End If
             ' The title and time go 5 px below the baseline, under the lowest bar.
-            g2.DrawString(strTitle & " " & mDate, New Font("VERDANA", 7, FontStyle.Regular, GraphicsUnit.Point), Brushes.Gray, mXAxis, mYAxis + 5)
+            Using titleFont As New Font("VERDANA", 7, FontStyle.Regular, GraphicsUnit.Point)
+                g2.DrawString(strTitle & " " & mDate, titleFont, Brushes.Gray, mXAxis, mYAxis + 5)
+            End Using
             If Not objEnum Is Nothing Then
                 For Each row1 As DataRow In objEnum.Rows
                     ' Column 1 is read as a number through CInt, so it must hold numeric text.
@@ -478,17 +474,19 @@ Public Class frmBarGraph
                     gHt = barWidth * CInt(row2.Item(1))
                     If gHt <= 0 Then gHt = 1
                     g2.DrawRectangle(Pens.Black, New Rectangle(mXAxis, mYAxis, gHt, barHt))
-                    Dim myGradientBrush As New Drawing2D.LinearGradientBrush(New Rectangle(mXAxis, mYAxis, gHt, barHt), Color.LightGray, Common.cColorArray(i), Drawing2D.LinearGradientMode.ForwardDiagonal)
-                    g2.FillRectangle(myGradientBrush, New Rectangle(mXAxis, mYAxis, gHt, barHt))
+                    Using myGradientBrush As New Drawing2D.LinearGradientBrush(New Rectangle(mXAxis, mYAxis, gHt, barHt), Color.LightGray, Common.cColorArray(i), Drawing2D.LinearGradientMode.ForwardDiagonal)
+                        g2.FillRectangle(myGradientBrush, New Rectangle(mXAxis, mYAxis, gHt, barHt))
+                    End Using
                     txt = row2.Item(0).ToString & " " & (CStr(row2.Item(1))) & "%"
-                    g2.DrawString(txt, New Font("VERDANA", 7, FontStyle.Regular, GraphicsUnit.Point), Brushes.Black, mXAxis + 5, mYAxis + 5)
+                    Using barFont As New Font("VERDANA", 7, FontStyle.Regular, GraphicsUnit.Point)
+                        g2.DrawString(txt, barFont, Brushes.Black, mXAxis + 5, mYAxis + 5)
+                    End Using
                     i = i + 1
                     mYAxis = mYAxis - 2
                     ' Colors cycle through indexes 1 to one below the upper bound of cColorArray.
                     ' Index 0 and the last index are never used.
                     If i >= Common.cColorArray.GetUpperBound(0) Then i = 1
                 Next
-                If clearForm Then g2.Dispose()
 
             End If
             GC.Collect()
@@ -506,16 +504,19 @@ Public Class frmBarGraph
                 blnFormLoaded = False
                 mxErrorHandler.ErrHandler(Err.Number, ex.Message, System.Reflection.MethodBase.GetCurrentMethod.Name.ToString)
             End If
+        Finally
+            ' The chart's Graphics is released on every exit, including a failed row.
+            If g2 IsNot Nothing Then g2.Dispose()
         End Try
     End Sub
 
     Private WithEvents m_PrintDocument As System.Drawing.Printing.PrintDocument
     Private m_PrintBitmap As System.Drawing.Bitmap
     Private Function GetFormImage() As System.Drawing.Bitmap
-        Dim g1 As System.Drawing.Graphics
+        Dim g1 As System.Drawing.Graphics = Nothing
         Dim MyImage As System.Drawing.Bitmap
         Dim dc1, dc2 As IntPtr
-        Dim g2 As System.Drawing.Graphics
+        Dim g2 As System.Drawing.Graphics = Nothing
         Try
             ' The chart exists only as pixels on the window, not in Paint, so the image is copied
             ' straight from the window's device context.
@@ -546,6 +547,10 @@ Public Class frmBarGraph
                 mxErrorHandler.ErrHandler(Err.Number, ex.Message, System.Reflection.MethodBase.GetCurrentMethod.Name.ToString)
             End If
             Return Nothing
+        Finally
+            ' Disposing a Graphics also releases a device context it still holds after a failure.
+            If g1 IsNot Nothing Then g1.Dispose()
+            If g2 IsNot Nothing Then g2.Dispose()
         End Try
     End Function
     Private Sub m_PrintDocument_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles m_PrintDocument.PrintPage
@@ -682,52 +687,29 @@ Public Class frmBarGraph
     'turns off ability to disturb toolstrip when clicking on other controls
     Private Sub ToolStrip1_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStrip1.MouseEnter
         ' Layout stays suspended while the pointer is over the toolstrip and is resumed on leave.
-        Me.SuspendLayout()
-    End Sub
-    Private Sub ToolStrip1_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStrip1.MouseHover
+        ' Each enter is paired with one leave, so the suspend count returns to zero.
         Me.SuspendLayout()
     End Sub
     Private Sub ToolStrip1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStrip1.MouseLeave
         Me.ResumeLayout()
     End Sub
-    Private Sub ToolStrip1_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ToolStrip1.MouseMove
-        Me.SuspendLayout()
-    End Sub
     Private Sub tbCopy_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbCopy.MouseEnter
-        Me.SuspendLayout()
-    End Sub
-    Private Sub tbCopy_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbCopy.MouseHover
         Me.SuspendLayout()
     End Sub
     Private Sub tbCopy_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbCopy.MouseLeave
         Me.ResumeLayout()
     End Sub
-    Private Sub tbCopy_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles tbCopy.MouseMove
-        Me.SuspendLayout()
-    End Sub
     Private Sub tbPrint_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbPrint.MouseEnter
-        Me.SuspendLayout()
-    End Sub
-    Private Sub tbPrint_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbPrint.MouseHover
         Me.SuspendLayout()
     End Sub
     Private Sub tbPrint_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbPrint.MouseLeave
         Me.ResumeLayout()
     End Sub
-    Private Sub tbPrint_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles tbPrint.MouseMove
-        Me.SuspendLayout()
-    End Sub
     Private Sub tbRefresh_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbRefresh.MouseEnter
-        Me.SuspendLayout()
-    End Sub
-    Private Sub tbRefresh_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbRefresh.MouseHover
         Me.SuspendLayout()
     End Sub
     Private Sub tbRefresh_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbRefresh.MouseLeave
         Me.ResumeLayout()
-    End Sub
-    Private Sub tbRefresh_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles tbRefresh.MouseMove
-        Me.SuspendLayout()
     End Sub
 
 End Class

@@ -340,6 +340,14 @@ Public Class LiveTests
                 Assert.True(Ui.PumpUntil(Function() shown().Length > 0, 10000), leaf & ": no bars")
                 Assert.Equal(expected(leaf), shown())
 
+                ' After the pointer has crossed the toolstrip, the strip (docked left) still
+                ' follows a taller window.
+                For Each handler As String In {"OnMouseEnter", "OnMouseMove", "OnMouseHover", "OnMouseLeave"}
+                    GetType(Control).GetMethod(handler, Flags).Invoke(bar.ToolStrip1, New Object() {If(handler = "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 5, 5, 0), EventArgs.Empty)})
+                Next
+                bar.Height += 100
+                Assert.Equal(bar.ClientSize.Height, bar.ToolStrip1.Height)
+
                 ' Refresh, auto refresh, print preview (closed as it opens) and copy image.
                 CType(Member(bar, "mObjHashTable"), DataTable).Rows.Clear()
                 bar.tbRefresh.PerformClick()
