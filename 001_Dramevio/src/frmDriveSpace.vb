@@ -105,11 +105,6 @@ Public Class frmDriveSpace
                 ErrHandler(Err.Number, ex.Message.ToString, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
             End If
             Exit Sub
-        Finally
-            ' This runs on every exit, including the early Exit Sub and the Catch path. Because
-            ' the timer calls this method each second while chkDS is on, a minimized monitor is
-            ' restored every tick.
-            Me.WindowState = FormWindowState.Normal
         End Try
     End Sub
 
@@ -258,8 +253,9 @@ Public Class frmDriveSpace
 
                 blnFirstTime = False
                 ' RunWorkerAsync throws if the worker is still running, so an overlapping start is
-                ' skipped.
-                If Not mBkWorkerEx.IsBusy AndAlso Not mBkWorkerEx.CancellationPending Then
+                ' skipped. A cancelled run leaves CancellationPending set until the next
+                ' RunWorkerAsync clears it, so that flag does not block a start.
+                If Not mBkWorkerEx.IsBusy Then
                     mBkWorkerEx.RunWorkerAsync()
                 End If
             Else
@@ -272,7 +268,7 @@ Public Class frmDriveSpace
                 End If
             End If
             If blnFirstTime = False AndAlso iCounter <= 0 Then
-                If Not mBkWorkerEx.IsBusy AndAlso Not mBkWorkerEx.CancellationPending Then
+                If Not mBkWorkerEx.IsBusy Then
                     mBkWorkerEx.RunWorkerAsync()
                 End If
             End If
@@ -321,7 +317,10 @@ Public Class frmDriveSpace
                 ' While paused, the button shows the running icon as a prompt to start. A missing
                 ' icon file is reported as 1961.
                 Dim bmp As System.Drawing.Image = Drawing.Image.FromFile(sAppPAth & "/images/servicerunning.ico")
+                ' The icon it replaces is disposed, which also releases its file.
+                Dim oldImage As System.Drawing.Image = tbPause.Image
                 tbPause.Image = bmp
+                If oldImage IsNot Nothing Then oldImage.Dispose()
                 tbPause.ToolTipText = "Start"
                 ' The next tick after resuming rewrites the caption, which drops this suffix.
                 Me.Text = Me.Text & " PAUSED!"
@@ -332,7 +331,9 @@ Public Class frmDriveSpace
                 Timer1.Enabled = True
                 Timer1.Start()
                 Dim bmp As System.Drawing.Image = Drawing.Image.FromFile(sAppPAth & "/images/servicepaused.ico")
+                Dim oldImage As System.Drawing.Image = tbPause.Image
                 tbPause.Image = bmp
+                If oldImage IsNot Nothing Then oldImage.Dispose()
                 tbPause.ToolTipText = "Pause"
             End If
         Catch ex As System.IO.FileNotFoundException
@@ -365,9 +366,6 @@ Public Class frmDriveSpace
     Private Sub mBkWorkerEx_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles mBkWorkerEx.DoWork
         Try
             e.Result = RunQuery()
-            ' e.Result still holds the queried DataSet. DSM_ds is replaced by an empty one until
-            ' RunWorkerCompleted copies the result back.
-            DSM_ds = New DataSet
 
             If mBkWorkerEx.CancellationPending Then
                 e.Cancel = True
@@ -395,8 +393,8 @@ Public Class frmDriveSpace
                 ErrHandler(7014545, message, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
             ElseIf CType(e.Result, DataSet) IsNot Nothing Then
 
-                ' The grid is bound to a copy, so later reassignments of DSM_ds in the worker do
-                ' not touch the bound data.
+                ' The grid is bound to a copy, so the worker's next result does not touch the
+                ' bound data.
                 DSM_ds = CType(e.Result, DataSet).Copy
                 ' Bind the DataGridView control to the DataTable.
                 With DSMDG
@@ -416,14 +414,15 @@ Public Class frmDriveSpace
     Private Function RunQuery() As DataSet
         Try
             ' When cancellation is pending no query runs, and whatever DSM_ds currently holds is
-            ' returned.
+            ' returned. The query's result goes to a local, since this runs on the worker thread.
+            Dim ds As DataSet = DSM_ds
             If Not mBkWorkerEx.CancellationPending Then
                 Application.DoEvents()
-                DSM_ds = QueryString("SPIDS", ReadSQLScript("DriveSpace.sql", "srv"), "master", _
+                ds = QueryString("SPIDS", ReadSQLScript("DriveSpace.sql", "srv"), "master", _
                                                 False, sServer, sLoginName, sPasswordString, mUseWinNT)
             End If
 
-            Return DSM_ds
+            Return ds
         Catch ex As Exception
             If Err.Number Then
                 ' Returning Nothing makes RunWorkerCompleted skip the rebind, so the grid keeps

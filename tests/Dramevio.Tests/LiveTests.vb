@@ -299,6 +299,11 @@ Public Class LiveTests
             Dim mails() As String = Outside.Mails().Skip(before).ToArray()
             Assert.All(mails, Sub(m) Assert.Contains("Drive Space is below threshold", m))
             Assert.Equal({"E 1890", "G 1500", "E 1700"}, mails.Select(Function(m) Regex.Match(m, "Drive: (\w)").Groups(1).Value & " " & Regex.Match(m, "Free Space: (\d+)").Groups(1).Value).ToArray())
+            ' Minimized, the monitor stays so while the checks of every second run.
+            ds.WindowState = FormWindowState.Minimized
+            Ui.Pump(2500)
+            Assert.Equal(FormWindowState.Minimized, ds.WindowState)
+            ds.WindowState = FormWindowState.Normal
 
             before = Outside.Mails().Length
             Ui.Answers.Enqueue("oncall@example.com")
