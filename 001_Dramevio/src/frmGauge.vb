@@ -177,13 +177,15 @@ Public Class frmGauge
 
     ' Capture the image of the form. 
     Private Function GetFormImage() As Bitmap
+        Dim g As Graphics = Nothing
+        Dim mg As Graphics = Nothing
         Try
             ' This copies the pixels currently drawn in the client area rather than re-rendering
             ' the form. Both device contexts are released before returning. Any failure returns
             ' Nothing.
-            Dim g As Graphics = Me.CreateGraphics()
+            g = Me.CreateGraphics()
             Dim bmp As New Bitmap(ClientSize.Width, ClientSize.Height, g)
-            Dim mg As Graphics = Graphics.FromImage(bmp)
+            mg = Graphics.FromImage(bmp)
             Dim dc1 As IntPtr = mg.GetHdc()
             Dim dc2 As IntPtr = g.GetHdc()
             safeNativeMethods.BitBlt(dc1, 0, 0, ClientSize.Width, ClientSize.Height, dc2, 0, 0, safeNativeMethods.TernaryRasterOperations.SRCCOPY)
@@ -195,6 +197,10 @@ Public Class frmGauge
                 mxErrorHandler.ErrHandler(Err.Number, ex.Message, MethodBase.GetCurrentMethod.Name.ToString)
             End If
             Return Nothing
+        Finally
+            ' Disposing a Graphics also releases a device context it still holds after a failure.
+            If mg IsNot Nothing Then mg.Dispose()
+            If g IsNot Nothing Then g.Dispose()
         End Try
     End Function
 
@@ -205,7 +211,8 @@ Public Class frmGauge
                 cnn.Open()
             End If
             Dim dstCT As New DataSet
-            dstCT = QueryString("gauge", ReadSQLScript("BusyGauge1.sql", "srv"), "master", 30)
+            ' This window's own server and login, not the module's, which follow the main window.
+            dstCT = QueryString("gauge", ReadSQLScript("BusyGauge1.sql", "srv"), "master", 30, sServer, sLoginName, sPasswordString, WinAuth)
 
             ' A missing or empty result zeroes all three gauges but leaves the timer running.
             If dstCT Is Nothing OrElse dstCT.Tables.Count <= 0 OrElse dstCT.Tables(0).Rows.Count <= 0 Then
@@ -376,7 +383,9 @@ Public Class frmGauge
         'setting the location of the String that we are drawing, relative to "g," which has the x and y coordinates. 
         Dim x As Single = -23
         Dim y As Single = 50
-        g.DrawString("CPU (" & iCPU.ToString & ")", New Font("VERDANA", 8, FontStyle.Regular, GraphicsUnit.Point), Brushes.Yellow, x, y)
+        Dim f As New Font("VERDANA", 8, FontStyle.Regular, GraphicsUnit.Point)
+        g.DrawString("CPU (" & iCPU.ToString & ")", f, Brushes.Yellow, x, y)
+        f.Dispose()
     End Sub
 
     Private Sub speedIO_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles speedIO.Paint
@@ -387,7 +396,9 @@ Public Class frmGauge
         'setting the location of the String that we are drawing, relative to "g," which has the x and y coordinates. 
         Dim x As Single = -19
         Dim y As Single = 50
-        g.DrawString("I/O (" & iIO.ToString & ")", New Font("VERDANA", 8, FontStyle.Regular, GraphicsUnit.Point), Brushes.Yellow, x, y)
+        Dim f As New Font("VERDANA", 8, FontStyle.Regular, GraphicsUnit.Point)
+        g.DrawString("I/O (" & iIO.ToString & ")", f, Brushes.Yellow, x, y)
+        f.Dispose()
     End Sub
 
     Private Sub speedMem_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles speedMem.Paint
@@ -399,7 +410,9 @@ Public Class frmGauge
         Dim x As Single = -35
         Dim y As Single = 50
 
-        g.DrawString("Memory (" & iMem.ToString & ")", New Font("VERDANA", 8, FontStyle.Regular, GraphicsUnit.Point), Brushes.Yellow, x, y)
+        Dim f As New Font("VERDANA", 8, FontStyle.Regular, GraphicsUnit.Point)
+        g.DrawString("Memory (" & iMem.ToString & ")", f, Brushes.Yellow, x, y)
+        f.Dispose()
     End Sub
 
 End Class

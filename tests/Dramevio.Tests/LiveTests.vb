@@ -263,6 +263,11 @@ Public Class LiveTests
             Assert.Equal(12.0, gauge.speedIO.Speed)
             gauge.Refresh()
             AssertCopies(gauge, gauge.tbCopy, gauge.ClientSize)
+
+            ' The main window connected to another server: the gauges stay on their own.
+            StandIn.Connect(StandIn.Start(9, "UPDATE performance SET cpu_pct = 88;"))
+            Ui.Pump(4500)
+            Assert.Equal(23.0, gauge.speedCPU.Speed)
         Finally
             gauge.Close()
         End Try
