@@ -72,8 +72,12 @@ Public Class frmGraphPic
     ''' line.
     ''' </summary>
     Const intDivision = 2
-    Private values As New ArrayList
-    Private MoveList As New ArrayList
+    ''' <summary>
+    ''' The worker adds to both lists while the UI thread paints and clears them, so each is
+    ''' synchronized.
+    ''' </summary>
+    Private values As ArrayList = ArrayList.Synchronized(New ArrayList)
+    Private MoveList As ArrayList = ArrayList.Synchronized(New ArrayList)
     Private GraphPoint As Single
     Private gColor As Color = Color.Lime
     Private glColor As Color = Color.Black
@@ -226,8 +230,9 @@ Public Class frmGraphPic
             Dim cmdSPids As New SqlClient.SqlCommand(sSPIDQueryText.ToString, cnn)
             With cmdSPids
                 .CommandType = CommandType.Text
-                ' A timeout of 0 makes the command wait without limit.
-                .CommandTimeout = 0
+                ' This runs on the UI thread, so a stalled server may hold it only as long as
+                ' SqlCommand's default of 30 s, the limit the gauges' query uses.
+                .CommandTimeout = 30
             End With
             ' This discards pooled connections for this connection string, so a reopen after a
             ' drop gets a new physical connection.
@@ -368,9 +373,9 @@ Public Class frmGraphPic
     ''' This copies the pixels currently in the control's window, not a fresh render of the graph.
     ''' </summary>
     Private Function GetFormImage() As Bitmap
-        Dim Dc As System.Drawing.Graphics
+        Dim Dc As System.Drawing.Graphics = Nothing
         Dim myImage As Bitmap
-        Dim MyGraphics As Graphics
+        Dim MyGraphics As Graphics = Nothing
         Dim DestDC As IntPtr
         Dim SrcDC As IntPtr
         Try
@@ -388,6 +393,10 @@ Public Class frmGraphPic
             If Err.Number <> 0 Then ErrHandler(Err.Number, ex.Message, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
             ' CopyImage then passes Nothing to the clipboard, which throws into its own Catch.
             Return Nothing
+        Finally
+            ' Disposing a Graphics also releases a device context it still holds after a failure.
+            If MyGraphics IsNot Nothing Then MyGraphics.Dispose()
+            If Dc IsNot Nothing Then Dc.Dispose()
         End Try
     End Function
 
@@ -503,6 +512,8 @@ Public Class frmGraphPic
                     g.DrawLine(p, mPosition, 1, mPosition, Me.Height - 1)
                 End If
             End If
+            p.Dispose()
+            dtFormat.Dispose()
             System.GC.Collect()
             g.Flush()
 
@@ -762,7 +773,10 @@ Public Class frmGraphPic
                 Dim imgpath As String = Common.sAppPAth & "/images/servicerunning.ico"
                 Dim imgbtn As Image
                 imgbtn = Image.FromFile(imgpath)
+                ' The icon it replaces is disposed, which also releases its file.
+                Dim oldImage As Image = tbPause.Image
                 tbPause.Image = imgbtn
+                If oldImage IsNot Nothing Then oldImage.Dispose()
                 tbPause.ToolTipText = "Start"
             ElseIf Not tmrGraph.Enabled Then
                 tmrGraph.Enabled = True
@@ -770,7 +784,9 @@ Public Class frmGraphPic
                 Dim imgpath As String = Common.sAppPAth & "/images/servicepaused.ico"
                 Dim imgbtn As Image
                 imgbtn = Image.FromFile(imgpath)
+                Dim oldImage As Image = tbPause.Image
                 tbPause.Image = imgbtn
+                If oldImage IsNot Nothing Then oldImage.Dispose()
                 tbPause.ToolTipText = "Pause"
             End If
         Catch ex As Exception
