@@ -31,7 +31,10 @@ Module TerminateSPID
                 mTimerX.Enabled = True
                 mTimerX.Start()
                 Dim myImage As Image = Image.FromFile(sAppPAth + "/images/servicepaused.ico")
+                ' The icon it replaces is disposed, which also releases its file.
+                Dim oldImage As Image = mButton.Image
                 mButton.Image = myImage
+                If oldImage IsNot Nothing Then oldImage.Dispose()
                 mButton.ToolTipText = "Pause"
             End If
 

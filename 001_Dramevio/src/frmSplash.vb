@@ -20,6 +20,7 @@ Public Class frmSplash
         Try
             ' Text drawn this way is not repainted, so it is redrawn on every tick.
             Dim g As Graphics = Me.CreateGraphics
+            Dim f As New Font("VERDANA", 12, FontStyle.Regular, GraphicsUnit.Point)
             Dim l_S As String = ""
 
             Select Case pCounter
@@ -33,12 +34,13 @@ Public Class frmSplash
                     l_S = "Validating Security..." + pCounter.ToString + "%"
             End Select
 
-            g.DrawString("", New Font("VERDANA", 12, FontStyle.Regular, GraphicsUnit.Point), Brushes.Black, CInt(Me.Width / 5), (Me.Height - 75))
+            g.DrawString("", f, Brushes.Black, CInt(Me.Width / 5), (Me.Height - 75))
 
             ' Repaints the background so the previous stage text is erased before the new text is
             ' drawn.
             Me.Refresh()
-            g.DrawString(l_S, New Font("VERDANA", 12, FontStyle.Regular, GraphicsUnit.Point), Brushes.Black, CInt(Me.Width / 5), (Me.Height - 75))
+            g.DrawString(l_S, f, Brushes.Black, CInt(Me.Width / 5), (Me.Height - 75))
+            f.Dispose()
 
             If Not g Is Nothing Then
                 g.Dispose()

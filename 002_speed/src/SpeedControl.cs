@@ -100,6 +100,8 @@ namespace speed {
             penNeedle.StartCap = System.Drawing.Drawing2D.LineCap.Flat;
             penNeedle.Color = Color.Black;
             penNeedle.Dispose();
+            bigFont.Dispose();
+            smallFont.Dispose();
         }
 
         public double Speed {
