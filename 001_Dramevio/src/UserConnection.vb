@@ -186,7 +186,7 @@ Partial Public Class UserConn
             connection = New SqlConnection(connectionString)
             ' ClearAllPools empties every connection pool in the process, not only this server's,
             ' so Open gets a new physical connection. If Open fails, connection stays assigned but
-            ' closed, and tmrScan_Tick then skips every tick.
+            ' closed, and the first tmrScan_Tick starts the close countdown.
             SqlConnection.ClearAllPools()
             connection.Open()
         Catch ex As SqlException
@@ -202,6 +202,7 @@ Partial Public Class UserConn
 
 
     Private Sub ReadData()
+        Dim results As SqlDataReader = Nothing
         Try
             If Not GridBindingSource.DataSource Is Nothing Then
                 If ucGrid.RowCount > 0 Then
@@ -209,7 +210,7 @@ Partial Public Class UserConn
                 End If
             End If
             Dim command As New SqlCommand(QueryText, connection)
-            Dim results As SqlDataReader = command.ExecuteReader
+            results = command.ExecuteReader
             If Not results Is Nothing Then
                 ' Cleared before Load so rows from the previous scan do not remain beside the new
                 ' ones.
@@ -242,6 +243,11 @@ Partial Public Class UserConn
         Catch ex As Exception
             If Err.Number <> 0 Then
                 ErrHandler(Err.Number, ex.Message, System.Reflection.MethodInfo.GetCurrentMethod().Name.ToString())
+            End If
+        Finally
+            ' A reader left open by a failure midway would block every later query on the connection.
+            If Not results Is Nothing Then
+                results.Close()
             End If
         End Try
     End Sub
@@ -650,17 +656,16 @@ Partial Public Class UserConn
             If (MinsX.Length = 0) Or (MinsX Is Nothing) Then
                 MinsX = "0"
             End If
-            Dim NFI As New System.Globalization.NumberFormatInfo()
+            Dim NFI As NumberFormatInfo = NumberFormatInfo.CurrentInfo
             ' When the decimal separator is ",", the UI thread's culture is switched to en-US. It
             ' stays so for the rest of the session and affects all later formatting on that
             ' thread.
             If NumberFormatInfo.CurrentInfo.NumberDecimalSeparator.Equals(",") Then
                 Dim newCultureInfo As New CultureInfo("en-US", True)
                 Thread.CurrentThread.CurrentCulture = newCultureInfo
-                NFI.NumberDecimalSeparator = "."
             End If
-            ' Parsing through NFI expects "." as the decimal separator whatever the current
-            ' culture.
+            ' The cells were read as text above, in the culture before that switch, so they are
+            ' parsed with its format (NFI).
             Dim CPU As Decimal = Decimal.Parse(CPUX, NFI)
             Dim MEM As Decimal = Decimal.Parse(MemX, NFI)
             Dim IO As Decimal = Decimal.Parse(IOX, NFI)
@@ -832,6 +837,10 @@ Partial Public Class UserConn
                 CheckForWatingTime()
                 Application.DoEvents()
                 Me.Text = sServer & ":User Connections" & " " & "(" & iDisplayedRowCount & ")"
+            Else
+                ' The connection was lost (ReadData reported why), so the close countdown starts.
+                Me.tmrScan.Enabled = False
+                Me.tmrClose.Enabled = True
             End If
         Catch ex As Exception
             If Err.Number <> 0 Then
@@ -890,17 +899,19 @@ Partial Public Class UserConn
     Private Function SQLConnSQLAuth() As String
         ' Persist Security Info=False keeps the password out of the connection string once it is
         ' open. Connect Timeout is 5 seconds.
-        Dim ConnString As String = "Password=" + sPasswordString.ToString() + ";"
-        ConnString += "Persist Security Info=False;"
-        ConnString += "User ID=" + sLoginName.ToString() + ";"
-        ConnString += "Initial Catalog=tempdb;"
-        ConnString += "Data Source=" + sServer.ToString() + ";"
+        ' The builder quotes a value that holds ";", "=" or quotes, such as a password.
+        Dim ConnString As New SqlConnectionStringBuilder()
+        ConnString.Password = sPasswordString.ToString()
+        ConnString.PersistSecurityInfo = False
+        ConnString.UserID = sLoginName.ToString()
+        ConnString.InitialCatalog = "tempdb"
+        ConnString.DataSource = sServer.ToString()
         ' The fixed Workstation ID and Application Name mark this tool's own sessions in the
         ' server's session list.
-        ConnString += "Workstation ID=SQL Monitoring By ExampleSoft;"
-        ConnString += "Application Name=SQL Monitoring By ExampleSoft;"
-        ConnString += "Connect Timeout=5"
-        Return ConnString
+        ConnString.WorkstationID = "SQL Monitoring By ExampleSoft"
+        ConnString.ApplicationName = "SQL Monitoring By ExampleSoft"
+        ConnString.ConnectTimeout = 5
+        Return ConnString.ConnectionString
     End Function
 
     Private Function SQLConnWinAuth() As String
@@ -1018,8 +1029,8 @@ Partial Public Class UserConn
     End Sub
     ''' <summary>
     ''' Builds "&lt;server&gt;~&lt;date&gt;_&lt;time&gt;.odwt" from the current culture's short date
-    ''' and time. Commas, colons and the letters d and y are removed, and spaces become "_". A
-    ''' backslash in the server name, as in SRV\INST, becomes "-", giving "SRV-INST~...".
+    ''' and time. Commas, colons and the letters d and y are removed, slashes become "-" and spaces
+    ''' "_". A backslash in the server name, as in SRV\INST, becomes "-", giving "SRV-INST~...".
     ''' </summary>
     Private Shared Function GenerateFileDateName(ByVal TitlePath As String) As String
         Try
@@ -1027,6 +1038,7 @@ Partial Public Class UserConn
             fName = Replace(fName, ":", "")
             fName = Replace(fName, "d", "")
             fName = Replace(fName, "y", "")
+            fName = Replace(fName, "/", "-")
             fName = Replace(fName, " ", "_")
             Return Replace(TitlePath, "\", "-") & "~" & fName & ".odwt"
         Catch ex As Exception
@@ -1089,9 +1101,10 @@ Partial Public Class UserConn
                         ' The wait time is the text after the first backslash in column 2, cut to
                         ' four characters. "AWAITING COMMAND\12.5" gives 12.5, and a wait of 12345
                         ' is read as 1234. With no backslash InStr returns 0, so the first four
-                        ' characters of the cell are parsed instead. If they are not numeric, CDbl
-                        ' throws and the remaining rows wait for the next tick.
-                        SPIDWaitTime = CDbl(Mid(ucGrid(2, RowItem.Index).Value.ToString(), SPIDBlockeeIndex + 1, 4))
+                        ' characters of the cell are parsed instead. If they are not numeric, the
+                        ' parse throws and the remaining rows wait for the next tick. The server
+                        ' writes the wait with a "." whatever the culture here.
+                        SPIDWaitTime = Double.Parse(Mid(ucGrid(2, RowItem.Index).Value.ToString(), SPIDBlockeeIndex + 1, 4), CultureInfo.InvariantCulture)
                         If SPIDBlockee <= 0 Then
                             SPIDBlockeeSQL = "UnKnown"
                         Else
@@ -1367,6 +1380,7 @@ Partial Public Class UserConn
             End If
             If My.Settings.writeWTinfo Then
                 blnWriteBlockingInfo = True
+                blnFirstLoad = False
                 WT_FileName = GenerateFileDateName(sServer.ToString())
                 iCount = 0
             Else

@@ -489,7 +489,7 @@ Partial Class frmOptions
 		'
 		'frmOptions
 		'
-		Me.AcceptButton = Me.btnClose
+		Me.AcceptButton = Me.btnSave
 		Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
 		Me.ClientSize = New System.Drawing.Size(694, 431)
 		Me.Controls.Add(Me.Button1)

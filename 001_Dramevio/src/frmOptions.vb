@@ -231,10 +231,9 @@ Public Class frmOptions
 
 			DataGrid1.RowHeaderWidth = 0
 
-			ColStyleWord.Dispose()
+			' The grid keeps using the table style and its columns, so they are not disposed here.
 			ColStyleWord = Nothing
 
-			myGridTableStyle.Dispose()
 			myGridTableStyle = Nothing
 		Catch ex As System.ApplicationException
 			If Err.Number <> 0 Then mxErrorHandler.ErrHandler(Err.Number, ex.Message, System.Reflection.MethodBase.GetCurrentMethod.Name.ToString)
@@ -343,7 +342,7 @@ Public Class frmOptions
 					If IsNumeric(Replace(Me.txtUserActivity.Text, ",", ".")) Then
 						' The accepted range is 1 to 100 inclusive, after rounding. For example,
 						' "99.6" becomes 100 and passes, while "100.6" becomes 101 and fails.
-						If CInt(Me.txtUserActivity.Text) > 100 OrElse CInt(Me.txtUserActivity.Text) <= 0 Then
+						If CInt(Replace(Me.txtUserActivity.Text, ",", ".")) > 100 OrElse CInt(Replace(Me.txtUserActivity.Text, ",", ".")) <= 0 Then
 							MsgBox("User Activity Threshold value needs to be between 1 and 100", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, Common.mInfoMessageTitle)
 							Return False
 						End If
@@ -387,7 +386,7 @@ Public Class frmOptions
 
 				If Me.chkOverAll.CheckState = CheckState.Checked Then
 					If IsNumeric(Replace(Me.txtWorkLoad.Text, ",", ".")) Then
-						If CInt(Me.txtWorkLoad.Text) > 100 OrElse CInt(Me.txtWorkLoad.Text) <= 0 Then
+						If CInt(Replace(Me.txtWorkLoad.Text, ",", ".")) > 100 OrElse CInt(Replace(Me.txtWorkLoad.Text, ",", ".")) <= 0 Then
 							MsgBox("WorkLoad Threshold value needs to be between 1 and 100", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, Common.mInfoMessageTitle)
 							Return False
 						End If
@@ -679,7 +678,7 @@ Public Class frmOptions
 			Myresult = MyNewVal Like MyPattern
 			' The warning below 1.0 is advisory only. Saving is stopped only when the
 			' ValidThreshold pattern does not match.
-			If CType(MyNewVal, Decimal) < 1.0 Then
+			If IsNumeric(MyNewVal) AndAlso CType(MyNewVal, Decimal) < 1.0 Then
 				MsgBox("A value less than 1.0 second can affect performance", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Performance Warning!")
 			End If
 			If Not Myresult Then
@@ -704,9 +703,9 @@ Public Class frmOptions
 	Private Sub btnBioPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBioPath.Click
 		Try
 			Dim fold As New FolderBrowserDialog()
+			fold.ShowNewFolderButton = True
+			fold.Description = "Select a folder to save this report. Remember files are overwritten if they have the same name."
 			If fold.ShowDialog() = DialogResult.OK Then
-				fold.ShowNewFolderButton = True
-				fold.Description = "Select a folder to save this report. Remember files are overwritten if they have the same name."
 				' The selected path is trimmed at both ends before it is shown.
 				Me.txtBioPath.Text = LTrim(RTrim(fold.SelectedPath))
 				fold.Dispose()

@@ -86,9 +86,12 @@ Public Class frmScriptOptions
                 mScriptObj.xOneDrops = False
             End If
             ' Settings are written only when "Save Settings" is checked. Otherwise the choices
-            ' apply to this run only.
+            ' apply to this run only, and saved ones no longer load.
             If chkDefault.CheckState = CheckState.Checked Then
                 SaveOptions()
+            Else
+                My.Settings.scDefault = False
+                My.Settings.Save()
             End If
             ' The dialog closes only on valid input. After a validation message it stays open with
             ' its values unchanged.

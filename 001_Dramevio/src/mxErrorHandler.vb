@@ -105,7 +105,8 @@ Module mxErrorHandler
                 My.Computer.FileSystem.WriteAllText(Common.sAppPAth & "\ErrorLog.txt", s, True)
             End If
         Catch ex As Exception
-            If Err.Number <> 0 Then ErrHandler(Err.Number, ex.Message, System.Reflection.MethodBase.GetCurrentMethod().Name.ToString)
+            ' Shown, not passed to ErrHandler, whose logging would fail again without end.
+            If Err.Number <> 0 Then MsgBox("ErrNum:" & Err.Number & vbCrLf & "Description:" & ex.Message, MsgBoxStyle.Exclamation, "Error in:" & System.Reflection.MethodBase.GetCurrentMethod().Name.ToString)
         End Try
     End Sub
 End Module

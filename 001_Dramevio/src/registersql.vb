@@ -376,7 +376,6 @@ Reentry:
                     End If
 
                     ErrCode = 1899
-                    Exit Sub
                 End If
 
             Else
@@ -444,7 +443,7 @@ Reentry:
                 nt = False
                 txtServer.Text = ""
                 txtUID.Text = ""
-                sPWDX = txtPassword.Text
+                txtPassword.Text = ""
                 chkWinAuth.CheckState = CheckState.Unchecked
                 ErrCode = 0
                 Exit Sub
@@ -503,10 +502,6 @@ Reentry:
                 Case 7
                     Cursor.Current = Cursors.Default
                     MsgBox("This version of SQL SPY is designed for SQL Server 2000 and above. Most features will work with SQL Server 7 SP3.", MsgBoxStyle.Exclamation, "Version Response")
-                    sSRX = String.Empty
-                    sUIDx = String.Empty
-                    sPWDX = String.Empty
-                    chkWinAuth.CheckState = CheckState.Unchecked
                     ErrCode = 0
                     '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                 Case 8

@@ -146,6 +146,27 @@ Public Class BioTests
         End Try
     End Sub
 
+    ''' <summary>Save Settings: the choices come back at the next opening until it is unchecked.</summary>
+    <Fact>
+    Public Sub Script_options_come_back_until_save_settings_is_unchecked()
+        Ui.WatchDialogs()
+        BioDialogs.Watch()
+        Dim folder As String = BioDialogs.NewFolder()
+        Dim saved As Boolean = False
+        BioDialogs.ScriptOptions = Sub(o)
+                                       o.txtSavePath.Text = folder
+                                       o.chkOneFile.Checked = True
+                                       o.chkDefault.Checked = True
+                                   End Sub
+        Call New frmScriptOptions().ShowDialog()
+        BioDialogs.ScriptOptions = Sub(o) o.chkDefault.Checked = False
+        Call New frmScriptOptions().ShowDialog()
+        BioDialogs.ScriptOptions = Sub(o) saved = o.chkDefault.Checked OrElse o.txtSavePath.Text.Length > 0
+        Call New frmScriptOptions().ShowDialog()
+        Assert.False(saved)
+        BioDialogs.RemoveFolders()
+    End Sub
+
     <Fact>
     Public Sub Dependencies_report_lists_children_of_a_table_and_parents_of_a_procedure()
         Ui.WatchDialogs()

@@ -23,11 +23,17 @@ Public Class ConnectTests
     End Sub
 
     <Fact>
-    Public Sub A_SQL_Server_2000_seed_is_recorded_as_version_8()
+    Public Sub SQL_Server_2000_and_7_seeds_are_recorded_as_versions_8_and_7()
         Ui.WatchDialogs()
         Dim server As String = StandIn.Start(8)
         StandIn.Register(server)
         Assert.Contains(server & "~8^", Dramevio.My.MySettings.Default.svrversion)
+        ' SQL Server 7 is saved after a warning.
+        server = StandIn.Start(7)
+        StandIn.Register(server)
+        Assert.True(Ui.Said("Most features will work with SQL Server 7"), String.Join("|", Ui.Messages))
+        Assert.Contains(server & "~7^", Dramevio.My.MySettings.Default.svrversion)
+        Assert.Equal(StandIn.Password, Common.ReadPasswordInfo(server))
     End Sub
 
     <Fact>

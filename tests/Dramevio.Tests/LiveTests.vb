@@ -104,6 +104,27 @@ Public Class LiveTests
             Dim page As String = File.ReadAllText(Outside.Opened()(opened).Split(ControlChars.Tab)(2))
             Assert.Contains(">SalesWeb<", page)
             Assert.Contains(">LAZY WRITER\0.0<", page)
+
+            ' Wait-time logging (its button's click; Load leaves the button disabled) under fr-FR, whose
+            ' short date has slashes and decimal comma: session 53, blocked 41 s, is logged, and
+            ' switching it off hands the log to the report, opened in the browser.
+            Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
+            Try
+                Ui.Messages.Clear()
+                uc.tbThreshold.Checked = True
+                Invoke(uc, "tbThreshold_Click", uc.tbThreshold, EventArgs.Empty)
+                Dim log As String = Path.Combine(Common.sAppPAth, "XMLHold", CStr(Member(uc, "WT_FileName")))
+                Assert.True(Ui.PumpUntil(Function() File.Exists(log), 6000), "no log " & log & " " & String.Join("|", Ui.Messages))
+                Assert.Contains("(*>7)52(*>7)SELECT * FROM dbo.vCustomerOrders WHERE CustomerID = 12(*>7)53(*>7)", File.ReadAllText(log))
+                Assert.True(Ui.Messages.Count = 0, String.Join("|", Ui.Messages))
+                opened = Outside.Opened().Length
+                uc.tbThreshold.Checked = False
+                Invoke(uc, "tbThreshold_Click", uc.tbThreshold, EventArgs.Empty)
+                Assert.True(Ui.PumpUntil(Function() Outside.Opened().Length > opened, 15000), "the wait-time report was not opened")
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
         Finally
             uc.Close()
         End Try
@@ -156,16 +177,24 @@ Public Class LiveTests
             Dim row As DataGridViewRow = uc.ucGrid.Rows(4)
             Assert.Equal(54, CInt(row.Cells(0).Value))
 
-            ' Double-click on session 54: the Resource Usage Cost page, opened in the browser.
+            ' Double-click on session 54: the Resource Usage Cost page, opened in the browser, for a
+            ' user whose decimal separator is a comma (de-DE).
             uc.ucGrid.CurrentCell = row.Cells(0)
             Dim opened As Integer = Outside.Opened().Length
-            GetType(Control).GetMethod("OnDoubleClick", Flags).Invoke(uc.ucGrid, New Object() {EventArgs.Empty})
-            Assert.True(Ui.PumpUntil(Function() Outside.Opened().Length > opened, 15000), "the report was not opened: " & String.Join("|", Ui.Messages))
+            Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Try
+                GetType(Control).GetMethod("OnDoubleClick", Flags).Invoke(uc.ucGrid, New Object() {EventArgs.Empty})
+                Assert.True(Ui.PumpUntil(Function() Outside.Opened().Length > opened, 15000), "the report was not opened: " & String.Join("|", Ui.Messages))
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
             Dim text As String = Regex.Replace(File.ReadAllText(Outside.Opened()(opened).Split(ControlChars.Tab)(2)), "<[^>]*>", " ")
             Assert.Contains("Resource Usage Cost", text)
             Assert.Contains("SPID:54", text)
             Assert.Contains("Login:monitor", text)
             Assert.Contains("Database:HRDB", text)
+            Assert.Contains("Memory Usage in mb: 1.64 ", text)
             Assert.Contains("SELECT e.LastName, d.Name FROM dbo.Employees e JOIN dbo.Departments d ON d.DeptID = e.DeptID ORDER BY e.LastName", text)
 
             ' Right-click menu Terminate on the selected row (the menu's own handler, as the menu runs it).

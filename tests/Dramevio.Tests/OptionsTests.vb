@@ -19,6 +19,11 @@ Public Class OptionsTests
         frm.txtDriveSpace.Text = "750"
         frm.txtSendTo.Text = "oncall@example.com"
         frm.txtBlockThreshold.Text = "3"
+        ' Percentages as a user whose decimal separator is a comma types them (Options works in en-US).
+        frm.chkUserActivity.Checked = True
+        frm.txtUserActivity.Text = "50,5"
+        frm.chkOverAll.Checked = True
+        frm.txtWorkLoad.Text = "75,5"
         Dim words As DataTable = CType(frm.DataGrid1.DataSource, DataTable)
         words.Rows(0)("Word") = "DROP"
         words.Rows.Add("xp_cmdshell", False)
@@ -42,10 +47,17 @@ Public Class OptionsTests
         Assert.True(again.chkActivateEmail.Checked)
         Assert.True(again.chkDriveSpace.Checked)
         Assert.Equal("oncall@example.com", again.txtSendTo.Text)
+        Assert.Equal("50", again.txtUserActivity.Text)
+        Assert.Equal("76", again.txtWorkLoad.Text)
         Dim back As DataTable = CType(again.DataGrid1.DataSource, DataTable)
         Assert.Equal({True, False, True}, back.Rows.Cast(Of DataRow)().Select(Function(r) CBool(r("Exact Match"))).ToArray())
         ' The first row's tick is drawn as the third's (rows of the same colour).
         Assert.Equal(CellPixels(again.DataGrid1, 2), CellPixels(again.DataGrid1, 0))
+        ' Enter saves an edited value.
+        again.txtDriveSpace.Text = "800"
+        GetType(Form).GetMethod("ProcessDialogKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(again, New Object() {Keys.Enter})
+        Ui.Pump(300)
+        Assert.Equal(800, Dramevio.My.MySettings.Default.thDriveSpace)
         again.Close()
     End Sub
 
