@@ -83,9 +83,11 @@ Module Common
                 Dim arr() As String = Split(My.Settings.svrversion, "^")
                 Dim mStr As String = String.Empty
                 If arr.GetUpperBound(0) > 0 Then
+                    ' Pieces are compared and kept in their stored form ending in "^", as
+                    ' SaveSQLVersionInfo writes them and DoesItemExist finds them.
                     For Each xItem As String In arr
-                        If String.Compare(item, xItem, True) <> 0 Then
-                            mStr = mStr + xItem
+                        If xItem.Length > 0 AndAlso String.Compare(item, xItem + "^", True) <> 0 Then
+                            mStr = mStr + xItem + "^"
                         End If
                     Next
                 End If
@@ -244,7 +246,7 @@ Module Common
         Dim mStr As New Text.StringBuilder
         Dim rnt As String = String.Empty
         Dim mBeReport As New Text.StringBuilder
-        Dim frmS As frmStatus
+        Dim frmS As frmStatus = Nothing
         ' The old report is deleted first, so opening in Append mode starts an empty file.
         If IO.File.Exists(sAppPAth + My.Settings.tempfolderpath + "\" + sTitle) = True Then Kill(sAppPAth + My.Settings.tempfolderpath + "\" + sTitle)
         Dim fsb As New FileStream(sAppPAth + My.Settings.tempfolderpath + "/" + sTitle, FileMode.Append)
@@ -399,6 +401,16 @@ Module Common
             If Err.Number <> 0 Then Call ErrHandler(Err.Number, sx.Message, System.Reflection.MethodBase.GetCurrentMethod().Name.ToString)
         Catch ex As Exception
             If Err.Number <> 0 Then Call ErrHandler(Err.Number, ex.Message, System.Reflection.MethodBase.GetCurrentMethod().Name.ToString)
+        Finally
+            ' A failure inside the loop still releases the report file, the connection and the
+            ' status form.
+            strmw.Close()
+            fsb.Close()
+            If Not smoSQLServer Is Nothing Then
+                smoSQLConn.Disconnect()
+                smoSQLServer = Nothing
+            End If
+            If Not frmS Is Nothing Then frmS.Close()
         End Try
     End Sub
     'Get assembly version of exe
@@ -595,6 +607,7 @@ Module Common
         Dim sLine As ArrayList
         Dim new_str As Integer
         Dim sTxt As String
+        Dim strmw As StreamWriter = Nothing
         If ds Is Nothing Then
             MsgBox("Common.WriteDataSetToFile - ds is Nothing", MsgBoxStyle.Exclamation, "Param is Nothing")
             Exit Sub
@@ -649,7 +662,7 @@ Module Common
                 sTxt = ""
                 ' The file is opened for append, so each export adds rows after those already
                 ' there, and ReadDs3file reads them all.
-                Dim strmw As New StreamWriter(sAppPAth + My.Settings.ds3FilePath, True)
+                strmw = New StreamWriter(sAppPAth + My.Settings.ds3FilePath, True)
                 For new_str = 0 To CInt(sLine.Count - 1)
                     ' Carriage returns and line feeds inside field values are removed so each row
                     ' stays on one line, since ReadDs3file reads one row per ReadLine.
@@ -671,12 +684,15 @@ Module Common
             If Err.Number <> 0 Then
                 Call ErrHandler(Err.Number, ex.Message, System.Reflection.MethodBase.GetCurrentMethod().Name.ToString)
             End If
+        Finally
+            If Not strmw Is Nothing Then strmw.Close()
         End Try
     End Sub
     'Read the Ds3file and Build the HTML report
     Friend Sub ReadDs3file()
         Dim strDelim As String = String.Empty
         Dim ds3 As DataSet
+        Dim srr As StreamReader = Nothing
         Try
             If File.Exists(sAppPAth + My.Settings.xSchema) = True Then
                 Dim srSchema As New System.IO.StreamReader(sAppPAth + My.Settings.xSchema)
@@ -720,14 +736,14 @@ Module Common
                 ' An empty row always comes first, ahead of the file's rows.
                 Dim row0 As DataRow = dt3.NewRow()
                 dt3.Rows.Add(row0)
-                Dim srr As New StreamReader(sAppPAth + My.Settings.ds3FilePath.ToString)
+                srr = New StreamReader(sAppPAth + My.Settings.ds3FilePath.ToString)
                 Dim str As String = String.Empty
                 Do
                     str = srr.ReadLine()
                     If Not str Is Nothing Then
                         ' A line with more than twelve fields makes Rows.Add throw, which ends the
-                        ' whole read in the handler below. Shorter lines fill the leading columns
-                        ' and leave the rest null.
+                        ' whole read in the handler below, where the file is closed. Shorter lines
+                        ' fill the leading columns and leave the rest null.
                         dt3.Rows.Add(Split(Replace(str, """", ""), strDelim))
                     End If
                 Loop While Not str Is Nothing
@@ -745,6 +761,7 @@ Module Common
             End If
         Catch ex As Exception
             If Err.Number <> 0 Then Call ErrHandler(Err.Number, ex.Message, System.Reflection.MethodBase.GetCurrentMethod().Name.ToString)
+            If Not srr Is Nothing Then srr.Close()
         End Try
     End Sub
     'Decrypt the Password

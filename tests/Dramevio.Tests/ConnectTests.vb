@@ -9,6 +9,10 @@ Public Class ConnectTests
         StandIn.Register(server)
         Assert.Empty(Ui.Messages)
         Assert.Contains(server & "~9^", Dramevio.My.MySettings.Default.svrversion)
+        ' Removing another server from the list (registersql's Remove) keeps this entry whole.
+        Common.RemoveSQLVersionInfo("127.0.0.1,1~0^")
+        Assert.Contains(server & "~9^", Dramevio.My.MySettings.Default.svrversion)
+        Assert.True(Common.Is2005(server))
         Assert.Contains(server, File.ReadAllText(Common.sAppPAth & Dramevio.My.MySettings.Default.odregfilepath))
         Assert.Equal(StandIn.Password, Common.ReadPasswordInfo(server))
     End Sub
