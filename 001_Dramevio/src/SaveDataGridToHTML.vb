@@ -40,6 +40,8 @@ Module SaveDataGridToHTML
 
         If fn = Nothing Then MsgBox("Input Param is Null " & System.Reflection.MethodBase.GetCurrentMethod().Name.ToString(), MsgBoxStyle.Exclamation, "Null Value")
         If reportname = Nothing Then MsgBox("Input Param is Null " & System.Reflection.MethodBase.GetCurrentMethod().Name.ToString(), MsgBoxStyle.Exclamation, "Null Value")
+        Dim fs As IO.FileStream = Nothing
+        Dim sWriter As IO.StreamWriter = Nothing
         Try
 
             ' Colons are stripped because a Windows file name cannot contain them. For example,
@@ -48,8 +50,8 @@ Module SaveDataGridToHTML
             fn = Replace(fn, ":", "")
 
             ' FileMode.Create overwrites any earlier report with the same name in the temp folder.
-            Dim fs As New IO.FileStream(sAppPAth & My.Settings.tempfolderpath & "\" & fn, FileMode.Create)
-            Dim sWriter As New IO.StreamWriter(fs)
+            fs = New IO.FileStream(sAppPAth & My.Settings.tempfolderpath & "\" & fn, FileMode.Create)
+            sWriter = New IO.StreamWriter(fs)
             sWriter.AutoFlush = True
 
             ' If building the report fails, SavedHtmlReportNew returns String.Empty. The file is
@@ -81,6 +83,10 @@ Module SaveDataGridToHTML
 
             If Err.Number <> 0 Then mxErrorHandler.ErrHandler(Err.Number, generalexc.Message, System.Reflection.MethodBase.GetCurrentMethod().Name.ToString())
 
+        Finally
+            ' A failed write still releases the file.
+            If Not sWriter Is Nothing Then sWriter.Close()
+            If Not fs Is Nothing Then fs.Close()
         End Try
     End Sub
 
@@ -89,13 +95,15 @@ Module SaveDataGridToHTML
 
         If fn = Nothing Then MsgBox("Input Param is Null " & System.Reflection.MethodBase.GetCurrentMethod().Name.ToString(), MsgBoxStyle.Exclamation, "Null Value")
         If reportname = Nothing Then MsgBox("Input Param is Null " & System.Reflection.MethodBase.GetCurrentMethod().Name.ToString(), MsgBoxStyle.Exclamation, "Null Value")
+        Dim fs As IO.FileStream = Nothing
+        Dim sWriter As IO.StreamWriter = Nothing
         Try
 
             fn = Replace(fn, ":", "")
 
             ' FileMode.Create overwrites any earlier report with the same name in the temp folder.
-            Dim fs As New IO.FileStream(sAppPAth & My.Settings.tempfolderpath & "\" & fn, FileMode.Create)
-            Dim sWriter As New IO.StreamWriter(fs)
+            fs = New IO.FileStream(sAppPAth & My.Settings.tempfolderpath & "\" & fn, FileMode.Create)
+            sWriter = New IO.StreamWriter(fs)
             sWriter.AutoFlush = True
 
             sWriter.Write(SavedHtmlReportNew(reportname, dt))
@@ -123,6 +131,10 @@ Module SaveDataGridToHTML
 
             If Err.Number <> 0 Then mxErrorHandler.ErrHandler(Err.Number, generalexc.Message, System.Reflection.MethodBase.GetCurrentMethod().Name.ToString())
 
+        Finally
+            ' A failed write still releases the file.
+            If Not sWriter Is Nothing Then sWriter.Close()
+            If Not fs Is Nothing Then fs.Close()
         End Try
     End Sub
 
@@ -131,13 +143,15 @@ Module SaveDataGridToHTML
 
         If fn = Nothing Then MsgBox("Input Param is Null " & System.Reflection.MethodBase.GetCurrentMethod().Name.ToString(), MsgBoxStyle.Exclamation, "Null Value")
         If reportname = Nothing Then MsgBox("Input Param is Null " & System.Reflection.MethodBase.GetCurrentMethod().Name.ToString(), MsgBoxStyle.Exclamation, "Null Value")
+        Dim fs As IO.FileStream = Nothing
+        Dim sWriter As IO.StreamWriter = Nothing
         Try
 
             fn = Replace(fn, ":", "")
 
             ' FileMode.Create overwrites any earlier report with the same name in the temp folder.
-            Dim fs As New IO.FileStream(sAppPAth & My.Settings.tempfolderpath & "\" & fn, FileMode.Create)
-            Dim sWriter As New IO.StreamWriter(fs)
+            fs = New IO.FileStream(sAppPAth & My.Settings.tempfolderpath & "\" & fn, FileMode.Create)
+            sWriter = New IO.StreamWriter(fs)
             sWriter.AutoFlush = True
 
             sWriter.Write(SavedHtmlReportNew(reportname, ds))
@@ -165,6 +179,10 @@ Module SaveDataGridToHTML
 
             If Err.Number <> 0 Then mxErrorHandler.ErrHandler(Err.Number, generalexc.Message, System.Reflection.MethodBase.GetCurrentMethod().Name.ToString())
 
+        Finally
+            ' A failed write still releases the file.
+            If Not sWriter Is Nothing Then sWriter.Close()
+            If Not fs Is Nothing Then fs.Close()
         End Try
     End Sub
 
@@ -193,6 +211,7 @@ Module SaveDataGridToHTML
             ' Appends straight into sBuilder. Its return value is the whole document so far, not
             ' just the table.
             SavedHtmlTableNew(dg)
+            sBuilder.Append("</table>")
 
             sBuilder.Append("</body>")
             sBuilder.Append("</html>")
@@ -225,6 +244,7 @@ Module SaveDataGridToHTML
             sBuilder.Append("</font></font></p>")
 
             SavedHtmlTableNew(dt)
+            sBuilder.Append("</table>")
 
             sBuilder.Append("</body>")
             sBuilder.Append("</html>")
@@ -259,6 +279,7 @@ Module SaveDataGridToHTML
             sBuilder.Append("</font></font></p>")
 
             SavedHtmlTableNew(ds)
+            sBuilder.Append("</table>")
 
             sBuilder.Append("</body>")
             sBuilder.Append("</html>")
