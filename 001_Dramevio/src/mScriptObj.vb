@@ -553,9 +553,10 @@ Friend Module mScriptObj
 
     Friend Function AlterViewScript(ByVal db As String, ByVal vw As String, ByVal ObjOwner As String) As String
 
+        Dim sqlserver As SQLDMO.SQLServer = Nothing
         Try
 
-            Dim sqlserver As New SQLDMO.SQLServer
+            sqlserver = New SQLDMO.SQLServer
             If nt = False Then
                 sqlserver.LoginSecure = False
                 sqlserver.Connect(sSRX, sUIDx, sPWDX)
@@ -579,15 +580,18 @@ Friend Module mScriptObj
                 Call mxErrorHandler.ErrHandler(Err.Number, ex.Message, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
             End If
             Return String.Empty
+        Finally
+            If Not sqlserver Is Nothing Then sqlserver.Close()
         End Try
     End Function
 
     Friend Function AlterProcsScript(ByVal db As String, ByVal sp As String, ByVal ObjOwner As String) As String
 
 
+        Dim sqlserver As SQLDMO.SQLServer = Nothing
         Try
 
-            Dim sqlserver As New SQLDMO.SQLServer
+            sqlserver = New SQLDMO.SQLServer
             If nt = False Then
                 sqlserver.LoginSecure = False
                 sqlserver.Connect(sSRX, sUIDx, sPWDX)
@@ -610,6 +614,8 @@ Friend Module mScriptObj
                 Call mxErrorHandler.ErrHandler(Err.Number, ex.Message, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
             End If
             Return String.Empty
+        Finally
+            If Not sqlserver Is Nothing Then sqlserver.Close()
         End Try
     End Function
 
@@ -620,9 +626,10 @@ Friend Module mScriptObj
     Friend Function AlterRealDefaultsScript(ByVal db As String, ByVal tbl As String, ByVal col As String, ByVal ObjOwner As String) As String
 
 
+        Dim sqlserver As SQLDMO.SQLServer = Nothing
         Try
 
-            Dim sqlserver As New SQLDMO.SQLServer
+            sqlserver = New SQLDMO.SQLServer
             If nt = False Then
                 sqlserver.LoginSecure = False
                 sqlserver.Connect(sSRX, sUIDx, sPWDX)
@@ -645,6 +652,8 @@ Friend Module mScriptObj
                 Call mxErrorHandler.ErrHandler(Err.Number, ex.Message, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
             End If
             Return String.Empty
+        Finally
+            If Not sqlserver Is Nothing Then sqlserver.Close()
         End Try
     End Function
     
@@ -656,9 +665,10 @@ Friend Module mScriptObj
     Friend Function AlterDefaultsScript(ByVal db As String, ByVal tbl As String, ByVal col As String, ByVal ObjOwner As String) As String
 
 
+        Dim sqlserver As SQLDMO.SQLServer = Nothing
         Try
 
-            Dim sqlserver As New SQLDMO.SQLServer
+            sqlserver = New SQLDMO.SQLServer
             If nt = False Then
                 sqlserver.LoginSecure = False
                 sqlserver.Connect(sSRX, sUIDx, sPWDX)
@@ -684,14 +694,17 @@ Friend Module mScriptObj
                 Return (AlterRealDefaultsScript(db, tbl, col, ObjOwner))
             End If
             Return String.Empty
+        Finally
+            If Not sqlserver Is Nothing Then sqlserver.Close()
         End Try
     End Function
 
     Friend Function AlterRuleScript(ByVal db As String, ByVal rl As String, ByVal ObjOwner As String) As String
 
+        Dim sqlserver As SQLDMO.SQLServer = Nothing
         Try
 
-            Dim sqlserver As New SQLDMO.SQLServer
+            sqlserver = New SQLDMO.SQLServer
             If nt = False Then
                 sqlserver.LoginSecure = False
                 sqlserver.Connect(sSRX, sUIDx, sPWDX)
@@ -714,15 +727,18 @@ Friend Module mScriptObj
                 Call mxErrorHandler.ErrHandler(Err.Number, ex.Message, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
             End If
             Return String.Empty
+        Finally
+            If Not sqlserver Is Nothing Then sqlserver.Close()
         End Try
     End Function
     
     Friend Function AlterChecksScript(ByVal db As String, ByVal tbl As String, ByVal chks As String, ByVal ObjOwner As String) As String
 
 
+        Dim sqlserver As SQLDMO.SQLServer = Nothing
         Try
 
-            Dim sqlserver As New SQLDMO.SQLServer
+            sqlserver = New SQLDMO.SQLServer
             If nt = False Then
                 sqlserver.LoginSecure = False
                 sqlserver.Connect(sSRX, sUIDx, sPWDX)
@@ -746,14 +762,17 @@ Friend Module mScriptObj
                 Call mxErrorHandler.ErrHandler(Err.Number, ex.Message, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
             End If
             Return String.Empty
+        Finally
+            If Not sqlserver Is Nothing Then sqlserver.Close()
         End Try
     End Function
 
     Friend Function AlterKeysScript(ByVal db As String, ByVal tbl As String, ByVal key As String, ByVal ObjOwner As String) As String
 
+        Dim sqlserver As SQLDMO.SQLServer = Nothing
         Try
 
-            Dim sqlserver As New SQLDMO.SQLServer
+            sqlserver = New SQLDMO.SQLServer
             If nt = False Then
                 sqlserver.LoginSecure = False
                 sqlserver.Connect(sSRX, sUIDx, sPWDX)
@@ -777,6 +796,8 @@ Friend Module mScriptObj
                 Call mxErrorHandler.ErrHandler(Err.Number, ex.Message, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
             End If
             Return String.Empty
+        Finally
+            If Not sqlserver Is Nothing Then sqlserver.Close()
         End Try
 
     End Function
@@ -784,9 +805,10 @@ Friend Module mScriptObj
     Friend Function AlterUDFScript(ByVal db As String, ByVal udf As String, ByVal ObjOwner As String) As String
 
 
+        Dim sqlserver As SQLDMO.SQLServer = Nothing
         Try
 
-            Dim sqlserver As New SQLDMO.SQLServer
+            sqlserver = New SQLDMO.SQLServer
             If nt = False Then
                 sqlserver.LoginSecure = False
                 sqlserver.Connect(sSRX, sUIDx, sPWDX)
@@ -811,6 +833,8 @@ Friend Module mScriptObj
                 Call mxErrorHandler.ErrHandler(Err.Number, ex.Message, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
             End If
             Return String.Empty
+        Finally
+            If Not sqlserver Is Nothing Then sqlserver.Close()
         End Try
     End Function
 
@@ -819,9 +843,10 @@ Friend Module mScriptObj
     ''' itself.
     ''' </summary>
     Friend Function AlterIndexScript(ByVal db As String, ByVal tbl As String, ByVal ObjOwner As String) As String
+        Dim sqlserver As SQLDMO.SQLServer = Nothing
         Try
 
-            Dim sqlserver As New SQLDMO.SQLServer
+            sqlserver = New SQLDMO.SQLServer
             If nt = False Then
                 sqlserver.LoginSecure = False
                 sqlserver.Connect(sSRX, sUIDx, sPWDX)
@@ -846,6 +871,8 @@ Friend Module mScriptObj
                 Call mxErrorHandler.ErrHandler(Err.Number, ex.Message, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
             End If
             Return String.Empty
+        Finally
+            If Not sqlserver Is Nothing Then sqlserver.Close()
         End Try
     End Function
 
@@ -1088,8 +1115,8 @@ Friend Module mScriptObj
     ''' <param name="Appned">Appends to the file</param>
     Friend Sub WriteScripts(ByVal str As String, ByVal path As String, ByVal FileName As String, ByVal Appned As Boolean)
 
+        Dim sw As StreamWriter = Nothing
         Try
-            Dim sw As StreamWriter = Nothing
             ' UnicodeEncoding() is UTF-16 little-endian. StreamWriter writes its byte-order mark
             ' only at the start of an empty file, so appending does not add a second mark.
             If Uni8 Is Nothing Then
@@ -1134,6 +1161,8 @@ Friend Module mScriptObj
             If Err.Number <> 0 Then
                 Call mxErrorHandler.ErrHandler(Err.Number, ex.Message, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
             End If
+        Finally
+            If Not sw Is Nothing Then sw.Close()
         End Try
     End Sub
 
@@ -1143,6 +1172,7 @@ Friend Module mScriptObj
     Friend Sub WriteScripts2SepFolders(ByVal str As String, ByVal path As String, ByVal FileName As String, ByVal ObjType As String)
         ' Only IOException is handled here. Other exceptions, such as UnauthorizedAccessException,
         ' reach the caller.
+        Dim sw As StreamWriter = Nothing
         Try
 
 
@@ -1189,7 +1219,6 @@ Friend Module mScriptObj
                 Uni8 = New UnicodeEncoding()
             End If
 
-            Dim sw As StreamWriter
             ' The non-Unicode branch uses Encoding.Default, the system ANSI code page, not the
             ' ASCII encoding WriteScripts uses. The file is always overwritten.
             If xUNICODE = True Then
@@ -1207,6 +1236,7 @@ Friend Module mScriptObj
             If Err.Number <> 0 Then
                 Call mxErrorHandler.ErrHandler(Err.Number, ex2.Message, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
             End If
+            If Not sw Is Nothing Then sw.Close()
         End Try
     End Sub
 
