@@ -14,9 +14,10 @@ Module mHTML
     ''' primary and foreign keys for each table, then opens it in the browser.
     ''' </summary>
     Friend Sub RunTableDetail(ByVal sTitle As String, ByVal db As String)
+        Dim fs As FileStream = Nothing
+        Dim srfp As StreamWriter = Nothing
+        Dim fStat As frmStatus = Nothing
         Try
-            Dim fs As FileStream
-            Dim srfp As StreamWriter
             Dim sHTML As StringBuilder
             Dim dsIndexWhereT2C As DataSet
             Dim dsTableSize As DataSet
@@ -93,7 +94,7 @@ Module mHTML
             Dim numTables As Integer = dtTables.Rows.Count
             Dim t As Integer = 0
 
-            Dim fStat As New frmStatus(numTables)
+            fStat = New frmStatus(numTables)
 
             fStat.Show()
             Application.DoEvents()
@@ -115,7 +116,8 @@ Module mHTML
                 strDataSpace = LTrim(RTrim(ro("Data Space Used")))
                 strIndexSpace = LTrim(RTrim(ro("Index Space Used")))
                 strTotalSpace = LTrim(RTrim(ro("Total Size")))
-                strPercent = LTrim(RTrim(ro("Percent of Database")))
+                ' NULL (empty here) when no table of the database holds any data yet.
+                strPercent = LTrim(RTrim(ro("Percent of Database").ToString))
 
                 '/* TABLE INFO-------------------------------------------------*/
                 sb.Append("<table width=90% border=1 cellpadding=0 cellspacing=0 bordercolor=#000000>")
@@ -288,6 +290,10 @@ Module mHTML
 
         Catch ex As Exception
             If Not Err.Number = 0 Then ErrHandler(Err.Number, ex.Message, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
+            ' A failed query or read still releases the file and closes the status form.
+            If Not srfp Is Nothing Then srfp.Close()
+            If Not fs Is Nothing Then fs.Close()
+            If Not fStat Is Nothing Then fStat.Close()
         End Try
     End Sub
 
@@ -375,9 +381,11 @@ Module mHTML
                 sHTML.Append("<tr>")
                 For Each r In UCds.Tables(0).Rows
                     ' The flag is cleared so the next report does not stop at once. Leaving here
-                    ' skips the closing tags, the disposal of UCds and the browser launch.
+                    ' skips the closing tags, the disposal of UCds and the browser launch; the
+                    ' status form is closed.
                     If blnCancel Then
                         blnCancel = False
+                        statusF.Close()
                         MessageBox.Show("Process Cancelled!", "Status Message", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Exit Sub
                     Else
@@ -482,9 +490,9 @@ Module mHTML
     ''' section.
     ''' </summary>
     Private Sub AppendData(ByVal str As String)
+        Dim fs As FileStream = Nothing
+        Dim srfp As StreamWriter = Nothing
         Try
-            Dim fs As FileStream
-            Dim srfp As StreamWriter
 
             fs = New FileStream(sAppPAth & My.Settings.cnnstatspath, FileMode.Append)
             srfp = New StreamWriter(fs)
@@ -496,6 +504,8 @@ Module mHTML
 
         Catch ex As Exception
             If Not Err.Number = 0 Then ErrHandler(Err.Number, ex.Message, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
+            If Not srfp Is Nothing Then srfp.Close()
+            If Not fs Is Nothing Then fs.Close()
         End Try
     End Sub
 
@@ -519,7 +529,7 @@ Module mHTML
             Dim sql As String = String.Empty
 
             'Fill table
-            Dim sr As StreamReader
+            Dim sr As StreamReader = Nothing
             Dim col As String()
             Dim str As String
 
@@ -557,8 +567,9 @@ Module mHTML
                 End If
             Catch ex As Exception
                 ' Errors while reading are reported and swallowed, so the report below is still
-                ' generated from whatever rows were loaded.
+                ' generated from whatever rows were loaded. The file is closed all the same.
                 If Not Err.Number = 0 Then ErrHandler(Err.Number, ex.Message, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
+                If Not sr Is Nothing Then sr.Close()
             End Try
 
             b.WriteOutXML("WaitTimeReport")
@@ -688,21 +699,22 @@ Module mHTML
                 Exit Function
             End If
 
-            dblVal = CDbl(Replace(CStr(dblVal), ",", "."))
+            ' Val reads "." as the decimal point under any culture.
+            dblVal = Val(Replace(CStr(dblVal), ",", "."))
             Dim ComplexityDesc As String = String.Empty
-            ' Examples: 1000 gives "(Moderate)", 2541 gives "(High)" and 3000 gives "(Heavy)". A
-            ' value that falls between two ranges, such as 0.005, 847.995 or 2541.005, matches no
-            ' Case and returns an empty string.
+            ' Examples: 1000 gives "(Moderate)", 2541 gives "(High)" and 3000 gives "(Heavy)". The
+            ' bands meet, so every value has a label: 847.995 gives "(Low)" and 2541.005 gives
+            ' "(Heavy)".
             Select Case dblVal
                 Case 0
                     ComplexityDesc = "(Low)"
-                Case 0.01 To 847.99
+                Case Is < 848
                     ComplexityDesc = "(Low)"
-                Case 848 To 1254.99
+                Case Is < 1255
                     ComplexityDesc = "(Moderate)"
-                Case 1255 To 2541
+                Case Is <= 2541
                     ComplexityDesc = "(High)"
-                Case Is > 2541.01
+                Case Is > 2541
                     ComplexityDesc = "(Heavy)"
                 Case Else
 

@@ -388,6 +388,15 @@ Public Class ReportTests
         Assert.Contains(">EmployeeID</font></td><td vAlign=top align=left><font size=2 face=Arial, Helvetica, sans-serif>Employees</font></td><td vAlign=top align=left><font size=2 face=Arial, Helvetica, sans-serif>ManagerID<", page)
         Assert.Empty(Ui.Messages)
         CloseAll(main)
+
+        ' A database whose tables hold nothing yet has no percent of the database (NULL).
+        main = StandIn.Connect(StandIn.Start(9, "UPDATE table_space SET rows = 0, data_kb = 0, index_kb = 0 WHERE object_id = 3001;"))
+        opened = Outside.Opened().Length
+        main.OpenLeaf(StandIn.Node(main, "Databases", "ArchiveDB", "Table Detail"))
+        Assert.True(Ui.PumpUntil(Function() Outside.Opened().Length > opened, 10000), String.Join("|", Ui.Messages))
+        Assert.Contains(">OrdersArchive<", File.ReadAllText(Outside.Opened().Last().Split(ControlChars.Tab).Last()))
+        Assert.Empty(Ui.Messages)
+        CloseAll(main)
     End Sub
 
     ' ----- helpers -----
