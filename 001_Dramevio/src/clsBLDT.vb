@@ -112,7 +112,7 @@ Public Class clsBLDT
             End With
 
             ' Every column is part of the key, so a row equal to an existing one in all eight
-            ' values is rejected, and no key column may hold a null.
+            ' values is not added again, and no key column may hold a null.
             Dim pk(8) As DataColumn
             pk(0) = dt.Columns("LoadDate")
             pk(1) = dt.Columns("SQLServer")
@@ -213,6 +213,8 @@ Public Class clsBLDT
     End Sub
 
     Public Sub WriteXmlToFile(ByVal dsx As DataSet, ByVal mFilename As String)
+        Dim fs As FileStream = Nothing
+        Dim xWriter As XmlTextWriter = Nothing
         Try
             If dsx Is Nothing OrElse mFilename Is Nothing OrElse mFilename.Length = 0 Then
                 MsgBox("Object is empty", MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, System.Reflection.MethodBase.GetCurrentMethod.Name.ToString)
@@ -222,10 +224,10 @@ Public Class clsBLDT
             Dim fileWrite As String = sAppPAth & "\XMLHold\" & GenerateFileDateName(mFilename)
             ' FileMode.Create overwrites an existing file of the same name, so a second save in
             ' the same minute replaces the first.
-            Dim fs As New FileStream(fileWrite, FileMode.Create)
+            fs = New FileStream(fileWrite, FileMode.Create)
 
             ' The file is written as UTF-16. Closing the writer also closes the FileStream.
-            Dim xWriter As New XmlTextWriter(fs, Encoding.Unicode)
+            xWriter = New XmlTextWriter(fs, Encoding.Unicode)
 
             ' The schema is left out, so only the row data is saved.
             dsx.WriteXml(xWriter, XmlWriteMode.IgnoreSchema)
@@ -237,6 +239,9 @@ Public Class clsBLDT
             If iHout = 0 Then ConvertToHTML(fileWrite)
         Catch ex As Exception
             If Err.Number Then ErrHandler(Err.Number, ex.Message, System.Reflection.MethodBase.GetCurrentMethod.Name.ToString)
+            ' A failed write still releases the file.
+            If Not xWriter Is Nothing Then xWriter.Close()
+            If Not fs Is Nothing Then fs.Close()
         End Try
     End Sub
 
@@ -293,7 +298,8 @@ Public Class clsBLDT
             dtRow("WaitTime") = wt
             dtRow("Threshold") = t
 
-            dt.Rows.Add(dtRow)
+            ' A row with the same key is updated in place rather than added a second time.
+            dt.LoadDataRow(dtRow.ItemArray, True)
             dt.EndLoadData()
             ' The count is refreshed only after a successful add, and it replaces any value set
             ' through DataTableRowCount.
