@@ -1317,6 +1317,12 @@ Partial Public Class UserConn
             If Not (ucGrid.DataSource Is Nothing) Then
                 Dim hti As DataGridView.HitTestInfo = ucGrid.HitTest(e.X, e.Y)
                 If e.Button = Windows.Forms.MouseButtons.Right Then
+                    ' Terminate runs its KILL through Common's connection fields, so they are set to
+                    ' this window's server and login before the menu opens.
+                    Common.sSRX = sServer
+                    Common.sUIDx = sLoginName
+                    Common.sPWDX = sPasswordString
+                    Common.nt = mUseWinNT
                     Select Case hti.Type
                         Case DataGridViewHitTestType.RowHeader
                             If GetSelectedRows(ucGrid).Count > 0 Then

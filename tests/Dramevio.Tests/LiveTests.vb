@@ -203,6 +203,10 @@ Public Class LiveTests
             row.Selected = True
             Invoke(Nothing, GetType(UserConn), "GetSelectedRows", uc.ucGrid)
             Assert.Equal({CObj(54)}, Common.arrSelectedRows.ToArray())
+            ' The main window connected to another server meanwhile; a right-click in this grid
+            ' (here on its column header, where no menu opens) points Terminate back at this one.
+            StandIn.Connect(StandIn.Start(9))
+            GetType(Control).GetMethod("OnMouseUp", Flags).Invoke(uc.ucGrid, New Object() {New MouseEventArgs(MouseButtons.Right, 1, uc.ucGrid.RowHeadersWidth + 10, 5, 0)})
             uc.tbPause.PerformClick()
             TerminateSPID.TheTimer = uc.tmrScan
             TerminateSPID.TheButton = uc.tbPause
