@@ -871,9 +871,10 @@ Module Common
     ''' </summary>
     Friend Function SQLConnSQLAuth(ByVal Timeout As Integer) As String
         Try
-            ' Values are joined without quoting, so none of them may contain a semicolon. sConnect
-            ' is shared by all four builders, and each call overwrites it.
-            sConnect = "Password=" + sPWDX + ";"
+            ' The password is quoted; the other values are joined without quoting, so none of them
+            ' may contain a semicolon. sConnect is shared by all four builders, and each call
+            ' overwrites it.
+            sConnect = "Password=""" + Replace(sPWDX, """", """""") + """;"
             ' With Persist Security Info off, the password is dropped from the connection's
             ' ConnectionString once it is open.
             sConnect += "Persist Security Info=False;"
@@ -893,7 +894,7 @@ Module Common
     End Function 'SQLConnSQLAuth
     Friend Function SQLConnSQLAuth(ByVal Timeout As Integer, ByVal db As String, ByVal srv As String, ByVal uid As String, ByVal pwd As String) As String
         Try
-            sConnect = "Password=" + pwd + ";"
+            sConnect = "Password=""" + Replace(pwd, """", """""") + """;"
             sConnect += "Persist Security Info=False;"
             sConnect = sConnect + "User ID=" + uid + ";"
             sConnect = sConnect + "Initial Catalog=" + db + ";"

@@ -401,7 +401,7 @@ Public Class frmChildX
         ByVal _PWD As String) As String
         Try
             Dim strConn As String = String.Empty
-            strConn = "Password=" & _PWD & ";"
+            strConn = "Password=""" & Replace(_PWD, """", """""") & """;"
             strConn &= "Persist Security Info=False;"
             strConn &= "User ID=" & _UID & ";"
             strConn &= "Initial Catalog=" & _DB & ";"
