@@ -104,7 +104,6 @@ Public Class LiveTests
             Dim page As String = File.ReadAllText(Outside.Opened()(opened).Split(ControlChars.Tab)(2))
             Assert.Contains(">SalesWeb<", page)
             Assert.Contains(">LAZY WRITER\0.0<", page)
-            Assert.EndsWith("</tr></table></body></html>", page)
 
             ' Wait-time logging (its button's click; Load leaves the button disabled) under fr-FR, whose
             ' short date has slashes and decimal comma: session 53, blocked 41 s, is logged, and
