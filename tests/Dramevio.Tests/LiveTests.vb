@@ -108,23 +108,19 @@ Public Class LiveTests
             ' Wait-time logging (its button's click; Load leaves the button disabled) under fr-FR, whose
             ' short date has slashes and decimal comma: session 53, blocked 41 s, is logged, and
             ' switching it off hands the log to the report, opened in the browser.
-            Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
-            Try
-                Ui.Messages.Clear()
-                uc.tbThreshold.Checked = True
-                Invoke(uc, "tbThreshold_Click", uc.tbThreshold, EventArgs.Empty)
-                Dim log As String = Path.Combine(Common.sAppPAth, "XMLHold", CStr(Member(uc, "WT_FileName")))
-                Assert.True(Ui.PumpUntil(Function() File.Exists(log), 6000), "no log " & log & " " & String.Join("|", Ui.Messages))
-                Assert.Contains("(*>7)52(*>7)SELECT * FROM dbo.vCustomerOrders WHERE CustomerID = 12(*>7)53(*>7)", File.ReadAllText(log))
-                Assert.True(Ui.Messages.Count = 0, String.Join("|", Ui.Messages))
-                opened = Outside.Opened().Length
-                uc.tbThreshold.Checked = False
-                Invoke(uc, "tbThreshold_Click", uc.tbThreshold, EventArgs.Empty)
-                Assert.True(Ui.PumpUntil(Function() Outside.Opened().Length > opened, 15000), "the wait-time report was not opened")
-            Finally
-                Threading.Thread.CurrentThread.CurrentCulture = culture
-            End Try
+            Ui.InCulture("fr-FR", Sub()
+                                      Ui.Messages.Clear()
+                                      uc.tbThreshold.Checked = True
+                                      Invoke(uc, "tbThreshold_Click", uc.tbThreshold, EventArgs.Empty)
+                                      Dim log As String = Path.Combine(Common.sAppPAth, "XMLHold", CStr(Member(uc, "WT_FileName")))
+                                      Assert.True(Ui.PumpUntil(Function() File.Exists(log), 6000), "no log " & log & " " & String.Join("|", Ui.Messages))
+                                      Assert.Contains("(*>7)52(*>7)SELECT * FROM dbo.vCustomerOrders WHERE CustomerID = 12(*>7)53(*>7)", File.ReadAllText(log))
+                                      Assert.True(Ui.Messages.Count = 0, String.Join("|", Ui.Messages))
+                                      opened = Outside.Opened().Length
+                                      uc.tbThreshold.Checked = False
+                                      Invoke(uc, "tbThreshold_Click", uc.tbThreshold, EventArgs.Empty)
+                                      Assert.True(Ui.PumpUntil(Function() Outside.Opened().Length > opened, 15000), "the wait-time report was not opened")
+                                  End Sub)
         Finally
             uc.Close()
         End Try
@@ -181,14 +177,10 @@ Public Class LiveTests
             ' user whose decimal separator is a comma (de-DE).
             uc.ucGrid.CurrentCell = row.Cells(0)
             Dim opened As Integer = Outside.Opened().Length
-            Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-            Try
-                GetType(Control).GetMethod("OnDoubleClick", Flags).Invoke(uc.ucGrid, New Object() {EventArgs.Empty})
-                Assert.True(Ui.PumpUntil(Function() Outside.Opened().Length > opened, 15000), "the report was not opened: " & String.Join("|", Ui.Messages))
-            Finally
-                Threading.Thread.CurrentThread.CurrentCulture = culture
-            End Try
+            Ui.InCulture("de-DE", Sub()
+                                      GetType(Control).GetMethod("OnDoubleClick", Flags).Invoke(uc.ucGrid, New Object() {EventArgs.Empty})
+                                      Assert.True(Ui.PumpUntil(Function() Outside.Opened().Length > opened, 15000), "the report was not opened: " & String.Join("|", Ui.Messages))
+                                  End Sub)
             Dim text As String = Regex.Replace(File.ReadAllText(Outside.Opened()(opened).Split(ControlChars.Tab)(2)), "<[^>]*>", " ")
             Assert.Contains("Resource Usage Cost", text)
             Assert.Contains("SPID:54", text)

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports Dramevio
 
 Public Class RegisterTests
@@ -49,7 +48,7 @@ Public Class RegisterTests
         Dim list As String = Common.sAppPAth & Dramevio.My.MySettings.Default.odregfilepath
         Dim kept As String = If(File.Exists(list), File.ReadAllText(list), Nothing)
         ' Yes to the box, in place of Ui's watcher (paused), which closes boxes unanswered.
-        Dim watcher As Timer = CType(GetType(Ui).GetField("mWatcher", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), Timer)
+        Dim watcher As Timer = Ui.mWatcher
         Dim yes As New Timer With {.Interval = 20}
         AddHandler yes.Tick, Sub()
                                  For Each f As Form In New ArrayList(Application.OpenForms)

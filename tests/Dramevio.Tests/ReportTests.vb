@@ -307,11 +307,10 @@ Public Class ReportTests
         Ui.Pump(200)
         Assert.True(grid.RowCount > 0)
         Assert.All(grid.Rows.Cast(Of DataGridViewRow)(), Sub(r) Assert.Equal(yesterday, CDate(r.Cells("StartTime").Value).Date))
-        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB") ' day first
-        cal.JobCal.SetDate(twoDaysAgo)
-        Ui.Pump(200)
-        Threading.Thread.CurrentThread.CurrentCulture = culture
+        Ui.InCulture("en-GB", Sub() ' day first
+                                  cal.JobCal.SetDate(twoDaysAgo)
+                                  Ui.Pump(200)
+                              End Sub)
         etl = JobRow(grid, "ETL Load - Sales", twoDaysAgo.AddMinutes(70))
         Assert.Contains("#" & CStr(etl.Cells("ID").Value), CStr(JobRow(grid, "Backup - Full (all databases)", twoDaysAgo.AddHours(1)).Cells("Overlapped Job Number").Value))
 
@@ -326,10 +325,10 @@ Public Class ReportTests
         Assert.Equal(Date.Today, CDate(grid.Item("Run Date", 0).Value))
         cal.JobCal.SetDate(Date.Today)
         Ui.Pump(100)
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
-        Radio(cal, "Remaining Scheduled Jobs").PerformClick()
-        Ui.Pump(200)
-        Threading.Thread.CurrentThread.CurrentCulture = culture
+        Ui.InCulture("en-GB", Sub()
+                                  Radio(cal, "Remaining Scheduled Jobs").PerformClick()
+                                  Ui.Pump(200)
+                              End Sub)
         Assert.True(FindRow(grid, "Schedule", "Afternoon refresh 15:30") >= 0)
 
         Dim opened As Integer = Outside.Opened().Length

@@ -10,7 +10,7 @@ Friend Module Ui
     Friend ReadOnly Messages As New List(Of String)
     Friend ReadOnly Answers As New Queue(Of String)
     Friend ReadOnly Scripts As New List(Of String)
-    Private mWatcher As Timer
+    Friend mWatcher As Timer
 
     ''' <summary>
     ''' Begins a test where the program begins, with the state the splash's LoadAMX leaves (the key
@@ -65,6 +65,17 @@ Friend Module Ui
         Loop While Now < stopAt
         Return done()
     End Function
+
+    ''' <summary>Runs a step as a user of the named culture does (the forms run on this thread).</summary>
+    Friend Sub InCulture(ByVal name As String, ByVal stepToRun As Action)
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(name)
+        Try
+            stepToRun()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
 
     Friend Function Said(ByVal part As String) As Boolean
         Return Messages.Exists(Function(m) m.Contains(part))
