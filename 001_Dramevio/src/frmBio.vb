@@ -222,10 +222,10 @@ Public Class frmBio
                 If dbuddt = False Then
                     If mScriptObj.xUDDT Then
                         udtscript = Trim(mScriptObj.GenerateUDDTScript(dbname)).ToString
-                        Dim V7 As New StringValidator.RegExSV.StringValidator
+                        Dim validator As New StringValidator.RegExSV.StringValidator
                         ' Written when the trimmed script is longer than five characters or passes
                         ' IsAlphaNumeric.
-                        If udtscript.Length > 5 OrElse V7.IsAlphaNumeric(udtscript) Then
+                        If udtscript.Length > 5 OrElse validator.IsAlphaNumeric(udtscript) Then
                             If blnSepFldrs = False Then
                                 mScriptObj.WriteScripts(udtscript, savepath, dbname, True)
                             Else
@@ -235,9 +235,9 @@ Public Class frmBio
                                 mScriptObj.WriteScripts(udtscript, savepath & "\UDDT\UDDT.sql", dbname, False)
                             End If
                         End If
-                        If Not V7 Is Nothing Then
-                            V7.Dispose()
-                            V7 = Nothing
+                        If Not validator Is Nothing Then
+                            validator.Dispose()
+                            validator = Nothing
                         End If
                         dbuddt = True
                     End If
