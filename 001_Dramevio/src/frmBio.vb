@@ -403,7 +403,7 @@ Public Class frmBio
             For Each element As String In arr
                 nLen = 0
                 ' For 'dbo.Orders~user table': nLen = 11, objectName = 'dbo.Orders', name = 'user
-                ' table'. Below, i = 4 splits that into table 'dbo' and objectName 'Orders'. A
+                ' table'. Below, i = 4 splits that into schema 'dbo' and objectName 'Orders'. A
                 ' missing '~' or '.' gives Mid a negative length, and the Catch ends the whole
                 ' method.
                 nLen = InStr(element.ToString, "~")
@@ -422,16 +422,16 @@ Public Class frmBio
 
                     i = 0
                     i = InStr(objectName, ".")
-                    ' table holds the schema part and is passed as the schema argument.
-                    Dim table As String = Mid(objectName, 1, i - 1)
+                    ' schema holds the schema part and is passed as the schema argument.
+                    Dim schema As String = Mid(objectName, 1, i - 1)
                     objectName = Mid(objectName.ToString, i + 1, objectName.Length - i)
                     Select Case LCase(Trim(name))
                         Case LCase("user table")
-                            mCode = mScriptObj.AlterTableScript(dbname, objectName, table)
+                            mCode = mScriptObj.AlterTableScript(dbname, objectName, schema)
                         Case LCase("view")
-                            mCode = mScriptObj.AlterViewScript(dbname, objectName, table)
+                            mCode = mScriptObj.AlterViewScript(dbname, objectName, schema)
                         Case LCase("Stored Procedure")
-                            mCode = mScriptObj.AlterProcsScript(dbname, objectName, table)
+                            mCode = mScriptObj.AlterProcsScript(dbname, objectName, schema)
                         Case LCase("default")
                             Dim str As String = ReadSQLScript("GetColumnDefaultHosts.sql", "db")
                             str = Replace(str, "?", objectName)     ' get column info for this table
@@ -441,9 +441,9 @@ Public Class frmBio
                                 mDefaultValue = row(2).ToString
                             Next
                             ' The last row's column name and default value are used.
-                            mCode = mScriptObj.AlterDefaultsScript(dbname, mDefaultColumnName, mDefaultValue, table)
+                            mCode = mScriptObj.AlterDefaultsScript(dbname, mDefaultColumnName, mDefaultValue, schema)
                         Case LCase("rule")
-                            mCode = mScriptObj.AlterRuleScript(dbname, objectName, table)
+                            mCode = mScriptObj.AlterRuleScript(dbname, objectName, schema)
                         Case LCase("trigger")
                             Dim SQLstring As String = ReadSQLScript("GetTriggerCode.sql", "db")
                             SQLstring = Replace(SQLstring, "?", objectName)    ' get trigger code
@@ -453,30 +453,30 @@ Public Class frmBio
                                 mCode = row(0).ToString       ' get sp_helptext result - Line 1
                             Next
                         Case LCase("Inlined Table-Function")
-                            mCode = mScriptObj.AlterUDFScript(dbname, objectName, table)
+                            mCode = mScriptObj.AlterUDFScript(dbname, objectName, schema)
                         Case LCase("Table Function")
-                            mCode = mScriptObj.AlterUDFScript(dbname, objectName, table)
+                            mCode = mScriptObj.AlterUDFScript(dbname, objectName, schema)
                         Case LCase("scalar function")
-                            mCode = mScriptObj.AlterUDFScript(dbname, objectName, table)
+                            mCode = mScriptObj.AlterUDFScript(dbname, objectName, schema)
                         Case LCase("Primary Key")
-                            Dim sql As String = String.Empty
+                            Dim hostTable As String = String.Empty
                             Dim SQLstring As String = ReadSQLScript("GetHostTable.sql", "db")
                             SQLstring = Replace(SQLstring, "?", objectName)
                             ds = QueryString("tr", SQLstring, dbname, 30)
                             For Each row As DataRow In ds.Tables(0).Rows
-                                sql = row(0).ToString         ' get source table for this index
+                                hostTable = row(0).ToString         ' get source table for this index
                             Next
-                            ' sql holds the host table name found above, not SQL text.
-                            mCode = mScriptObj.AlterKeysScript(dbname, sql, objectName, table)
+                            ' hostTable holds the host table name found above, not SQL text.
+                            mCode = mScriptObj.AlterKeysScript(dbname, hostTable, objectName, schema)
                         Case LCase("Foreign Key")
-                            Dim sql As String = String.Empty
+                            Dim hostTable As String = String.Empty
                             Dim SQLstring As String = ReadSQLScript("GetHostTable.sql", "db")
                             SQLstring = Replace(SQLstring, "?", objectName)
                             ds = QueryString("tr", SQLstring, dbname, 30)
                             For Each row As DataRow In ds.Tables(0).Rows
-                                sql = row(0).ToString         ' get source table for this index
+                                hostTable = row(0).ToString         ' get source table for this index
                             Next
-                            mCode = mScriptObj.AlterKeysScript(dbname, sql, objectName, table)
+                            mCode = mScriptObj.AlterKeysScript(dbname, hostTable, objectName, schema)
                         Case LCase("Unique Constraint")
                             Dim IndexTable As String = String.Empty
                             Dim SQLstring As String = ReadSQLScript("GetIndexHosts.sql", "db")
@@ -496,7 +496,7 @@ Public Class frmBio
                             For Each row As DataRow In ds.Tables(0).Rows
                                 IndexTable = row(0).ToString
                             Next
-                            mCode = mScriptObj.AlterChecksScript(dbname, IndexTable, objectName, table)
+                            mCode = mScriptObj.AlterChecksScript(dbname, IndexTable, objectName, schema)
                     End Select
                 End If
                 ' Code from every element is appended in order into one text.
