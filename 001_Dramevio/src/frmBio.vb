@@ -131,13 +131,13 @@ Public Class frmBio
             End If
             Dim size As Integer = 0
             Dim p As Integer = 0
-            Dim type As String = String.Empty
+            Dim schema As String = String.Empty
             Dim tabl As String = String.Empty
             Dim ds As New DataSet
             Dim build As New StringBuilder
             Dim dbuddt As Boolean = False
             Dim udtscript As String = String.Empty
-            Dim name As String = String.Empty
+            Dim xtype As String = String.Empty
             ' ADDED PROGRESS BAR 04/09/2007
             build.Length = 0
             size = chkBoxRpt.CheckedItems.Count
@@ -154,12 +154,12 @@ Public Class frmBio
             End If
             For Each i As Integer In chkBoxRpt.CheckedIndices       ' for each checked item in the report checkbox list
                 mObject = chkBoxRpt.Items(i).ToString           ' copy the selected item to string
-                ' For 'dbo.Orders': cnt = 4, tableName = 'Orders', type = 'dbo'. The part before
+                ' For 'dbo.Orders': cnt = 4, tableName = 'Orders', schema = 'dbo'. The part before
                 ' the dot is passed as the schema argument of the generators. An item without a
                 ' dot gives Mid a negative length, and the Catch returns an empty string.
                 Dim cnt As Integer = InStr(mObject.ToString, ".")
                 Dim tableName As String = Mid(mObject, cnt + 1)
-                type = Mid(mObject, 1, cnt - 1)
+                schema = Mid(mObject, 1, cnt - 1)
                 pb.Label2.Text = mObject.ToString
                 pb.Label1.Text = "Generating SQL Script"
                 Application.DoEvents()
@@ -184,34 +184,34 @@ Public Class frmBio
                     Return String.Empty
                 End If
 
-                ' With several rows the last one wins; with none, name keeps its previous value.
+                ' With several rows the last one wins; with none, xtype keeps its previous value.
                 For Each row As DataRow In ds.Tables(0).Rows
                     ' Trimming lets a padded code such as 'U ' match the cases below.
-                    name = LTrim(RTrim(row(0)))
+                    xtype = LTrim(RTrim(row(0)))
                 Next
                 ' SQL Server xtype codes: u user table, v view, p stored procedure, if inline
                 ' table function, tf table function, fn scalar function. Any other code adds
                 ' nothing for this item.
-                Select Case LCase(name)
+                Select Case LCase(xtype)
                     Case "u"
-                        build.Append(mScriptObj.GenerateTableScript(dbname, tableName, type) & vbNewLine)
+                        build.Append(mScriptObj.GenerateTableScript(dbname, tableName, schema) & vbNewLine)
                     Case "v"
-                        build.Append(mScriptObj.GenerateViewScript(dbname, tableName, type) & vbNewLine)
+                        build.Append(mScriptObj.GenerateViewScript(dbname, tableName, schema) & vbNewLine)
                     Case "p"
-                        build.Append(mScriptObj.GenerateProcsScript(dbname, tableName, type) & vbNewLine)
+                        build.Append(mScriptObj.GenerateProcsScript(dbname, tableName, schema) & vbNewLine)
                     Case "if"
-                        build.Append(mScriptObj.GenerateUDFScript(dbname, tableName, type) & vbNewLine)
+                        build.Append(mScriptObj.GenerateUDFScript(dbname, tableName, schema) & vbNewLine)
                     Case "tf"
-                        build.Append(mScriptObj.GenerateUDFScript(dbname, tableName, type) & vbNewLine)
+                        build.Append(mScriptObj.GenerateUDFScript(dbname, tableName, schema) & vbNewLine)
                     Case "fn"
-                        build.Append(mScriptObj.GenerateUDFScript(dbname, tableName, type) & vbNewLine)
+                        build.Append(mScriptObj.GenerateUDFScript(dbname, tableName, schema) & vbNewLine)
                 End Select
                 ' Each mode writes this one item's script as soon as it is generated.
                 If mScriptObj.xOneFile Then
                     mScriptObj.WriteScripts(build.ToString, savepath, dbname, True)
                 End If
                 If mScriptObj.xSepFolders Then
-                    mScriptObj.WriteScripts2SepFolders(build.ToString, savepath, tableName, name)
+                    mScriptObj.WriteScripts2SepFolders(build.ToString, savepath, tableName, xtype)
                     build.Length = 0
                 End If
                 ' Emptied after every item so each write above holds only the current object's
@@ -289,11 +289,11 @@ Public Class frmBio
             End If
             Dim size As Integer = 0
             Dim p As Integer = 0
-            Dim type As String = String.Empty
+            Dim schema As String = String.Empty
             Dim tabl As String = String.Empty
             Dim ds As New DataSet
             Dim build As New StringBuilder
-            Dim name As String = String.Empty
+            Dim xtype As String = String.Empty
             ' ADDED PROGRESS BAR 04/09/2007
             build.Length = 0
             size = chkBoxRpt.CheckedItems.Count
@@ -307,7 +307,7 @@ Public Class frmBio
                 mObject = chkBoxRpt.Items(i).ToString           ' copy the selected item to string
                 Dim cnt As Integer = InStr(mObject.ToString, ".")
                 Dim tableName As String = Mid(mObject, cnt + 1)
-                type = Mid(mObject, 1, cnt - 1)
+                schema = Mid(mObject, 1, cnt - 1)
                 pb.Label2.Text = mObject.ToString
                 pb.Label1.Text = "Generating Drop Script"
                 Application.DoEvents()
@@ -329,21 +329,21 @@ Public Class frmBio
                     Exit Sub
                 End If
                 For Each row As DataRow In ds.Tables(0).Rows
-                    name = LTrim(RTrim(row(0)))
+                    xtype = LTrim(RTrim(row(0)))
                 Next
-                Select Case LCase(name)
+                Select Case LCase(xtype)
                     Case "u"
-                        build.Append(mScriptObj.DropTableScript(dbname, tableName, type) & vbNewLine)
+                        build.Append(mScriptObj.DropTableScript(dbname, tableName, schema) & vbNewLine)
                     Case "v"
-                        build.Append(mScriptObj.DropViewScript(dbname, tableName, type) & vbNewLine)
+                        build.Append(mScriptObj.DropViewScript(dbname, tableName, schema) & vbNewLine)
                     Case "p"
-                        build.Append(mScriptObj.DropProcsScript(dbname, tableName, type) & vbNewLine)
+                        build.Append(mScriptObj.DropProcsScript(dbname, tableName, schema) & vbNewLine)
                     Case "if"
-                        build.Append(mScriptObj.DropUDFScript(dbname, tableName, type) & vbNewLine)
+                        build.Append(mScriptObj.DropUDFScript(dbname, tableName, schema) & vbNewLine)
                     Case "tf"
-                        build.Append(mScriptObj.DropUDFScript(dbname, tableName, type) & vbNewLine)
+                        build.Append(mScriptObj.DropUDFScript(dbname, tableName, schema) & vbNewLine)
                     Case "fn"
-                        build.Append(mScriptObj.DropUDFScript(dbname, tableName, type) & vbNewLine)
+                        build.Append(mScriptObj.DropUDFScript(dbname, tableName, schema) & vbNewLine)
                 End Select
 
                 ds.Clear()
@@ -808,7 +808,7 @@ Public Class frmBio
             End If
             If String.Compare(objectType, "a", True, New System.Globalization.CultureInfo("en-US", True)) = 0 Then     ' if they want to have children
                 Dim sql As String = String.Empty
-                Dim name As String = String.Empty  '11/09/07
+                Dim xtype As String = String.Empty  '11/09/07
                 Dim ds As New DataSet
                 Dim objArray As New ArrayList
                 Dim ViewsArray As New ArrayList
@@ -829,10 +829,10 @@ Public Class frmBio
                     ' This lookup runs against dbname, as the page sections do.
                     ds = QueryString("xtype", sql, dbname, 30)
                     For Each row As DataRow In ds.Tables(0).Rows
-                        name = LTrim(RTrim(row(0)))
+                        xtype = LTrim(RTrim(row(0)))
                     Next
                     ' Items with any other code are left out of the report.
-                    Select Case LCase(name)
+                    Select Case LCase(xtype)
                         Case "u"
                             objArray.Add(mObject)
                         Case "v"
