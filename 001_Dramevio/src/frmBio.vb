@@ -544,7 +544,7 @@ Public Class frmBio
             Dim savepath As String = String.Empty     ' path to save file
             Dim size As Integer = 0         ' count of items selected in the list for the progress bar
             Dim tableN As String = String.Empty
-            Dim ObjectName As String = String.Empty
+            Dim schema As String = String.Empty
             Dim DependsText As String = String.Empty
 
             If cBio = False Then
@@ -582,15 +582,15 @@ Public Class frmBio
                 pb.ProgressBar1.Value = pbVal   ' 09/18/2008
                 pbVal += 1                      ' 09/18/2008
                 pb.ProgressBar1.PerformStep()   ' 09/18/2008
-                ' Here the part before the dot goes to ObjectName and the part after it to tableN:
-                ' 'dbo.Orders' gives ObjectName 'dbo', tableN 'Orders'. GenDependsRpt takes them
+                ' Here the part before the dot goes to schema and the part after it to tableN:
+                ' 'dbo.Orders' gives schema 'dbo', tableN 'Orders'. GenDependsRpt takes them
                 ' in that order.
                 Dim cnt As Integer = InStr(mObject.ToString, ".")
                 tableN = Mid(mObject, cnt + 1)
-                ObjectName = Mid(mObject, 1, cnt - 1)
-                DependsText += mScriptObj.GenDependsRpt(ObjectName, tableN, dbname)
+                schema = Mid(mObject, 1, cnt - 1)
+                DependsText += mScriptObj.GenDependsRpt(schema, tableN, dbname)
                 tableN = String.Empty
-                ObjectName = String.Empty
+                schema = String.Empty
                 Application.DoEvents()
                 If blnCancel Then
                     pb.Close()
