@@ -157,10 +157,10 @@ Public Class frmBio
                 ' For 'dbo.Orders': cnt = 4, tableName = 'Orders', schema = 'dbo'. The part before
                 ' the dot is passed as the schema argument of the generators. An item without a
                 ' dot gives Mid a negative length, and the Catch returns an empty string.
-                Dim cnt As Integer = InStr(mObject.ToString, ".")
+                Dim cnt As Integer = InStr(mObject, ".")
                 Dim tableName As String = Mid(mObject, cnt + 1)
                 schema = Mid(mObject, 1, cnt - 1)
-                pb.Label2.Text = mObject.ToString
+                pb.Label2.Text = mObject
                 pb.Label1.Text = "Generating SQL Script"
                 Application.DoEvents()
                 ' Value is set to the number of items finished, then PerformStep adds the step of
@@ -171,7 +171,7 @@ Public Class frmBio
                 pb.ProgressBar1.PerformStep()   ' 09/18/2008
                 tabl = ReadSQLScript("GetObjectXtype.sql", "db")
                 ' Replace substitutes every '?' in the script text with the object name.
-                tabl = Replace(tabl, "?", tableName.ToString)
+                tabl = Replace(tabl, "?", tableName)
                 ds = QueryString("xtype", tabl, dbname, 30)
                 ' A failed lookup ends the whole run, not just this item; the items after it get
                 ' no script, and blnCancel stops the caller's drop and biography steps.
@@ -221,7 +221,7 @@ Public Class frmBio
                 ' first item, when the options ask for it.
                 If dbuddt = False Then
                     If mScriptObj.xUDDT Then
-                        udtscript = Trim(mScriptObj.GenerateUDDTScript(dbname)).ToString
+                        udtscript = Trim(mScriptObj.GenerateUDDTScript(dbname))
                         Dim validator As New StringValidator.RegExSV.StringValidator
                         ' Written when the trimmed script is longer than five characters or passes
                         ' IsAlphaNumeric.
@@ -305,17 +305,17 @@ Public Class frmBio
             pbVal = 0                       ' 09/18/2008
             For Each i As Integer In chkBoxRpt.CheckedIndices       ' for each checked item in the report checkbox list
                 mObject = chkBoxRpt.Items(i).ToString           ' copy the selected item to string
-                Dim cnt As Integer = InStr(mObject.ToString, ".")
+                Dim cnt As Integer = InStr(mObject, ".")
                 Dim tableName As String = Mid(mObject, cnt + 1)
                 schema = Mid(mObject, 1, cnt - 1)
-                pb.Label2.Text = mObject.ToString
+                pb.Label2.Text = mObject
                 pb.Label1.Text = "Generating Drop Script"
                 Application.DoEvents()
                 pb.ProgressBar1.Value = pbVal   ' 09/18/2008
                 pbVal += 1                      ' 09/18/2008
                 pb.ProgressBar1.PerformStep()   ' 09/18/2008
                 tabl = ReadSQLScript("GetObjectXtype.sql", "db")
-                tabl = Replace(tabl, "?", tableName.ToString)
+                tabl = Replace(tabl, "?", tableName)
                 ds = QueryString("xtype", tabl, dbname, 30)
                 If ds Is Nothing Then
                     If Not ds Is Nothing Then
@@ -409,7 +409,7 @@ Public Class frmBio
                 nLen = InStr(element.ToString, "~")
                 objectName = Mid(element.ToString, 1, nLen - 1)
                 name = Mid(element.ToString, nLen + 1, element.ToString.Length)
-                pb.Label2.Text = mObject.ToString
+                pb.Label2.Text = mObject
                 pb.Label1.Text = "Gathering SQL Code"
                 Application.DoEvents()
                 pb.ProgressBar1.Value = pbVal   ' 09/18/2008
@@ -417,14 +417,14 @@ Public Class frmBio
                 pb.ProgressBar1.PerformStep()   ' 09/18/2008
 #Region " code block A "
                 If name.Length > 0 OrElse name IsNot Nothing Then
-                    pb.Label2.Text = objectName.ToString
+                    pb.Label2.Text = objectName
                     Application.DoEvents()
 
                     i = 0
                     i = InStr(objectName, ".")
                     ' schema holds the schema part and is passed as the schema argument.
                     Dim schema As String = Mid(objectName, 1, i - 1)
-                    objectName = Mid(objectName.ToString, i + 1, objectName.Length - i)
+                    objectName = Mid(objectName, i + 1, objectName.Length - i)
                     Select Case LCase(Trim(name))
                         Case LCase("user table")
                             mCode = mScriptObj.AlterTableScript(dbname, objectName, schema)
@@ -576,7 +576,7 @@ Public Class frmBio
             ' begin looping through the items selected in the checkboxlist 
             For Each i As Integer In chkBoxRpt.CheckedIndices       ' for each checked item in the report checkbox list
                 mObject = chkBoxRpt.Items(i).ToString           ' copy the selected item to string
-                pb.Label2.Text = mObject.ToString
+                pb.Label2.Text = mObject
                 pb.Label1.Text = "Generating Dependencies File"
                 Application.DoEvents()
                 pb.ProgressBar1.Value = pbVal   ' 09/18/2008
@@ -585,7 +585,7 @@ Public Class frmBio
                 ' Here the part before the dot goes to schema and the part after it to tableN:
                 ' 'dbo.Orders' gives schema 'dbo', tableN 'Orders'. GenDependsRpt takes them
                 ' in that order.
-                Dim cnt As Integer = InStr(mObject.ToString, ".")
+                Dim cnt As Integer = InStr(mObject, ".")
                 tableN = Mid(mObject, cnt + 1)
                 schema = Mid(mObject, 1, cnt - 1)
                 DependsText += mScriptObj.GenDependsRpt(schema, tableN, dbname)
@@ -664,7 +664,7 @@ Public Class frmBio
             mBuild.Append(mDependsText)
             mBuild.Append("</body>")
             mBuild.Append("</html>")
-            Dim fstrm As New FileStream((savepath.ToString & "\" & mfile), FileMode.Create)
+            Dim fstrm As New FileStream((savepath & "\" & mfile), FileMode.Create)
             ' Encoding.Default is the system's ANSI code page.
             Dim sw As New StreamWriter(fstrm, Encoding.Default)
             sw.AutoFlush = True
@@ -680,7 +680,7 @@ Public Class frmBio
             End If
             Dim mResult As DialogResult = MessageBox.Show("Do you want to view the file now?", "Action", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If mResult = Windows.Forms.DialogResult.Yes Then
-                Dim s As String = "file:///" & savepath.ToString & "/" & mfile
+                Dim s As String = "file:///" & savepath & "/" & mfile
                 ProcessOpen(s)
             End If
         Catch ex As System.IO.FileNotFoundException
@@ -819,13 +819,13 @@ Public Class frmBio
                 ' and the progress bar does not move until the second pass.
                 For Each i In chkBoxRpt.CheckedIndices       ' for each checked item in the report checkbox list
                     mObject = chkBoxRpt.Items(i).ToString           ' copy the selected item to string
-                    Dim cnt As Integer = InStr(mObject.ToString, ".")
+                    Dim cnt As Integer = InStr(mObject, ".")
                     Dim tableName As String = Mid(mObject, cnt + 1)
-                    pb.Label2.Text = mObject.ToString
+                    pb.Label2.Text = mObject
                     pb.Label1.Text = "Generating Biographies"
                     Application.DoEvents()
                     sql = ReadSQLScript("GetObjectXtype.sql", "db")
-                    sql = Replace(sql, "?", tableName.ToString)
+                    sql = Replace(sql, "?", tableName)
                     ' This lookup runs against dbname, as the page sections do.
                     ds = QueryString("xtype", sql, dbname, 30)
                     For Each row As DataRow In ds.Tables(0).Rows
@@ -861,7 +861,7 @@ Public Class frmBio
                 If objArray.Count > 0 Then
                     sw.WriteLine("<font size=4><ul><li>Tables</li></font>")
                     For Each obj As String In objArray
-                        pb.Label2.Text = mObject.ToString
+                        pb.Label2.Text = mObject
                         Application.DoEvents()
                         pb.ProgressBar1.Value = pbVal   ' 09/18/2008
                         pbVal += 1                      ' 09/18/2008
@@ -894,7 +894,7 @@ Public Class frmBio
                 If ViewsArray.Count > 0 Then
                     sw.WriteLine("<font size=4><ul><li>Views</li></font>")
                     For Each obj As String In ViewsArray
-                        pb.Label2.Text = mObject.ToString
+                        pb.Label2.Text = mObject
                         Application.DoEvents()
                         pb.ProgressBar1.Value = pbVal   ' 09/18/2008
                         pbVal += 1                      ' 09/18/2008
@@ -920,7 +920,7 @@ Public Class frmBio
                 If ProcsArray.Count > 0 Then
                     sw.WriteLine("<font size=4><ul><li>Stored Procedures</li></font>")
                     For Each obj As String In ProcsArray
-                        pb.Label2.Text = mObject.ToString
+                        pb.Label2.Text = mObject
                         Application.DoEvents()
                         pb.ProgressBar1.Value = pbVal   ' 09/18/2008
                         pbVal += 1                      ' 09/18/2008
@@ -946,8 +946,8 @@ Public Class frmBio
                 If FunctionsArray.Count > 0 Then
                     sw.WriteLine("<font size=4><ul><li>Functions</li></font>")
                     For Each obj As String In FunctionsArray
-                        Dim cnt As Integer = InStr(mObject.ToString, ".")
-                        pb.Label2.Text = mObject.ToString
+                        Dim cnt As Integer = InStr(mObject, ".")
+                        pb.Label2.Text = mObject
                         Application.DoEvents()
                         pb.ProgressBar1.Value = pbVal   ' 09/18/2008
                         pbVal += 1                      ' 09/18/2008
@@ -994,7 +994,7 @@ Public Class frmBio
                 For Each i In chkBoxRpt.CheckedIndices       ' for each checked item in the report checkbox list
                     ' The bound-columns page was already written above.
                     If objectType = "b" Then Exit For
-                    pb.Label2.Text = mObject.ToString
+                    pb.Label2.Text = mObject
                     Application.DoEvents()
                     pb.ProgressBar1.Value = pbVal   ' 09/18/2008
                     pbVal += 1                      ' 09/18/2008
@@ -1002,8 +1002,8 @@ Public Class frmBio
                     ' Single-category pages keep the item's case in their file names, unlike the
                     ' all-objects path, which lowercases them.
                     mObject = chkBoxRpt.Items(i).ToString
-                    Dim cnt As Integer = InStr(mObject.ToString, ".")
-                    pb.Label2.Text = mObject.ToString
+                    Dim cnt As Integer = InStr(mObject, ".")
+                    pb.Label2.Text = mObject
                     Application.DoEvents()
                     Select Case objectType
                         Case "t"
@@ -1120,7 +1120,7 @@ Public Class frmBio
                     ' least eleven entries. With fewer, the index fails, the Catch returns an
                     ' empty string and the page file is written with no content at all.
                     While i < 12
-                        ChildBuild.Append(BuildHtmlTable(Scripts(i).ToString, "t"))
+                        ChildBuild.Append(BuildHtmlTable(Scripts(i), "t"))
                         i += 1
                         If i = 11 Then Exit While
                     End While
@@ -1131,7 +1131,7 @@ Public Class frmBio
                     ' Views use Views(0) to Views(4), five names; the loop leaves at i = 5, before
                     ' its bound of 6.
                     While i < 6
-                        ChildBuild.Append(BuildHtmlTable(Views(i).ToString, "v"))
+                        ChildBuild.Append(BuildHtmlTable(Views(i), "v"))
                         i += 1
                         If i = 5 Then Exit While
                     End While
@@ -1142,7 +1142,7 @@ Public Class frmBio
                     ' Procedures use Procs(0) to Procs(3), four names; the exit at 4 comes before
                     ' the bound of 5.
                     While i < 5
-                        ChildBuild.Append(BuildHtmlTable(Procs(i).ToString, "p"))
+                        ChildBuild.Append(BuildHtmlTable(Procs(i), "p"))
                         i += 1
                         If i = 4 Then Exit While
                     End While
@@ -1152,7 +1152,7 @@ Public Class frmBio
                 If rbFunctions.Checked = True OrElse String.Compare(xType, "f", True) = 0 Then
                     ' Functions use Functions(0) to Functions(3), four names, for the same reason.
                     While i < 5
-                        ChildBuild.Append(BuildHtmlTable(Functions(i).ToString, "f"))
+                        ChildBuild.Append(BuildHtmlTable(Functions(i), "f"))
                         i += 1
                         If i = 4 Then Exit While
                     End While
@@ -1318,7 +1318,7 @@ Public Class frmBio
             Dim SchemaName As String = String.Empty
             Dim Script As String = String.Empty
             ds.Locale = New System.Globalization.CultureInfo("", True)
-            If String.Compare(type.ToString, "t", True, New System.Globalization.CultureInfo("en-US", True)) = 0 Then 'start table section
+            If String.Compare(type, "t", True, New System.Globalization.CultureInfo("en-US", True)) = 0 Then 'start table section
                 Select Case sFunction       ' 09/24/08 
                     Case "tblextprop"
                         textBuilder.Append("<table width=100% border=0 cellspacing=0 bordercolor=#000000>")
@@ -1329,7 +1329,7 @@ Public Class frmBio
                             ' 'dbo.Orders' gives i = 4, TableName 'Orders', SchemaName 'dbo'. With
                             ' no dot, InStr returns 0, Mid gets a negative length, and the call
                             ' ends in the Catch.
-                            i = InStr(mObject.ToString, ".")
+                            i = InStr(mObject, ".")
                             TableName = Mid(mObject, i + 1)
                             SchemaName = Mid(mObject, 1, i - 1)
                             ds = QueryString("xxx", mScripts.TableExtProp(TableName, SchemaName), dbname, 30)
@@ -1354,7 +1354,7 @@ Public Class frmBio
                         textBuilder.Append("<tr>")
                         textBuilder.Append("<td width=30% vAlign=top align=left bgcolor=#d3f2c9><strong><font size=2 face=Arial, Helvetica, sans-serif>Object Code</font></strong></td>")
                         textBuilder.Append("</tr>")
-                        i = InStr(mObject.ToString, ".")
+                        i = InStr(mObject, ".")
                         TableName = Mid(mObject, i + 1)
                         SchemaName = Mid(mObject, 1, i - 1)
                         ' Script sections do not check blnBigReport, so the object's script is
@@ -1372,7 +1372,7 @@ Public Class frmBio
                         textBuilder.Append("<table width=100% border=0 cellspacing=0 bordercolor=#FFFFFF>")
                         If blnBigReport Then
                             i = 0
-                            i = InStr(mObject.ToString, ".")
+                            i = InStr(mObject, ".")
                             TableName = Mid(mObject, i + 1)
                             SchemaName = Mid(mObject, 1, i - 1)
                             ' Only the name after the dot is passed; the schema is not used for
@@ -1398,7 +1398,7 @@ Public Class frmBio
                         textBuilder.Append("<td width=20% vAlign=top align=left bgcolor=#d3f2c9><strong><font size=2 face=Arial, Helvetica, sans-serif>Unused</font></strong></td>")
                         textBuilder.Append("</tr>")
                         If blnBigReport Then
-                            i = InStr(mObject.ToString, ".")
+                            i = InStr(mObject, ".")
                             TableName = Mid(mObject, i + 1)
                             ' TableSize gets only the name after the dot.
                             ds = QueryString("xxx", mScripts.TableSize(TableName), dbname, 30)
@@ -1438,7 +1438,7 @@ Public Class frmBio
                         textBuilder.Append("<td width=20% vAlign=top align=left bgcolor=#d3f2c9><strong><font size=2 face=Arial, Helvetica, sans-serif>Column Level Extended Properties</font></strong></td>")
                         textBuilder.Append("</tr>")
                         If blnBigReport Then
-                            i = InStr(mObject.ToString, ".")
+                            i = InStr(mObject, ".")
                             TableName = Mid(mObject, i + 1)
                             SchemaName = Mid(mObject, 1, i - 1)
                             ds = QueryString("xxx", mScripts.TableSchema1(TableName, SchemaName), dbname, 30)
@@ -1482,7 +1482,7 @@ Public Class frmBio
                         textBuilder.Append("</tr>")
                         Dim TriggerName As String = String.Empty
                         If blnBigReport Then
-                            i = InStr(mObject.ToString, ".")
+                            i = InStr(mObject, ".")
                             ' TriggerName holds the part of mObject after the dot, the table's own
                             ' name, and the trigger list is looked up by it.
                             TriggerName = Mid(mObject, i + 1)
@@ -1558,7 +1558,7 @@ Public Class frmBio
                         textBuilder.Append("<td width=20% vAlign=top align=left bgcolor=#d3f2c9><strong><font size=2 face=Arial, Helvetica, sans-serif>Default Value</font></strong></td>")
                         textBuilder.Append("</tr>")
                         If blnBigReport Then
-                            i = InStr(mObject.ToString, ".")
+                            i = InStr(mObject, ".")
                             Dim tblDefaults As String = String.Empty
                             tblDefaults = Mid(mObject, i + 1)
                             ds = QueryString("xxx", mScripts.TableDefaults(tblDefaults), dbname, 30)
@@ -1588,7 +1588,7 @@ Public Class frmBio
                         textBuilder.Append("<td width=20% vAlign=top align=left bgcolor=#d3f2c9><strong><font size=2 face=Arial, Helvetica, sans-serif>Rule Text</font></strong></td>")
                         textBuilder.Append("</tr>")
                         If blnBigReport Then
-                            i = InStr(mObject.ToString, ".")
+                            i = InStr(mObject, ".")
                             Dim RuleName As String = String.Empty
                             RuleName = Mid(mObject, i + 1)
                             ds = QueryString("xxx", mScripts.TableRules(RuleName), dbname, 30)
@@ -1647,7 +1647,7 @@ Public Class frmBio
                         textBuilder.Append("<tr>")
                         textBuilder.Append("<td width=30% vAlign=top align=left bgcolor=#d3f2c9><strong><font size=2 face=Arial, Helvetica, sans-serif>Object Code</font></strong></td>")
                         textBuilder.Append("</tr>")
-                        i = InStr(mObject.ToString, ".")
+                        i = InStr(mObject, ".")
                         TableName = Mid(mObject, i + 1)
                         SchemaName = Mid(mObject, 1, i - 1)
                         Script = mScriptObj.GenerateViewScript(dbname, TableName, SchemaName)
@@ -1664,7 +1664,7 @@ Public Class frmBio
                         textBuilder.Append("<table width=100% border=0 cellspacing=0 bordercolor=#FFFFFF>")
                         If blnBigReport Then
                             i = 0
-                            i = InStr(mObject.ToString, ".")
+                            i = InStr(mObject, ".")
                             TableName = Mid(mObject, i + 1)
                             ds = QueryString("xxx", mScripts.TableCreateDate(TableName), dbname, 30)
                         End If
@@ -1738,7 +1738,7 @@ Public Class frmBio
                         textBuilder.Append("<td width=25% vAlign=top align=left bgcolor=#d3f2c9><strong><font size=2 face=Arial, Helvetica, sans-serif>IsUDDT</font></strong></td>")
                         textBuilder.Append("</tr>")
                         If blnBigReport Then
-                            i = InStr(mObject.ToString, ".")
+                            i = InStr(mObject, ".")
                             TableName = Mid(mObject, i + 1)
                             ds = QueryString("xxx", mScripts.ViewRPT(TableName), dbname, 30)
                         End If
@@ -1773,7 +1773,7 @@ Public Class frmBio
                         textBuilder.Append("</tr>")
                         If blnBigReport Then
                             i = 0
-                            i = InStr(mObject.ToString, ".")
+                            i = InStr(mObject, ".")
                             TableName = Mid(mObject, i + 1)
                             SchemaName = Mid(mObject, 1, i - 1)
                             ds = QueryString("xxx", mScripts.ViewExtProp(TableName, SchemaName), dbname, 30)
@@ -1795,7 +1795,7 @@ Public Class frmBio
                 End Select
             End If      ' end view section
 
-            If String.Compare(type.ToString, "p", True, New System.Globalization.CultureInfo("en-US", True)) = 0 Then 'start procs section
+            If String.Compare(type, "p", True, New System.Globalization.CultureInfo("en-US", True)) = 0 Then 'start procs section
                 Select Case sFunction
                     ' Procedure, view and function creation dates all reuse
                     ' mScripts.TableCreateDate, keyed by the name after the dot.
@@ -1803,7 +1803,7 @@ Public Class frmBio
                         textBuilder.Append("<table width=100% border=0 cellspacing=0 bordercolor=#FFFFFF>")
                         If blnBigReport Then
                             i = 0
-                            i = InStr(mObject.ToString, ".")
+                            i = InStr(mObject, ".")
                             TableName = Mid(mObject, i + 1)
                             ds = QueryString("xxx", mScripts.TableCreateDate(TableName), dbname, 30)
                         End If
@@ -1849,7 +1849,7 @@ Public Class frmBio
                         textBuilder.Append("<td width=30% vAlign=top align=left bgcolor=#d3f2c9><strong><font size=2 face=Arial, Helvetica, sans-serif>Allow Nulls</font></strong></td>")
                         textBuilder.Append("</tr>")
                         If blnBigReport Then
-                            i = InStr(mObject.ToString, ".")
+                            i = InStr(mObject, ".")
                             TableName = Mid(mObject, i + 1)
                             ds = QueryString("xxx", mScripts.ProcParamsRPT(TableName), dbname, 30)
                         End If
@@ -1881,7 +1881,7 @@ Public Class frmBio
                         textBuilder.Append("<td width=30% vAlign=top align=left bgcolor=#d3f2c9><strong><font size=2 face=Arial, Helvetica, sans-serif>Object Code</font></strong></td>")
                         textBuilder.Append("</tr>")
                         If blnBigReport Then
-                            i = InStr(mObject.ToString, ".")
+                            i = InStr(mObject, ".")
                             TableName = Mid(mObject, i + 1)
                             ds = QueryString("xxx", mScripts.ProcTextRPT(TableName), dbname, 30)
                         End If
@@ -1902,13 +1902,13 @@ Public Class frmBio
                 End Select
             End If      ' end procs section
 
-            If String.Compare(type.ToString, "f", True, New System.Globalization.CultureInfo("en-US", True)) = 0 Then 'start function section
+            If String.Compare(type, "f", True, New System.Globalization.CultureInfo("en-US", True)) = 0 Then 'start function section
                 Select Case sFunction
                     Case "TableCreateDate"
                         textBuilder.Append("<table width=100% border=0 cellspacing=0 bordercolor=#FFFFFF>")
                         If blnBigReport Then
                             i = 0
-                            i = InStr(mObject.ToString, ".")
+                            i = InStr(mObject, ".")
                             TableName = Mid(mObject, i + 1)
                             ds = QueryString("xxx", mScripts.TableCreateDate(TableName), dbname, 30)
                         End If
@@ -1955,7 +1955,7 @@ Public Class frmBio
                         textBuilder.Append("<td width=15% vAlign=top align=left bgcolor=#d3f2c9><strong><font size=2 face=Arial, Helvetica, sans-serif>Allow Nulls</font></strong></td>")
                         textBuilder.Append("</tr>")
                         If blnBigReport Then
-                            i = InStr(mObject.ToString, ".")
+                            i = InStr(mObject, ".")
                             TableName = Mid(mObject, i + 1)
                             ds = QueryString("xxx", mScripts.FunctionParamsRPT(TableName), dbname, 30)
                         End If
@@ -1992,7 +1992,7 @@ Public Class frmBio
                         textBuilder.Append("<td width=30% vAlign=top align=left bgcolor=#d3f2c9><strong><font size=2 face=Arial, Helvetica, sans-serif>Object Code</font></strong></td>")
                         textBuilder.Append("</tr>")
                         If blnBigReport Then
-                            i = InStr(mObject.ToString, ".")
+                            i = InStr(mObject, ".")
                             TableName = Mid(mObject, i + 1)
                             ds = QueryString("xxx", mScripts.ProcTextRPT(TableName), dbname, 30)
                         End If
