@@ -212,7 +212,7 @@ Friend Module mScriptObj
                 ' The header is written only on a root call. root is passed ByVal, so clearing it
                 ' affects only this call.
                 If root = True Then
-                    DependReport("<b>" & obj.ToString & "</b><font face=arial color=blue size=2>" & Space(1) & bObjType(xType) & "</font>" & " has the following children:")
+                    DependReport("<b>" & obj & "</b><font face=arial color=blue size=2>" & Space(1) & bObjType(xType) & "</font>" & " has the following children:")
                     root = False
 
                 Else : iStep += 1
@@ -247,7 +247,7 @@ Friend Module mScriptObj
                                 Else : objtyp = s.GetColumnString(i, 1).ToString
 
                                 End If
-                                If String.Compare(s.GetColumnString(i, 2).ToString, obj.ToString, True) <> 0 Or s.GetColumnString(i, 2).ToString.Length > 0 Then
+                                If String.Compare(s.GetColumnString(i, 2).ToString, obj, True) <> 0 Or s.GetColumnString(i, 2).ToString.Length > 0 Then
                                     ' Each line goes both into the returned string and into
                                     ' ObjDep.txt. Keep the two strings identical. i is the row
                                     ' number within the current result set, so the numbering
@@ -305,7 +305,7 @@ Friend Module mScriptObj
                 ' iStep is 1 at the start of every parent report.
                 iStep = 0
                 iStep += 1
-                DependReport("<b>" & obj.ToString & "</b><font face=arial color=blue size=2>" & Space(1) & bObjType(xtype) & "</font> Dependencies:")
+                DependReport("<b>" & obj & "</b><font face=arial color=blue size=2>" & Space(1) & bObjType(xtype) & "</font> Dependencies:")
                 For j = 1 To s.ResultSets
                     s.CurrentResultSet = j
                     If Not s Is Nothing Then
@@ -333,7 +333,7 @@ Friend Module mScriptObj
                                 ' Rows that name the object itself, compared case-insensitively,
                                 ' and rows with type code 64 are left out of both the returned
                                 ' string and the file.
-                                If String.Compare(s.GetColumnString(i, 2).ToString, obj.ToString, True) <> 0 And String.Compare(s.GetColumnString(i, 1).ToString, "64", True) <> 0 Then
+                                If String.Compare(s.GetColumnString(i, 2).ToString, obj, True) <> 0 And String.Compare(s.GetColumnString(i, 1).ToString, "64", True) <> 0 Then
                                     report = report & (("<blockquote>" & i.ToString & ". " & (s.GetColumnString(i, 2).ToString) & Space(1) & objtyp & "</blockquote>"))
                                     DependReport("<blockquote>" & i.ToString & ". " & (s.GetColumnString(i, 2).ToString) & Space(1) & objtyp & "</blockquote>")
                                 End If
