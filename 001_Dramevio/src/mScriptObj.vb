@@ -461,7 +461,7 @@ Friend Module mScriptObj
                 ANSI_Script = SQLDMO.SQLDMO_SCRIPT2_TYPE.SQLDMOScript2_AnsiFile
             End If
 
-            dbs = CType(sqlserver.Databases.Item(db), SQLDMO.Database)
+            dbs = sqlserver.Databases.Item(db)
 
             sScript = (dbs.StoredProcedures.Item(sp, ObjOwner).Script(SQLDMO.SQLDMO_SCRIPT_TYPE.SQLDMOScript_Drops, , ANSI_Script))
 
