@@ -98,7 +98,6 @@ Module mScripts
                 If sText Is Nothing OrElse sText.Length = 0 Then sText = "No Text Found"
                 ds = Nothing : ad = Nothing
                 sText = Replace(sText, vbCr, "")
-                sText = Replace(sText, Chr(13), "")
                 sText = Replace(sText, vbLf, "")
             End If
             Return sText
