@@ -13,7 +13,7 @@ Public Class frmScriptOptions
                 ' The path is replaced only when the user confirms. Cancelling the browser keeps
                 ' whatever is in the text box.
                 If .ShowDialog = DialogResult.OK Then
-                    txtSavePath.Text = .SelectedPath.ToString
+                    txtSavePath.Text = .SelectedPath
                 End If
             End With
 
@@ -57,7 +57,7 @@ Public Class frmScriptOptions
             End If
 
             If txtSavePath.Text.Length > 0 Then
-                mScriptObj.xSavePath = txtSavePath.Text.ToString
+                mScriptObj.xSavePath = txtSavePath.Text
             End If
 
             If chkBios.CheckState = CheckState.Checked Then
@@ -228,7 +228,7 @@ Public Class frmScriptOptions
             Try
                 ' A blank path is never stored, so the last saved path survives an empty text box.
                 If txtSavePath.Text.Length > 0 Then
-                    My.Settings.scriptpath = txtSavePath.Text.ToString
+                    My.Settings.scriptpath = txtSavePath.Text
                     My.Settings.Save()
                 End If
                 If chkDefault.CheckState = CheckState.Checked Then
