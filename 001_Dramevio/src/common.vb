@@ -35,7 +35,7 @@ Module Common
     Friend mFinishTime As DateTime
     'Check the stored version list for a SQL Server 2005 entry of this server
     Friend Function Is2005(ByVal srv As String) As Boolean
-        Dim bold As Boolean = False
+        Dim found As Boolean = False
         If srv IsNot Nothing AndAlso srv.Length > 0 Then
             Dim arrSVR() As String = Split(My.Settings.svrversion, "^")
             For Each item As String In arrSVR
@@ -47,10 +47,10 @@ Module Common
                     item = Replace(item, "^", "")
                     item = Replace(item, "~", "")
                     If String.Compare(item, "9", True) = 0 Then
-                        bold = True
+                        found = True
                         Exit For
                     Else
-                        bold = False
+                        found = False
                     End If
                 End If
             Next
@@ -58,7 +58,7 @@ Module Common
             MsgBox("SQL Server is null", MsgBoxStyle.Exclamation, "Is2005")
             Return False
         End If
-        Return bold
+        Return found
     End Function
     Friend Sub SaveSQLVersionInfo(ByVal item As String)
         Try
