@@ -333,23 +333,23 @@ Module Common
                     arrDbMappings = smoSQLServer.Logins(nSearch).EnumDatabaseMappings()
                     mStr.Append("<b>&nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp Has Database Access To:</b><br />")
                     If Not arrDbMappings Is Nothing Then
-                        Dim str1, str2, str3 As Integer
-                        For str1 = 0 To CInt(arrDbMappings.GetUpperBound(0))
-                            str2 = InStr(arrDbMappings.GetValue(str1).ToString, "Database=")
-                            str3 = InStr(arrDbMappings.GetValue(str1).ToString, "User=")
+                        Dim nMap, nDbPos, nUserPos As Integer
+                        For nMap = 0 To CInt(arrDbMappings.GetUpperBound(0))
+                            nDbPos = InStr(arrDbMappings.GetValue(nMap).ToString, "Database=")
+                            nUserPos = InStr(arrDbMappings.GetValue(nMap).ToString, "User=")
                             ' The length is counted from the start of the string, not from where
                             ' Mid begins. With "Database=" at 10 and "User=" at 25, Mid takes up
                             ' to 30 characters starting at 19, stopping early at the end of the
                             ' text.
-                            rnt = Mid(arrDbMappings.GetValue(str1).ToString, CInt(str2 + 9), CInt(str3 + 5))
+                            rnt = Mid(arrDbMappings.GetValue(nMap).ToString, CInt(nDbPos + 9), CInt(nUserPos + 5))
                             ' Brackets and semicolons are stripped so only the names remain around
                             ' the " as User: " label added next.
                             rnt = Replace(Replace(rnt, "[", ""), "]", "")
                             rnt = Replace(rnt, ";", "")
                             rnt = Replace(rnt, "User=", " <b>as User: </b>", )
-                            mStr.Append("&nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp" + CInt(str1 + 1).ToString + ". " + rnt + "<br />")
+                            mStr.Append("&nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp" + CInt(nMap + 1).ToString + ". " + rnt + "<br />")
                             rnt = String.Empty
-                        Next str1
+                        Next nMap
                     Else
                         Try
                             mStr.Append("&nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp" + "1".ToString + ". " + smoSQLServer.Logins(nSearch).DefaultDatabase + "<br />")
