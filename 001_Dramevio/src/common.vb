@@ -605,7 +605,7 @@ Module Common
     'Export the DataSet to file in DS3 format: Consists of a header row as the first line and data rows by CRLF.
     Friend Sub WriteDataSetToFile(ByVal ds As DataSet, ByVal dsname As String)
         Dim sLine As ArrayList
-        Dim new_str As Integer
+        Dim nLine As Integer
         Dim sTxt As String
         Dim strmw As StreamWriter = Nothing
         If ds Is Nothing Then
@@ -663,10 +663,10 @@ Module Common
                 ' The file is opened for append, so each export adds rows after those already
                 ' there, and ReadDs3file reads them all.
                 strmw = New StreamWriter(sAppPAth + My.Settings.ds3FilePath, True)
-                For new_str = 0 To CInt(sLine.Count - 1)
+                For nLine = 0 To CInt(sLine.Count - 1)
                     ' Carriage returns and line feeds inside field values are removed so each row
                     ' stays on one line, since ReadDs3file reads one row per ReadLine.
-                    sTxt = Replace(sLine.Item(CInt(new_str)).ToString, vbCr, "")
+                    sTxt = Replace(sLine.Item(CInt(nLine)).ToString, vbCr, "")
                     sTxt = Replace(sTxt, vbCr, "")
                     sTxt = Replace(sTxt, vbLf, "")
                     strmw.WriteLine(sTxt)
