@@ -1001,7 +1001,7 @@ Partial Public Class UserConn
     Private Sub CleanWindowTag()
         Try
             'This makes isowindow function work but prevents them from updating grid with new info until the form has reloaded
-            Common.ManageChildTag(Me.Tag.ToString(), 1)
+            Common.ManageChildTag(Me.Tag.ToString(), Common.ChildAction.RemoveFromChildrenArray)
             If Not (ObjHashTable Is Nothing) Then
                 ObjHashTable.Clear()
                 ObjHashTable.Dispose()

@@ -387,7 +387,7 @@ Module Common
             Try
                 ' Action 1 removes this window's tag, and the tree selection then moves up. Once
                 ' one child window or none is left, the tag list is emptied.
-                ManageChildTag(mTag, 1)
+                ManageChildTag(mTag, ChildAction.RemoveFromChildrenArray)
                 SelectParentNode()
                 If CountChildWindows(frmMain) <= 1 Then arrChildren.Clear()
             Catch x As Exception
