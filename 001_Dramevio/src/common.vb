@@ -258,8 +258,8 @@ Module Common
         mBeReport.Append("<meta http-equiv=Content-Type content=text/html; charset=utf-8> ")
         mBeReport.Append("<title>Login Report</title></head>")
         mBeReport.Append("<body>")
-        mBeReport.Append("<blockquote><p><font color=#AE5700 size=4 face=Verdana, Arial, Helvetica, sans-serif>SQL SPY Login Report for " + CStr(sSRX.ToString()) + "</font><br />")
-        mBeReport.Append(CStr(Now().ToString) + "</p></blockquote>")
+        mBeReport.Append("<blockquote><p><font color=#AE5700 size=4 face=Verdana, Arial, Helvetica, sans-serif>SQL SPY Login Report for " + sSRX + "</font><br />")
+        mBeReport.Append(Now().ToString + "</p></blockquote>")
         strmw.Write(mBeReport)
         mBeReport.Length = 0
         strmw.Write("<blockquote>")
@@ -270,24 +270,24 @@ Module Common
         ' holding only the header, and that report is opened as usual.
         Try
             If ConnectToSQLServer() = True Then
-                frmS = New frmStatus(CInt(smoSQLServer.Logins.Count - 1))
+                frmS = New frmStatus(smoSQLServer.Logins.Count - 1)
                 frmS.Show()
                 Application.DoEvents()
                 frmS.ProgressBar1.Step = 1
-                For nSearch = 0 To CInt(smoSQLServer.Logins.Count - 1)
+                For nSearch = 0 To smoSQLServer.Logins.Count - 1
                     ' Cancelling stops the loop, but the partial report is still closed, saved and
                     ' opened.
                     If blnCancel = True Then Exit For
                     Application.DoEvents()
-                    frmS.Label2.Text = "Checking Login: " + smoSQLServer.Logins(nSearch).Name.ToString
+                    frmS.Label2.Text = "Checking Login: " + smoSQLServer.Logins(nSearch).Name
                     Application.DoEvents()
                     ' Progress values run 0 to Count - 1, matching the maximum handed to
                     ' frmStatus.
-                    frmS.ProgressBar1.Value = CInt(nSearch)
+                    frmS.ProgressBar1.Value = nSearch
                     'Get Default Information
                     mStr.Append("<p>")
                     Try
-                        mStr.Append("<b>" & CInt(nSearch + 1).ToString + ". Login: </b>" & smoSQLServer.Logins(nSearch).Name.ToString + "<br />")
+                        mStr.Append("<b>" & (nSearch + 1).ToString + ". Login: </b>" & smoSQLServer.Logins(nSearch).Name + "<br />")
                     Catch PBef As PropertyCannotBeRetrievedException
                         mStr.Append("<b>Login:</b> [???]<br />")
                     End Try
@@ -315,9 +315,9 @@ Module Common
                         If arrStrings.Count = 0 Then
                             mStr.Append("&nbsp &nbsp &nbsp &nbsp &nbsp 1. NONE")
                         End If
-                        For siLoop As Integer = 0 To CInt(arrStrings.Count - 1)
+                        For siLoop As Integer = 0 To arrStrings.Count - 1
                             If arrStrings(siLoop).ToString.Length > 0 Then
-                                mStr.Append("&nbsp &nbsp &nbsp &nbsp &nbsp &nbsp " + CInt(siLoop + 1).ToString + ". " + UCase(arrStrings(siLoop).ToString) + "<br />")
+                                mStr.Append("&nbsp &nbsp &nbsp &nbsp &nbsp &nbsp " + (siLoop + 1).ToString + ". " + UCase(arrStrings(siLoop).ToString) + "<br />")
                             Else
                                 mStr.Append("&nbsp &nbsp &nbsp &nbsp &nbsp &nbsp 1. NONE")
                             End If
@@ -334,25 +334,25 @@ Module Common
                     mStr.Append("<b>&nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp Has Database Access To:</b><br />")
                     If Not arrDbMappings Is Nothing Then
                         Dim nMap, nDbPos, nUserPos As Integer
-                        For nMap = 0 To CInt(arrDbMappings.GetUpperBound(0))
+                        For nMap = 0 To arrDbMappings.GetUpperBound(0)
                             nDbPos = InStr(arrDbMappings.GetValue(nMap).ToString, "Database=")
                             nUserPos = InStr(arrDbMappings.GetValue(nMap).ToString, "User=")
                             ' The length is counted from the start of the string, not from where
                             ' Mid begins. With "Database=" at 10 and "User=" at 25, Mid takes up
                             ' to 30 characters starting at 19, stopping early at the end of the
                             ' text.
-                            rnt = Mid(arrDbMappings.GetValue(nMap).ToString, CInt(nDbPos + 9), CInt(nUserPos + 5))
+                            rnt = Mid(arrDbMappings.GetValue(nMap).ToString, nDbPos + 9, nUserPos + 5)
                             ' Brackets and semicolons are stripped so only the names remain around
                             ' the " as User: " label added next.
                             rnt = Replace(Replace(rnt, "[", ""), "]", "")
                             rnt = Replace(rnt, ";", "")
                             rnt = Replace(rnt, "User=", " <b>as User: </b>", )
-                            mStr.Append("&nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp" + CInt(nMap + 1).ToString + ". " + rnt + "<br />")
+                            mStr.Append("&nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp" + (nMap + 1).ToString + ". " + rnt + "<br />")
                             rnt = String.Empty
                         Next nMap
                     Else
                         Try
-                            mStr.Append("&nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp" + "1".ToString + ". " + smoSQLServer.Logins(nSearch).DefaultDatabase + "<br />")
+                            mStr.Append("&nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp" + "1" + ". " + smoSQLServer.Logins(nSearch).DefaultDatabase + "<br />")
                         Catch within As PropertyCannotBeRetrievedException
                         End Try
                     End If
@@ -380,7 +380,7 @@ Module Common
             strmw.Close()
             fsb.Close()
             If IO.File.Exists(sAppPAth + My.Settings.tempfolderpath + "/" + sTitle) = True Then
-                Dim sText As String = "file:///" + sAppPAth + CStr(My.Settings.tempfolderpath) + "/" + sTitle
+                Dim sText As String = "file:///" + sAppPAth + My.Settings.tempfolderpath + "/" + sTitle
 
                 Call ProcessOpen(sText)
             End If
