@@ -122,7 +122,7 @@ Module Common
                     arrVersion.Sort()
                     ' Pieces had their "^" added back above, so item only matches when passed in
                     ' its stored form ending in "^". The search ignores case.
-                    Dim pos As Integer = arrVersion.BinarySearch(CStr(item.ToString), New System.Collections.CaseInsensitiveComparer())
+                    Dim pos As Integer = arrVersion.BinarySearch(item, New System.Collections.CaseInsensitiveComparer())
                     If pos > -1 Then
                         checkExist = True
                     Else
@@ -523,7 +523,7 @@ Module Common
                 ' of the insertion point) and an exception returns -1000. A Nothing list returns
                 ' 0, so callers must check for Nothing first, as ManageChildTag does.
                 arrChildren.Sort()
-                Dim pos As Integer = arrChildren.BinarySearch(CStr(mTag), New System.Collections.CaseInsensitiveComparer())
+                Dim pos As Integer = arrChildren.BinarySearch(mTag, New System.Collections.CaseInsensitiveComparer())
                 Return pos
             End If
         Catch ex As Exception
@@ -542,7 +542,7 @@ Module Common
                 Select Case mAction
                     Case 0
                         If i < 0 Then
-                            arrChildren.Add(CStr(mTag.ToString))
+                            arrChildren.Add(mTag)
                         End If
                     Case 1
                         ' Action 0 adds the tag if absent, 1 removes it if present, and 2 does
@@ -572,12 +572,12 @@ Module Common
                     ' landing between 10 and 100. So 250 becomes 25, 4567 becomes 46, 12345
                     ' becomes 12 and 999 becomes 100. CInt rounds halves to even, so 125 becomes
                     ' 12.
-                    Dim ix As Integer = CInt(xstr.Length) - 2
+                    Dim ix As Integer = xstr.Length - 2
                     If ix > 2 Then
-                        retstr = CStr("1") + StrDup(ix, "0").ToString
+                        retstr = "1" + StrDup(ix, "0")
                         retlong = CDbl(new_value) / CLng(retstr)
                         If retlong < 101 Then
-                            Return CInt(CDbl(Math.Round(retlong, 0)))
+                            Return CInt(Math.Round(retlong, 0))
                         Else
                             retlong = new_value / 10
                             Return CInt(retlong)
@@ -623,39 +623,39 @@ Module Common
                     Dim xItem As String = srSchema.ReadLine()
                     srSchema.Close()
                     If xItem.Length > 0 Then
-                        Dim i As Integer = InStr(xItem.ToString, "=")
+                        Dim i As Integer = InStr(xItem, "=")
                         If i > 0 Then
                             ' The delimiter is up to four characters after the first "=" on the
                             ' schema file's first line. For example, "Delim=;;;;;" gives ";;;;"
                             ' and "Delim=|" gives "|". ReadDs3file reads it the same way, so
                             ' writer and reader agree only while the schema file is unchanged. A
                             ' line without "=" stops the export.
-                            strDelim = Mid(xItem.ToString, i + 1, 4)
+                            strDelim = Mid(xItem, i + 1, 4)
                         Else
                             MsgBox("Common.WriteDataSetToFile - i=0", MsgBoxStyle.Exclamation, "Value is Nothing")
                             Exit Sub
                         End If
                     End If
                 Else
-                    MsgBox("Common.WriteDataSetToFile - " + sAppPAth + My.Settings.xSchema.ToString + " not found", MsgBoxStyle.Exclamation, "File Not Found")
+                    MsgBox("Common.WriteDataSetToFile - " + sAppPAth + My.Settings.xSchema + " not found", MsgBoxStyle.Exclamation, "File Not Found")
                     Exit Sub
                 End If
 
                 'build your arraylist
                 sLine = New ArrayList
                 Dim x, y As Integer
-                For x = 0 To CInt(ds.Tables(dsname).Rows.Count - 1)
+                For x = 0 To ds.Tables(dsname).Rows.Count - 1
                     Dim sb As New Text.StringBuilder
                     sLine.Add(sb)
-                    For y = 0 To CInt(ds.Tables(dsname).Columns.Count - 1)
+                    For y = 0 To ds.Tables(dsname).Columns.Count - 1
                         sb.Append(ds.Tables(dsname).Rows(x)(y).ToString)
                         ' Each field but the last is followed by a quote and the delimiter, the
                         ' last by a lone quote, and nothing comes before the first. With delimiter
                         ' "|", the row a, b, c is written as a"|b"|c". ReadDs3file strips every
                         ' quote and splits on the delimiter, so fields must not contain the
                         ' delimiter, and any quotes inside them are lost on reading.
-                        If y <> CInt(ds.Tables(dsname).Columns.Count - 1) Then sb.Append(CStr("""" + strDelim.ToString + ""))
-                        If y = CInt(ds.Tables(dsname).Columns.Count - 1) Then sb.Append(CStr(""""))
+                        If y <> ds.Tables(dsname).Columns.Count - 1 Then sb.Append("""" + strDelim)
+                        If y = ds.Tables(dsname).Columns.Count - 1 Then sb.Append("""")
                     Next
                 Next
                 'write your arraylist to the file
@@ -663,10 +663,10 @@ Module Common
                 ' The file is opened for append, so each export adds rows after those already
                 ' there, and ReadDs3file reads them all.
                 strmw = New StreamWriter(sAppPAth + My.Settings.ds3FilePath, True)
-                For nLine = 0 To CInt(sLine.Count - 1)
+                For nLine = 0 To sLine.Count - 1
                     ' Carriage returns and line feeds inside field values are removed so each row
                     ' stays on one line, since ReadDs3file reads one row per ReadLine.
-                    sTxt = Replace(sLine.Item(CInt(nLine)).ToString, vbCr, "")
+                    sTxt = Replace(sLine.Item(nLine).ToString, vbCr, "")
                     sTxt = Replace(sTxt, vbCr, "")
                     sTxt = Replace(sTxt, vbLf, "")
                     strmw.WriteLine(sTxt)
@@ -700,18 +700,18 @@ Module Common
                 srSchema.Close()
                 srSchema = Nothing
                 If xItem.Length > 0 Then
-                    Dim i As Integer = InStr(xItem.ToString, "=")
+                    Dim i As Integer = InStr(xItem, "=")
                     If i > 0 Then
                         ' Same rule as WriteDataSetToFile. Here, though, a line without "=" only
                         ' shows a message and reading goes on with an empty delimiter. Split then
                         ' returns each line whole, and it lands in Col1.
-                        strDelim = Mid(xItem.ToString, i + 1, 4)
+                        strDelim = Mid(xItem, i + 1, 4)
                     Else
                         MsgBox("Length is 0")
                     End If
                 End If
             Else
-                MsgBox("Common.ReadDs3file - " + sAppPAth + My.Settings.xSchema.ToString + " not found", MsgBoxStyle.Exclamation, "File Not Found")
+                MsgBox("Common.ReadDs3file - " + sAppPAth + My.Settings.xSchema + " not found", MsgBoxStyle.Exclamation, "File Not Found")
                 Exit Sub
             End If
             ds3 = New DataSet()
@@ -719,7 +719,7 @@ Module Common
             ' these tables don't depend on the user's regional settings.
             ds3.Locale = New System.Globalization.CultureInfo("", True)
             ' A missing data file is not reported; nothing is built.
-            If File.Exists(sAppPAth + My.Settings.ds3FilePath.ToString) = True Then
+            If File.Exists(sAppPAth + My.Settings.ds3FilePath) = True Then
                 Dim dt3 As New DataTable("ds3")
                 dt3.Columns.Add("Col1")
                 dt3.Columns.Add("Col2")
@@ -736,7 +736,7 @@ Module Common
                 ' An empty row always comes first, ahead of the file's rows.
                 Dim row0 As DataRow = dt3.NewRow()
                 dt3.Rows.Add(row0)
-                srr = New StreamReader(sAppPAth + My.Settings.ds3FilePath.ToString)
+                srr = New StreamReader(sAppPAth + My.Settings.ds3FilePath)
                 Dim str As String = String.Empty
                 Do
                     str = srr.ReadLine()
