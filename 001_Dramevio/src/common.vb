@@ -775,7 +775,7 @@ Module Common
             If en.Length <= 0 Then Return String.Empty
             oDe = New IvyEN.IvyEncrypt.IvyEn
             oDe.KeyPhrase = My.Settings.mModLevel.ToString()
-            strPwd = Trim(oDe.Text2Decrypt(en.ToString()))
+            strPwd = Trim(oDe.Text2Decrypt(en))
             If Not oDe Is Nothing Then
                 oDe.Dispose()
                 oDe = Nothing
@@ -818,7 +818,7 @@ Module Common
             fiConn = sAppPAth + "/c7f/lconfig_" + Replace(srv.ToString, "\", "@").ToString + ".c7f"
             If IO.File.Exists(fiConn) = True Then
                 Dim mstr As String = String.Empty
-                If IO.File.Exists(fiConn.ToString) = True Then
+                If IO.File.Exists(fiConn) = True Then
                     srConn = New System.IO.StreamReader(fiConn)
                     mstr = srConn.ReadLine()
                     srConn.Close()
@@ -846,7 +846,7 @@ Module Common
             fiConn = sAppPAth + "\c7f\pconfig_" + Replace(srv.ToString, "\", "@").ToString + ".c7f" 'Decryption needed
             If IO.File.Exists(fiConn) = True Then
                 Dim mstr As String = String.Empty
-                If IO.File.Exists(fiConn.ToString) = True Then
+                If IO.File.Exists(fiConn) = True Then
                     srConn = New System.IO.StreamReader(fiConn)
                     ' An empty file hands Nothing to DecryptPwd. That failure is caught below and
                     ' becomes an empty string.
@@ -860,7 +860,7 @@ Module Common
             End If
         Catch ex As Exception
             If Err.Number <> 0 Then
-                Call ErrHandler(Err.Number, ex.Message.ToString, System.Reflection.MethodBase.GetCurrentMethod().Name.ToString)
+                Call ErrHandler(Err.Number, ex.Message, System.Reflection.MethodBase.GetCurrentMethod().Name.ToString)
             End If
             Return String.Empty
         End Try
@@ -887,7 +887,7 @@ Module Common
             Return sConnect
         Catch ex As Exception
             If Err.Number <> 0 Then
-                Call ErrHandler(Err.Number, ex.Message.ToString, System.Reflection.MethodBase.GetCurrentMethod().Name.ToString)
+                Call ErrHandler(Err.Number, ex.Message, System.Reflection.MethodBase.GetCurrentMethod().Name.ToString)
             End If
             Return String.Empty
         End Try
@@ -905,7 +905,7 @@ Module Common
             Return sConnect
         Catch ex As Exception
             If Err.Number <> 0 Then
-                Call ErrHandler(Err.Number, ex.Message.ToString, System.Reflection.MethodBase.GetCurrentMethod().Name.ToString)
+                Call ErrHandler(Err.Number, ex.Message, System.Reflection.MethodBase.GetCurrentMethod().Name.ToString)
             End If
             Return String.Empty
         End Try
@@ -925,7 +925,7 @@ Module Common
             Return sConnect
         Catch ex As Exception
             If Err.Number <> 0 Then
-                Call ErrHandler(Err.Number, ex.Message.ToString, System.Reflection.MethodBase.GetCurrentMethod().Name.ToString)
+                Call ErrHandler(Err.Number, ex.Message, System.Reflection.MethodBase.GetCurrentMethod().Name.ToString)
             End If
             Return String.Empty
         End Try
@@ -941,7 +941,7 @@ Module Common
             Return sConnect
         Catch ex As Exception
             If Err.Number <> 0 Then
-                Call ErrHandler(Err.Number, ex.Message.ToString, System.Reflection.MethodBase.GetCurrentMethod().Name.ToString)
+                Call ErrHandler(Err.Number, ex.Message, System.Reflection.MethodBase.GetCurrentMethod().Name.ToString)
             End If
             Return String.Empty
         End Try
@@ -968,7 +968,7 @@ Module Common
             ErrCode = 0
             ' "x", in any case, means master. This overload also stores the database in the
             ' module's sDBx, so later calls to the parameterless connection builders use it too.
-            If String.Compare(LCase(db.ToString), LCase("x"), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
+            If String.Compare(LCase(db), LCase("x"), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
                 sDBx = "master"
             Else
                 sDBx = db
@@ -1073,7 +1073,7 @@ Module Common
             End If
             ''''****** End Function Param checks ******
             ErrCode = 0
-            If String.Compare(LCase(db.ToString), LCase("x"), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
+            If String.Compare(LCase(db), LCase("x"), True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
                 db = "master"
             Else
                 db = db
@@ -1152,7 +1152,7 @@ Module Common
     Friend Sub SelectParentNode()
         Try
             If frmMain.XTree.SelectedNode Is Nothing Then Return
-            Dim pText As String = frmMain.XTree.SelectedNode.Text.ToString
+            Dim pText As String = frmMain.XTree.SelectedNode.Text
             Dim xParent As TreeNode = frmMain.XTree.SelectedNode.Parent
             frmMain.XTree.HideSelection = False
             ' The four group nodes keep their selection. For any other node, the selection goes to
@@ -1165,7 +1165,7 @@ Module Common
                 Case "live monitoring"
                 Case Else
                     If CountChildWindows(frmMain) < 1 Then SetActiveNodeToRoot() : Exit Sub
-                    If String.Compare(frmMain.XTree.SelectedNode.Text.ToString, "databases", True, System.Globalization.CultureInfo.InvariantCulture) <> 0 Then
+                    If String.Compare(frmMain.XTree.SelectedNode.Text, "databases", True, System.Globalization.CultureInfo.InvariantCulture) <> 0 Then
                         frmMain.XTree.SelectedNode = xParent
                         Exit Sub
                     End If
@@ -1194,7 +1194,7 @@ Module Common
             For Each frmMain In xParentForm.MdiChildren
                 ' Like with a leading "*" matches titles ending in "User Connections". Under the
                 ' default binary comparison, case must match.
-                If frmMain.Text.ToString Like frmName Then
+                If frmMain.Text Like frmName Then
                     intNumberOfChildForms += 1
                 End If
             Next frmMain
