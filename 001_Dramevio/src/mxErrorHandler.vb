@@ -65,17 +65,17 @@ Module mxErrorHandler
                 Common.ErrCode = 17
             Case 18456
                 Common.ErrCode = 18456
-                sErrString = "Error Number:" & errornum & vbCrLf & "Error Description:" & errString.ToString & vbCrLf & "Routine:" & fromWhere & vbCrLf
+                sErrString = "Error Number:" & errornum & vbCrLf & "Error Description:" & errString & vbCrLf & "Routine:" & fromWhere & vbCrLf
             Case 18452
                 Common.ErrCode = 18452
             Case 60210
                 Common.ErrCode = 60210
             Case 233
-                sErrString = "Error Number:" & errornum & vbCrLf & "Error Description:" & errString.ToString & vbCrLf & "Routine:" & fromWhere & vbCrLf
+                sErrString = "Error Number:" & errornum & vbCrLf & "Error Description:" & errString & vbCrLf & "Routine:" & fromWhere & vbCrLf
             Case 170
-                sErrString = "Error Number:" & errornum & vbCrLf & "Error Description:" & errString.ToString & vbCrLf & "Routine:" & fromWhere & vbCrLf
+                sErrString = "Error Number:" & errornum & vbCrLf & "Error Description:" & errString & vbCrLf & "Routine:" & fromWhere & vbCrLf
             Case 911
-                sErrString = "Error Number:" & errornum & vbCrLf & "Error Description:" & errString.ToString & vbCrLf & "Routine:" & fromWhere & vbCrLf
+                sErrString = "Error Number:" & errornum & vbCrLf & "Error Description:" & errString & vbCrLf & "Routine:" & fromWhere & vbCrLf
             Case 515
                 sErrString = "Error Number:" & errornum & vbCrLf & "Error Description:Database has a null value for the dbowner." & vbCrLf & "Routine:" & fromWhere & vbCrLf
                 MsgBox(sErrString & vbCrLf & "This may be caused by a restored Database. Window will now close.", MsgBoxStyle.Exclamation, "Message: Null Value Error")
@@ -100,7 +100,7 @@ Module mxErrorHandler
                 ' The literal " " and Space(1) together put two spaces between the date and the
                 ' time.
                 Dim ErrHead As String = Common.OdessaHeader & " " & Now.ToLongDateString & " " & Space(1) & Now.ToLongTimeString & vbCrLf
-                Dim s As String = ErrHead & vbCrLf & str & vbCrLf & "Culture: " & currentCulture.Name.ToString & vbCrLf & StrDup(20, "-") & vbCrLf
+                Dim s As String = ErrHead & vbCrLf & str & vbCrLf & "Culture: " & currentCulture.Name & vbCrLf & StrDup(20, "-") & vbCrLf
                 ' Append is True, so each entry is added to the end of the file.
                 My.Computer.FileSystem.WriteAllText(Common.sAppPAth & "\ErrorLog.txt", s, True)
             End If
