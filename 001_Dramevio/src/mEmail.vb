@@ -7,13 +7,12 @@ Module mEmail
                              ByVal Subject As String, _
                              ByVal Body As String) As Boolean
         Try
-            ' The parameter names are crossed here and again in the constructor, so the first
-            ' argument ends up as the sender and the second as the recipient.
+            ' The first argument is the sender and the second the recipient.
             ' The recipients may be a ';'-separated list; MailMessage takes them separated by ','.
-            Dim fromAddress As String = sendTo.Replace(";", ",")
-            Dim toAddress As New MailAddress([From])
+            Dim recipients As String = sendTo.Replace(";", ",")
+            Dim senderAddress As New MailAddress([From])
             ' Create the message 
-            Using m As New MailMessage(toAddress.ToString(), fromAddress)
+            Using m As New MailMessage(senderAddress.ToString(), recipients)
                 With m
                     .Subject = Subject
                     .Body = Body
@@ -87,8 +86,8 @@ Module mEmail
         End Try
     End Function
 
-    Friend Function SendEmailNew(ByVal _to As String, _
-                                 ByVal from As String, _
+    Friend Function SendEmailNew(ByVal sender As String, _
+                                 ByVal recipients As String, _
                                  ByVal subject As String, _
                                  ByVal dg As DataGridView, _
                                  ByVal qnameX As String) As Boolean
@@ -108,7 +107,7 @@ Module mEmail
             sr.Close()
             sr = Nothing
 
-            If Not (SendTheDamnMail(_to, from, subject, sResultsTable)) Then Return False
+            If Not (SendTheDamnMail(sender, recipients, subject, sResultsTable)) Then Return False
             Return True
 
         Catch ex As Exception
@@ -120,8 +119,8 @@ Module mEmail
 
     End Function
 
-    Friend Function SendEmailNew(ByVal _to As String, _
-                                 ByVal from As String, _
+    Friend Function SendEmailNew(ByVal sender As String, _
+                                 ByVal recipients As String, _
                                  ByVal subject As String, _
                                  ByVal ds As DataSet, _
                                  ByVal qnameX As String) As Boolean
@@ -138,7 +137,7 @@ Module mEmail
             sr.Close()
             sr = Nothing
 
-            If Not (SendTheDamnMail(_to, from, subject, sResultsTable)) Then Return False
+            If Not (SendTheDamnMail(sender, recipients, subject, sResultsTable)) Then Return False
             Return True
 
         Catch ex As Exception
@@ -170,8 +169,7 @@ Module mEmail
             If Not (IsMatch) Then MsgBox("Invalid format,enter Email address with this Format: myEmail@myServer.com, Please Try again", vbOKOnly) : Exit Sub
 
             If sTo.Length > 0 Then
-                ' strFrom goes into the _to slot and sTo into from. SendTheDamnMail takes its
-                ' first argument as the sender, so strFrom still sends the mail.
+                ' strFrom goes in as the sender and sTo as the recipients.
                 If SendEmailNew(strFrom, sTo, "Results for: " & CStr(sSRX.ToString()) & " " & CStr(q.ToString), dg, q) Then MsgBox("Email Sent")
             Else
                 Exit Sub
