@@ -165,12 +165,12 @@ Module mEmail
             Dim StringPattern As String = My.Settings.ValidPattern
             ' Option Compare Text makes this Like match case-insensitive. The whole input,
             ' including any ';'-separated list, must fit the one pattern.
-            Dim IsMatch As Boolean = sTo.ToString() Like StringPattern
+            Dim IsMatch As Boolean = sTo Like StringPattern
             If Not (IsMatch) Then MsgBox("Invalid format,enter Email address with this Format: myEmail@myServer.com, Please Try again", vbOKOnly) : Exit Sub
 
             If sTo.Length > 0 Then
                 ' strFrom goes in as the sender and sTo as the recipients.
-                If SendEmailNew(strFrom, sTo, "Results for: " & CStr(sSRX.ToString()) & " " & CStr(q.ToString), dg, q) Then MsgBox("Email Sent")
+                If SendEmailNew(strFrom, sTo, "Results for: " & sSRX & " " & q.ToString, dg, q) Then MsgBox("Email Sent")
             Else
                 Exit Sub
             End If
@@ -196,11 +196,11 @@ Module mEmail
             sTo = InputBox("Email to: (Seperate addresses by ';')", "Send Email")
             If sTo.Length = 0 Then Return
             Dim StringPattern As String = My.Settings.ValidPattern
-            Dim IsMatch As Boolean = sTo.ToString() Like StringPattern
+            Dim IsMatch As Boolean = sTo Like StringPattern
             If Not (IsMatch) Then MsgBox("Invalid format,enter Email address with this Format: myEmail@myServer.com, Please Try again", vbOKOnly) : Exit Sub
 
             If sTo.Length > 0 Then
-                If SendEmailNew(strFrom, sTo, "Results for: " & CStr(sSRX.ToString()) & " " & CStr(q.ToString), ds, q) Then MsgBox("Email Sent")
+                If SendEmailNew(strFrom, sTo, "Results for: " & sSRX & " " & q.ToString, ds, q) Then MsgBox("Email Sent")
             Else
                 Exit Sub
             End If
