@@ -21,17 +21,17 @@ Public Class frmSplash
             ' Text drawn this way is not repainted, so it is redrawn on every tick.
             Dim g As Graphics = Me.CreateGraphics
             Dim f As New Font("VERDANA", 12, FontStyle.Regular, GraphicsUnit.Point)
-            Dim l_S As String = ""
+            Dim sStage As String = ""
 
             Select Case pCounter
                 Case Is <= 20
-                    l_S = "Unpacking Files..." + pCounter.ToString + "%"
+                    sStage = "Unpacking Files..." + pCounter.ToString + "%"
                 Case 21 To 40
-                    l_S = "Initializing Assemblies..." + pCounter.ToString + "%"
+                    sStage = "Initializing Assemblies..." + pCounter.ToString + "%"
                 Case 41 To 70
-                    l_S = "Loading Tree..." + pCounter.ToString + "%"
+                    sStage = "Loading Tree..." + pCounter.ToString + "%"
                 Case 71 To 100
-                    l_S = "Validating Security..." + pCounter.ToString + "%"
+                    sStage = "Validating Security..." + pCounter.ToString + "%"
             End Select
 
             g.DrawString("", f, Brushes.Black, CInt(Me.Width / 5), (Me.Height - 75))
@@ -39,7 +39,7 @@ Public Class frmSplash
             ' Repaints the background so the previous stage text is erased before the new text is
             ' drawn.
             Me.Refresh()
-            g.DrawString(l_S, f, Brushes.Black, CInt(Me.Width / 5), (Me.Height - 75))
+            g.DrawString(sStage, f, Brushes.Black, CInt(Me.Width / 5), (Me.Height - 75))
             f.Dispose()
 
             If Not g Is Nothing Then
