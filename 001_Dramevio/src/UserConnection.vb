@@ -488,7 +488,7 @@ Partial Public Class UserConn
 
             G = sbdevent.Graphics
             ' Draws the panel text right-aligned in blue over the bar's background.
-            ' DataGridView2_MouseMove sets that text and turns the bar dark green.
+            ' ucGrid_MouseMove sets that text and turns the bar dark green.
             B = New SolidBrush(StatusBar1.BackColor)
             F = New StringFormat()
             R = CType(sbdevent.Bounds, RectangleF)
@@ -1244,7 +1244,7 @@ Partial Public Class UserConn
         End Try
     End Sub
 
-    Private Sub DataGridView2_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ucGrid.MouseMove
+    Private Sub ucGrid_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ucGrid.MouseMove
         Try
             With ucGrid
                 Dim Hti As DataGridView.HitTestInfo
@@ -1312,7 +1312,7 @@ Partial Public Class UserConn
         End Try
     End Sub
 
-    Private Sub DataGridView2_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ucGrid.MouseUp
+    Private Sub ucGrid_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ucGrid.MouseUp
         Try
             If Not (ucGrid.DataSource Is Nothing) Then
                 Dim hti As DataGridView.HitTestInfo = ucGrid.HitTest(e.X, e.Y)
