@@ -1085,7 +1085,7 @@ Partial Public Class UserConn
         Try
             If (tbThreshold.CheckState = CheckState.Checked) Then
                 If blnWriteBlockingInfo = True Then
-                    Dim SPIDBlockeeIndex As Integer = 0
+                    Dim BackslashPos As Integer = 0
                     Dim SPIDBlocker As Integer = 0
                     Dim SPIDBlockee As Integer = 0
                     Dim SPIDWaitTime As Double = 0
@@ -1097,14 +1097,14 @@ Partial Public Class UserConn
                         ' means no block.
                         SPIDBlockee = CInt(Me.ucGrid(0, RowItem.Index).Value)
                         SPIDBlocker = CInt(Me.ucGrid(1, RowItem.Index).Value)
-                        SPIDBlockeeIndex = InStr(ucGrid(2, RowItem.Index).Value.ToString(), "\", CompareMethod.Binary)
+                        BackslashPos = InStr(ucGrid(2, RowItem.Index).Value.ToString(), "\", CompareMethod.Binary)
                         ' The wait time is the text after the first backslash in column 2, cut to
                         ' four characters. "AWAITING COMMAND\12.5" gives 12.5, and a wait of 12345
                         ' is read as 1234. With no backslash InStr returns 0, so the first four
                         ' characters of the cell are parsed instead. If they are not numeric, the
                         ' parse throws and the remaining rows wait for the next tick. The server
                         ' writes the wait with a "." whatever the culture here.
-                        SPIDWaitTime = Double.Parse(Mid(ucGrid(2, RowItem.Index).Value.ToString(), SPIDBlockeeIndex + 1, 4), CultureInfo.InvariantCulture)
+                        SPIDWaitTime = Double.Parse(Mid(ucGrid(2, RowItem.Index).Value.ToString(), BackslashPos + 1, 4), CultureInfo.InvariantCulture)
                         If SPIDBlockee <= 0 Then
                             SPIDBlockeeSQL = "UnKnown"
                         Else
