@@ -96,9 +96,9 @@ Partial Public Class UserConn
     ''' </summary>
     Private Sub SetColInfo()
         Try
-            Dim mar As String = CStr(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\ucColOrder", "ucColOrder", ""))
+            Dim sColOrder As String = CStr(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\ucColOrder", "ucColOrder", ""))
             ' Nothing saved yet (no key, or an empty value the first time) leaves the layout as is.
-            If String.IsNullOrEmpty(mar) OrElse Not blnCol Then
+            If String.IsNullOrEmpty(sColOrder) OrElse Not blnCol Then
                 Exit Sub
             End If
             Dim sColName, sColWidth, sColPos As String
@@ -111,7 +111,7 @@ Partial Public Class UserConn
             ' Cleared before parsing, so a malformed saved string is tried only once and not on
             ' every tick.
             blnCol = False
-            Dim arr As String() = Split(mar, ",")
+            Dim arr As String() = Split(sColOrder, ",")
             Dim s As String
             For Each s In arr
                 i = InStr(s, "~")
