@@ -147,7 +147,7 @@ Partial Public Class UserConn
             With dg.Columns
                 Dim Col As DataGridViewColumn
                 For Each Col In dg.Columns
-                    Names = Names & "Name=" & Col.Name.ToString() & "~Width=" & Col.Width.ToString() & "!" & "Index=" & Col.DisplayIndex.ToString() & ","
+                    Names = Names & "Name=" & Col.Name & "~Width=" & Col.Width.ToString() & "!" & "Index=" & Col.DisplayIndex.ToString() & ","
                 Next Col
                 If Names.Length > 0 Then
                     ' Drops the trailing comma.
@@ -318,14 +318,14 @@ Partial Public Class UserConn
     Private Sub FilterSource()
         Try
             ' "???" is the initial text of txtFilter and means no filter. The match ignores case.
-            If String.Compare(txtFilter.Text.ToString(), "???", True) = 0 Then
+            If String.Compare(txtFilter.Text, "???", True) = 0 Then
                 GridBindingSource.RemoveFilter()
                 Exit Sub
             End If
             Dim mExpression As String = String.Empty
             ' Column, operator and value must all be set; otherwise the filter is removed.
             If cboColumns.Text.Length > 0 AndAlso txtFilter.Text.Length > 0 AndAlso cboExpressions.Text.Length > 0 Then
-                Select Case LCase(cboExpressions.Text.ToString())
+                Select Case LCase(cboExpressions.Text)
                     Case "="
                         mExpression = colHeaderName & " = '" & Trim(txtFilter.Text) & "'"
                     Case ">"
@@ -457,8 +457,8 @@ Partial Public Class UserConn
             Dim mRow As DataRow = Nothing
             If Not ds Is Nothing Then
                 For Each row In ds.Tables(0).Rows
-                    strkey = CStr(row.Item("Database").ToString)
-                    strvalue = CStr(row.Item("Percent of Total").ToString)
+                    strkey = row.Item("Database").ToString
+                    strvalue = row.Item("Percent of Total").ToString
                     ObjHashTable.BeginLoadData()
                     mRow(0) = strkey
                     mRow(1) = strvalue
@@ -700,7 +700,7 @@ Partial Public Class UserConn
             strCoreReport &= "</font></font></p>"
             strFilloutReport = String.Empty
             If MinsX Is Nothing Then
-                MinsX = CStr(0)
+                MinsX = "0"
             End If
             ' Server, SPID, login, program, host, database and SQL text come from the server and
             ' are HTML-encoded, since they may contain < or &. The numbers are inserted as they
@@ -740,11 +740,11 @@ Partial Public Class UserConn
             strHTML_Report = String.Empty
             If strCoreReport Is Nothing OrElse strCoreReport.Length = 0 OrElse strFilloutReport Is Nothing OrElse strFilloutReport.Length = 0 Then
                 strFilloutReport = "Error 155"
-                strHTML_Report = strCoreReport.ToString() & strFilloutReport.ToString()
+                strHTML_Report = strCoreReport & strFilloutReport
             Else
-                strHTML_Report = strCoreReport.ToString() & strFilloutReport.ToString()
+                strHTML_Report = strCoreReport & strFilloutReport
             End If
-            Return strHTML_Report.ToString()
+            Return strHTML_Report
         Catch ex As Exception
             If Err.Number <> 0 Then
                 ErrHandler(Err.Number, ex.Message, System.Reflection.MethodInfo.GetCurrentMethod().Name.ToString())
@@ -826,7 +826,7 @@ Partial Public Class UserConn
             If connection.State = ConnectionState.Open Then
                 ' Captured here because FilterSource builds its expression from colHeaderName, not
                 ' from the combo.
-                colHeaderName = cboColumns.Text.ToString()
+                colHeaderName = cboColumns.Text
                 ' Read before ReadData, so the title shows the row count as it stood after the
                 ' previous tick's filter.
                 iDisplayedRowCount = ucGrid.RowCount.ToString()
@@ -1169,7 +1169,7 @@ Partial Public Class UserConn
             End If
             ' Sorts by the column's Name. The direction flips on every header click, whichever
             ' column was sorted before.
-            GridBindingSource.Sort = ucGrid.Columns(e.ColumnIndex).Name.ToString() & " " & Cdirection
+            GridBindingSource.Sort = ucGrid.Columns(e.ColumnIndex).Name & " " & Cdirection
         Catch ex As Exception
             If Err.Number <> 0 Then
                 ErrHandler(Err.Number, ex.Message, System.Reflection.MethodInfo.GetCurrentMethod().Name.ToString())
