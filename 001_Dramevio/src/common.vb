@@ -161,12 +161,12 @@ Module Common
             End Try
         End If
     End Function 'DoesItemExist
-    Friend Function ReadSQLScript(ByVal fiName As String, ByVal n As String) As String
+    Friend Function ReadSQLScript(ByVal fiName As String, ByVal sFolder As String) As String
         Dim fiPath, mStrText As String
         Dim srPath As System.IO.StreamReader
         mStrText = String.Empty
         Try
-            fiPath = sAppPAth + "\Scripts\\" + n + "\" + fiName
+            fiPath = sAppPAth + "\Scripts\\" + sFolder + "\" + fiName
             If IO.File.Exists(fiPath) = True Then
                 srPath = New System.IO.StreamReader(fiPath)
                 mStrText = srPath.ReadToEnd()
