@@ -67,10 +67,10 @@ Partial Public Class frmSQLErr
             If sResult.Length > 0 _
               AndAlso String.Compare("No Error Information Found for this number", sResult, True) Then
                 sCmd = "http://www.google.com/search?GGLD:en&q=sql+error+" & _
-                       txtErrNumber.Text.ToString() & "+" & sResult
+                       txtErrNumber.Text & "+" & sResult
             Else
                 sCmd = "http://www.google.com/search?GGLD:en&q=sql+error+" & _
-                        txtErrNumber.Text.ToString()
+                        txtErrNumber.Text
             End If
 
             ProcessOpen(sCmd)
