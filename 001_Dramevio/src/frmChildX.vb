@@ -18,13 +18,13 @@ Public Class frmChildX
                 ErrHandler(88441, "Null Value Passed", _
                     Reflection.MethodBase.GetCurrentMethod.Name.ToString)
             Else
-                sQName = sqn.ToString
+                sQName = sqn
             End If
             If sqCode Is Nothing OrElse sqCode.Length = 0 Then
                 ErrHandler(88441, "Null Value Passed", _
                     Reflection.MethodBase.GetCurrentMethod.Name.ToString)
             Else
-                sQStr = sqCode.ToString
+                sQStr = sqCode
             End If
 
             ' Add any initialization after the InitializeComponent() call.
@@ -113,7 +113,7 @@ Public Class frmChildX
                     End With
                     With DataGridView1
                         .DataSource = dsFrag
-                        .DataMember = dsFrag.Tables(0).TableName.ToString
+                        .DataMember = dsFrag.Tables(0).TableName
                         If .RowCount > 0 Then _
                             .Columns.Item(0).Visible = False
                         .Text = sQName
@@ -195,7 +195,7 @@ Public Class frmChildX
         Try
 
 
-            strSQL = Replace(ReadSQLScript("GetObjectXtype.sql", "db"), "?", obj.ToString)
+            strSQL = Replace(ReadSQLScript("GetObjectXtype.sql", "db"), "?", obj)
             Data = New DataSet("xx")
 
             Data = QueryString("xxx", strSQL, LocalDB, 15)
@@ -263,7 +263,7 @@ Public Class frmChildX
                     Return I
                 End If
                 ToolStrip1.SuspendLayout()
-                mStr = RSet.Tables(0).TableName.ToString
+                mStr = RSet.Tables(0).TableName
                 If String.Compare("Permissions by Object", sQName, True) = 0 Then
                     dt = New DataTable(mStr)
                     'add columns as string
@@ -298,10 +298,10 @@ Public Class frmChildX
                         dt.Rows.Add(drNew)
                     Next
                     System.Windows.Forms.Application.DoEvents()
-                    dsx = New DataSet(dt.TableName.ToString)
+                    dsx = New DataSet(dt.TableName)
                     dsx.Tables.Add(dt)
                     DataGridView1.DataSource = dsx
-                    DataGridView1.DataMember = dt.TableName.ToString
+                    DataGridView1.DataMember = dt.TableName
                     DataGridView1.Text = sQName & mQueryDef
                     panel2.Text = "Rows:" & DataGridView1.RowCount.ToString
 
@@ -465,7 +465,7 @@ Public Class frmChildX
 
             ErrCode = 0
 
-            If String.Compare(LCase(db.ToString), LCase("x"), True, _
+            If String.Compare(LCase(db), LCase("x"), True, _
                     System.Globalization.CultureInfo.InvariantCulture) = 0 Then
                 sDBx = "master"
             Else
@@ -596,15 +596,15 @@ Public Class frmChildX
             Dim blnFlowDir As Boolean = False
             Dim I As Integer = 0
             Do While sr.Peek() > -1
-                strArr = Split(sr.ReadLine().ToString, "~")
-                If String.Compare(strArr(1).ToString, "False", True) = 0 Then
+                strArr = Split(sr.ReadLine(), "~")
+                If String.Compare(strArr(1), "False", True) = 0 Then
                     blnFlowDir = False
                 Else
                     blnFlowDir = True
                 End If
 
                 If blnFlowDir Then
-                    iFoundId = word.IndexOf(strArr(0).ToString)
+                    iFoundId = word.IndexOf(strArr(0))
                     If iFoundId > -1 Then
                         I = 1
                         Exit Do
@@ -612,7 +612,7 @@ Public Class frmChildX
                         I = 0
                     End If
                 Else
-                    If CountOccurrences(word, strArr(0).ToString, True) > 0 Then
+                    If CountOccurrences(word, strArr(0), True) > 0 Then
                         I = 1
                         Exit Do
                     Else
@@ -651,8 +651,8 @@ Public Class frmChildX
         Try
 
             If DataGridView1.DataSource Is Nothing Then Exit Sub
-            mTime = Date.Now.ToLongDateString.ToString & " " & _
-                Date.Now.ToShortTimeString.ToString
+            mTime = Date.Now.ToLongDateString & " " & _
+                Date.Now.ToShortTimeString
             mBatch = 0
             strBatchDate = String.Empty
             strSpid = String.Empty
@@ -668,7 +668,7 @@ Public Class frmChildX
                         strBatchDate = Me.DataGridView1.Item(4, mBatch).Value.ToString
                     End If
                 Else
-                    strSQL = DataGridView1.Item(2, mBatch).Value.ToString.ToString
+                    strSQL = DataGridView1.Item(2, mBatch).Value.ToString
                     strSpid = Me.DataGridView1.Item(0, mBatch).Value.ToString
                     strBatchDate = Me.DataGridView1.Item(3, mBatch).Value.ToString
                 End If
@@ -684,11 +684,11 @@ Public Class frmChildX
 
                         If Not mEmail.ThresholdEmail( _
                             "SQL SPY Alert: Keyword Found", _
-                            mTime.ToString & vbNewLine & _
-                            "SPID: " & strSpid.ToString & vbNewLine & _
+                            mTime & vbNewLine & _
+                            "SPID: " & strSpid & vbNewLine & _
                             " Keyword was found" & vbNewLine & _
-                            " Batch Date: " & strBatchDate.ToString & _
-                            vbNewLine & LocalSrv & vbNewLine & "SQL: " & strSQL.ToString) Then
+                            " Batch Date: " & strBatchDate & _
+                            vbNewLine & LocalSrv & vbNewLine & "SQL: " & strSQL) Then
                             Dim myImage As Image = Image.FromFile _
                                 (Common.sAppPAth & "/images/TxTermLookup_201.ico")
                             Me.tbEnable.Image = myImage
@@ -724,7 +724,7 @@ Public Class frmChildX
             'when window closes
             'so child windows mgr
             'is an accurate count
-            ManageChildTag(dTag.ToString, 1)
+            ManageChildTag(dTag, 1)
             SelectParentNode()
             If CountChildWindows(frmMain) <= 1 Then arrChildren.Clear()
         Catch ex As Exception
@@ -809,11 +809,11 @@ Public Class frmChildX
             For Each x In arr
                 sqlCode = String.Empty
                 indx = 0
-                indx = InStr(x.ToString, "~")
-                sObjectType = Mid(x.ToString, 1, indx - 1)
-                sTableType = Mid(x.ToString, indx + 1, _
-                    (x.ToString.Length))
-                pbForm.Label2.Text = cancel.ToString
+                indx = InStr(x, "~")
+                sObjectType = Mid(x, 1, indx - 1)
+                sTableType = Mid(x, indx + 1, _
+                    (x.Length))
+                pbForm.Label2.Text = cancel
                 pbForm.Label1.Text = "Gathering SQL Code"
                 System.Windows.Forms.Application.DoEvents()
                 pbForm.ProgressBar1.Value = pbVal
@@ -821,12 +821,12 @@ Public Class frmChildX
                 pbForm.ProgressBar1.PerformStep()
                 If sTableType IsNot Nothing OrElse _
                     sTableType.Length > 0 Then
-                    pbForm.Label2.Text = sObjectType.ToString
+                    pbForm.Label2.Text = sObjectType
                     System.Windows.Forms.Application.DoEvents()
                     idxrs = 0
                     idxrs = InStr(sObjectType, ".")
                     sAppName = Mid(sObjectType, 1, idxrs - 1)
-                    sObjectType = Mid(sObjectType.ToString, _
+                    sObjectType = Mid(sObjectType, _
                         idxrs + 1, _
                         Len(sObjectType) - idxrs)
                     Select Case LCase(sTableType)
