@@ -796,7 +796,7 @@ Public Class frmChildX
             Dim defaultHost As String = String.Empty
             Dim strDefault As String = String.Empty
             Dim sqlScriptAll As String = String.Empty
-            Dim sAppName As String = String.Empty
+            Dim sOwner As String = String.Empty
             Dim idxrs As Integer = 0
             Dim cancel As String = String.Empty
 
@@ -825,7 +825,7 @@ Public Class frmChildX
                     System.Windows.Forms.Application.DoEvents()
                     idxrs = 0
                     idxrs = InStr(sObjectType, ".")
-                    sAppName = Mid(sObjectType, 1, idxrs - 1)
+                    sOwner = Mid(sObjectType, 1, idxrs - 1)
                     sObjectType = Mid(sObjectType, _
                         idxrs + 1, _
                         Len(sObjectType) - idxrs)
@@ -833,15 +833,15 @@ Public Class frmChildX
                         Case Is = LCase("user table")
                             sqlCode = mScriptObj.AlterTableScript(LocalDB, _
                                                                      sObjectType, _
-                                                                     sAppName)
+                                                                     sOwner)
                         Case Is = LCase("view")
                             sqlCode = mScriptObj.AlterViewScript(LocalDB, _
                                                                      sObjectType, _
-                                                                     sAppName)
+                                                                     sOwner)
                         Case Is = LCase("Stored Procedure")
                             sqlCode = mScriptObj.AlterProcsScript(LocalDB, _
                                                                      sObjectType, _
-                                                                     sAppName)
+                                                                     sOwner)
                         Case Is = LCase("default")
                             For Each dr As DataRow In _
                                 QueryString("de", _
@@ -854,11 +854,11 @@ Public Class frmChildX
                             sqlCode = mScriptObj.AlterDefaultsScript(LocalDB, _
                                                                   defaultHost, _
                                                                   strDefault, _
-                                                                  sAppName)
+                                                                  sOwner)
                         Case Is = LCase("rule")
                             sqlCode = mScriptObj.AlterRuleScript(LocalDB, _
                                                                      sObjectType, _
-                                                                     sAppName)
+                                                                     sOwner)
                         Case Is = LCase("trigger")
                             For Each dr As DataRow In _
                                 QueryString("tr", Replace(ReadSQLScript _
@@ -869,15 +869,15 @@ Public Class frmChildX
                         Case Is = LCase("Inlined Table-Function")
                             sqlCode = mScriptObj.AlterUDFScript(LocalDB, _
                                                                      sObjectType, _
-                                                                     sAppName)
+                                                                     sOwner)
                         Case Is = LCase("Table Function")
                             sqlCode = mScriptObj.AlterUDFScript(LocalDB, _
                                                                      sObjectType, _
-                                                                     sAppName)
+                                                                     sOwner)
                         Case Is = LCase("scalar function")
                             sqlCode = mScriptObj.AlterUDFScript(LocalDB, _
                                                                      sObjectType, _
-                                                                     sAppName)
+                                                                     sOwner)
                         Case Is = LCase("Primary Key")
                             Dim ahost As String = String.Empty
                             For Each dr As DataRow In _
@@ -889,7 +889,7 @@ Public Class frmChildX
                             sqlCode = mScriptObj.AlterKeysScript(LocalDB, _
                                                                        ahost, _
                                                                      sObjectType, _
-                                                                     sAppName)
+                                                                     sOwner)
                         Case Is = LCase("Foreign Key")
                             Dim ahost As String = String.Empty
                             For Each dr As DataRow In _
@@ -901,7 +901,7 @@ Public Class frmChildX
                             sqlCode = mScriptObj.AlterKeysScript(LocalDB, _
                                                                     ahost, _
                                                                   sObjectType, _
-                                                                  sAppName)
+                                                                  sOwner)
                         Case Is = LCase("Unique Constraint")
                             Dim ahost As String = String.Empty
                             For Each dr As DataRow In _
@@ -912,7 +912,7 @@ Public Class frmChildX
                             Next
                             sqlCode = mScriptObj.AlterIndexScript(LocalDB, _
                                                                       ahost, _
-                                                                     sAppName)
+                                                                     sOwner)
                         Case Is = LCase("Check Constraint")
                             Dim ahost As String = String.Empty
                             For Each dr As DataRow In _
@@ -924,7 +924,7 @@ Public Class frmChildX
                             sqlCode = mScriptObj.AlterChecksScript(LocalDB, _
                                                                        ahost, _
                                                                      sObjectType, _
-                                                                     sAppName)
+                                                                     sOwner)
                         Case Else
 
                     End Select
