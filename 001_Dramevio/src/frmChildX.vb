@@ -790,8 +790,8 @@ Public Class frmChildX
         Try
             Dim sqlCode As String = String.Empty
             Dim x As String = String.Empty
+            Dim sObjectName As String = String.Empty
             Dim sObjectType As String = String.Empty
-            Dim sTableType As String = String.Empty
             Dim indx As Integer = 0
             Dim defaultHost As String = String.Empty
             Dim strDefault As String = String.Empty
@@ -810,8 +810,8 @@ Public Class frmChildX
                 sqlCode = String.Empty
                 indx = 0
                 indx = InStr(x, "~")
-                sObjectType = Mid(x, 1, indx - 1)
-                sTableType = Mid(x, indx + 1, _
+                sObjectName = Mid(x, 1, indx - 1)
+                sObjectType = Mid(x, indx + 1, _
                     (x.Length))
                 pbForm.Label2.Text = cancel
                 pbForm.Label1.Text = "Gathering SQL Code"
@@ -819,35 +819,35 @@ Public Class frmChildX
                 pbForm.ProgressBar1.Value = pbVal
                 pbVal += 1
                 pbForm.ProgressBar1.PerformStep()
-                If sTableType IsNot Nothing OrElse _
-                    sTableType.Length > 0 Then
-                    pbForm.Label2.Text = sObjectType
+                If sObjectType IsNot Nothing OrElse _
+                    sObjectType.Length > 0 Then
+                    pbForm.Label2.Text = sObjectName
                     System.Windows.Forms.Application.DoEvents()
                     idxrs = 0
-                    idxrs = InStr(sObjectType, ".")
-                    sOwner = Mid(sObjectType, 1, idxrs - 1)
-                    sObjectType = Mid(sObjectType, _
+                    idxrs = InStr(sObjectName, ".")
+                    sOwner = Mid(sObjectName, 1, idxrs - 1)
+                    sObjectName = Mid(sObjectName, _
                         idxrs + 1, _
-                        Len(sObjectType) - idxrs)
-                    Select Case LCase(sTableType)
+                        Len(sObjectName) - idxrs)
+                    Select Case LCase(sObjectType)
                         Case Is = LCase("user table")
                             sqlCode = mScriptObj.AlterTableScript(LocalDB, _
-                                                                     sObjectType, _
+                                                                     sObjectName, _
                                                                      sOwner)
                         Case Is = LCase("view")
                             sqlCode = mScriptObj.AlterViewScript(LocalDB, _
-                                                                     sObjectType, _
+                                                                     sObjectName, _
                                                                      sOwner)
                         Case Is = LCase("Stored Procedure")
                             sqlCode = mScriptObj.AlterProcsScript(LocalDB, _
-                                                                     sObjectType, _
+                                                                     sObjectName, _
                                                                      sOwner)
                         Case Is = LCase("default")
                             For Each dr As DataRow In _
                                 QueryString("de", _
                                     Replace(ReadSQLScript _
                                     ("GetColumnDefaultHosts.sql", "db"), _
-                                            "?", sObjectType), LocalDB, 30).Tables(0).Rows
+                                            "?", sObjectName), LocalDB, 30).Tables(0).Rows
                                 defaultHost = dr(1).ToString
                                 strDefault = dr(2).ToString
                             Next
@@ -857,57 +857,57 @@ Public Class frmChildX
                                                                   sOwner)
                         Case Is = LCase("rule")
                             sqlCode = mScriptObj.AlterRuleScript(LocalDB, _
-                                                                     sObjectType, _
+                                                                     sObjectName, _
                                                                      sOwner)
                         Case Is = LCase("trigger")
                             For Each dr As DataRow In _
                                 QueryString("tr", Replace(ReadSQLScript _
                                 ("GetTriggerCode.sql", "db"), _
-                                "?", sObjectType), LocalDB, 30).Tables(0).Rows
+                                "?", sObjectName), LocalDB, 30).Tables(0).Rows
                                 sqlCode = dr(0).ToString
                             Next
                         Case Is = LCase("Inlined Table-Function")
                             sqlCode = mScriptObj.AlterUDFScript(LocalDB, _
-                                                                     sObjectType, _
+                                                                     sObjectName, _
                                                                      sOwner)
                         Case Is = LCase("Table Function")
                             sqlCode = mScriptObj.AlterUDFScript(LocalDB, _
-                                                                     sObjectType, _
+                                                                     sObjectName, _
                                                                      sOwner)
                         Case Is = LCase("scalar function")
                             sqlCode = mScriptObj.AlterUDFScript(LocalDB, _
-                                                                     sObjectType, _
+                                                                     sObjectName, _
                                                                      sOwner)
                         Case Is = LCase("Primary Key")
                             Dim ahost As String = String.Empty
                             For Each dr As DataRow In _
                               QueryString("tr", Replace(ReadSQLScript _
                                   ("GetHostTable.sql", "db"), _
-                                          "?", sObjectType), LocalDB, 30).Tables(0).Rows
+                                          "?", sObjectName), LocalDB, 30).Tables(0).Rows
                                 ahost = dr(0).ToString
                             Next
                             sqlCode = mScriptObj.AlterKeysScript(LocalDB, _
                                                                        ahost, _
-                                                                     sObjectType, _
+                                                                     sObjectName, _
                                                                      sOwner)
                         Case Is = LCase("Foreign Key")
                             Dim ahost As String = String.Empty
                             For Each dr As DataRow In _
                               QueryString("tr", Replace(ReadSQLScript _
                                   ("GetHostTable.sql", "db"), _
-                                          "?", sObjectType), LocalDB, 30).Tables(0).Rows
+                                          "?", sObjectName), LocalDB, 30).Tables(0).Rows
                                 ahost = dr(0).ToString
                             Next
                             sqlCode = mScriptObj.AlterKeysScript(LocalDB, _
                                                                     ahost, _
-                                                                  sObjectType, _
+                                                                  sObjectName, _
                                                                   sOwner)
                         Case Is = LCase("Unique Constraint")
                             Dim ahost As String = String.Empty
                             For Each dr As DataRow In _
                               QueryString("idx", Replace(ReadSQLScript _
                                   ("GetIndexHosts.sql", "db"), _
-                                          "?", sObjectType), LocalDB, 30).Tables(0).Rows
+                                          "?", sObjectName), LocalDB, 30).Tables(0).Rows
                                 ahost = dr(0).ToString
                             Next
                             sqlCode = mScriptObj.AlterIndexScript(LocalDB, _
@@ -918,12 +918,12 @@ Public Class frmChildX
                             For Each dr As DataRow In _
                               QueryString("idx", Replace(ReadSQLScript _
                                   ("GetHostTable.sql", "db"), _
-                                          "?", sObjectType), LocalDB, 30).Tables(0).Rows
+                                          "?", sObjectName), LocalDB, 30).Tables(0).Rows
                                 ahost = dr(0).ToString
                             Next
                             sqlCode = mScriptObj.AlterChecksScript(LocalDB, _
                                                                        ahost, _
-                                                                     sObjectType, _
+                                                                     sObjectName, _
                                                                      sOwner)
                         Case Else
 
