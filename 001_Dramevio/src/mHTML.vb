@@ -546,14 +546,14 @@ Module mHTML
                     ' Catch, which ends reading, so the report is still written from the lines
                     ' loaded before it.
                     col = Split(str, Chr(40) & Chr(42) & Chr(62) & Chr(55) & Chr(41), -1)
-                    waitType = col(0).ToString
-                    waitTime = col(1).ToString
-                    DBName = col(2).ToString
-                    program = col(3).ToString
-                    sqlTEXT = col(4).ToString
-                    percenttotal = col(5).ToString
-                    stmtSubstring = col(6).ToString
-                    sql = col(7).ToString
+                    waitType = col(0)
+                    waitTime = col(1)
+                    DBName = col(2)
+                    program = col(3)
+                    sqlTEXT = col(4)
+                    percenttotal = col(5)
+                    stmtSubstring = col(6)
+                    sql = col(7)
                     Array.Clear(col, 0, 0)
                     'Adds data to table 
 
