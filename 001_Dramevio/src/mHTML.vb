@@ -311,7 +311,7 @@ Module mHTML
             fs = New FileStream(sAppPAth & My.Settings.cnnstatspath, FileMode.Create)
             rfp = New StreamWriter(fs)
 
-            sHTML.Append("<!DOCTYPE HTML Friend -//W3C//DTD HTML 4.01 Transitional//EN > ")
+            sHTML.Append("<!DOCTYPE HTML PUBLIC -//W3C//DTD HTML 4.01 Transitional//EN > ")
             sHTML.Append("<html>")
             sHTML.Append("<head>")
             sHTML.Append("<title>Connection Statistics</title>")
