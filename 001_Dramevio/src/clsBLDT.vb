@@ -286,7 +286,7 @@ Public Class clsBLDT
             'declare begin load
             dt.BeginLoadData()
 
-            dtRow("LoadDate") = dtx.ToString
+            dtRow("LoadDate") = dtx
 
             dtRow("SQLServer") = srv
             dtRow("BlockedSPID") = blocked
