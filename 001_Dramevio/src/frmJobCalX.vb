@@ -93,7 +93,7 @@ Public Class frmJobCalX
             dgJobs.Text = sServer
             ' "Y" is the year-month pattern, giving the month name and year used in the monthly
             ' caption.
-            mMonth = Format(JobCal.SelectionStart, "Y").ToString
+            mMonth = Format(JobCal.SelectionStart, "Y")
             If JobCal.SelectionStart.Date = Date.Today Then
                 rdScheduledJobForDay.Enabled = True
             Else
@@ -189,7 +189,7 @@ Public Class frmJobCalX
                 .Top = rdHistoricalOutcome.Top + 22
                 .Width = rdWidth
                 .Height = 22
-                .Text = "Remaining Scheduled Jobs for Today " & Format(JobCal.SelectionStart.ToShortDateString, "MM/dd/yyyy").ToString
+                .Text = "Remaining Scheduled Jobs for Today " & Format(JobCal.SelectionStart.ToShortDateString, "MM/dd/yyyy")
             End With
             With rdShowOverlappingJobs
                 .Left = rdDurationByStep.Left
@@ -210,8 +210,8 @@ Public Class frmJobCalX
             ' These captions are set again after the With blocks, so the texts shown always come
             ' from the current selection.
             rdMonthlyAvg.Text = "Monthly Averages for: (" & mMonth & ")"
-            rdDurationByStep.Text = "Job Information by Time of Day for: " & Format(JobCal.SelectionStart, "MM/dd/yyyy").ToString
-            rdScheduledJobForDay.Text = "Remaining Scheduled Jobs for Today " & Format(JobCal.SelectionStart, "MM/dd/yyyy").ToString
+            rdDurationByStep.Text = "Job Information by Time of Day for: " & Format(JobCal.SelectionStart, "MM/dd/yyyy")
+            rdScheduledJobForDay.Text = "Remaining Scheduled Jobs for Today " & Format(JobCal.SelectionStart, "MM/dd/yyyy")
             With dgJobs
                 .Left = gbxControls.Left + 1
                 .Top = gbxControls.Top + gbxControls.Height + 6
@@ -266,7 +266,7 @@ Public Class frmJobCalX
             rdScheduledJobForDay.Enabled = False
         End If
         Try
-            mMonth = Format(JobCal.SelectionStart, "Y").ToString
+            mMonth = Format(JobCal.SelectionStart, "Y")
             rdMonthlyAvg.Text = "Monthly Averages for: (" & mMonth & ")"
             rdDurationByStep.Text = "Job Information by Time of Day for: " & JobCal.SelectionStart.ToShortDateString
             Cursor.Current = Cursors.WaitCursor
@@ -409,7 +409,7 @@ Public Class frmJobCalX
             Cursor.Current = Cursors.WaitCursor
             JobCal.Enabled = True
             mDate = Format(JobCal.SelectionStart, "MM/dd/yyyy")
-            tempCaption = Replace(rdDurationByStep.Text.ToString, "/", "-")
+            tempCaption = Replace(rdDurationByStep.Text, "/", "-")
             If rdDurationByStep.Checked Then
                 If mDate.Length > 0 OrElse mDate IsNot Nothing Then
                     dsJobDetail = QueryString("jobdetail", mScripts.JobDetails(mDate), "msdb", 30)
@@ -432,7 +432,7 @@ Public Class frmJobCalX
             Cursor.Current = Cursors.WaitCursor
             JobCal.Enabled = True
             mDate = Format(JobCal.SelectionStart, "MM/dd/yyyy")
-            tempCaption = Replace(rdScheduledJobForDay.Text.ToString, "/", "-")
+            tempCaption = Replace(rdScheduledJobForDay.Text, "/", "-")
             Dim str As String = String.Empty
             ' Version 9 servers get the X variant of the script; every other version uses
             ' JobsScheduledByDay.
@@ -468,7 +468,7 @@ Public Class frmJobCalX
             Cursor.Current = Cursors.WaitCursor
             JobCal.Enabled = True
             mDate = Format(JobCal.SelectionStart, "MM/dd/yyyy")
-            tempCaption = rdShowOverlappingJobs.Text.ToString
+            tempCaption = rdShowOverlappingJobs.Text
             If rdShowOverlappingJobs.Checked Then
                 If mDate.Length > 0 OrElse mDate IsNot Nothing Then
                     ' The overlapping report is built by mJobOverlap for the selected day rather
