@@ -123,7 +123,7 @@ Module mJobOverlap
                     While CurrentRowid + 1 < dv.Table.Rows.Count AndAlso i < dv.Table.Rows.Count AndAlso Date.ParseExact(CStr(dv(CurrentRowid)(3)), "MM/dd/yyyy HH:mm:ss", Nothing) >= Date.ParseExact(CStr(dv(i)(2)), "MM/dd/yyyy HH:mm:ss", Nothing) 'row(2) Starttime
                         ' Prepends the overlapped row's ID, so entries read newest first: if
                         ' ID 1 overlaps IDs 2 and 3, it ends up as "#3 #2".
-                        dv(CurrentRowid)(4) = "#" & Trim(CStr(i + 1).ToString & " " & dv(CurrentRowid)(4).ToString)
+                        dv(CurrentRowid)(4) = "#" & Trim(CStr(i + 1) & " " & dv(CurrentRowid)(4).ToString)
                         i = i + 1
                     End While
                 End If
