@@ -192,11 +192,11 @@ Reentry:
                     ' as the same entry.
                     If String.Compare(ListBox1.Items.Item(i).ToString(), txtServer.Text.ToString(), True, CultureInfo.InvariantCulture) = 0 Then
 
-                        Dim m2000 As DialogResult = MessageBox.Show("SQL Server already exists. Do you wish to overwrite this entry?", "SQL Server Duplicate Found", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+                        Dim overwriteAnswer As DialogResult = MessageBox.Show("SQL Server already exists. Do you wish to overwrite this entry?", "SQL Server Duplicate Found", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                         ' On No the list and the connection files are left as they were.
-                        If m2000 = System.Windows.Forms.DialogResult.No Then
+                        If overwriteAnswer = System.Windows.Forms.DialogResult.No Then
                             Exit Sub
-                        ElseIf m2000 = System.Windows.Forms.DialogResult.Yes Then
+                        ElseIf overwriteAnswer = System.Windows.Forms.DialogResult.Yes Then
                             ListBox1.Items.RemoveAt(i)
                             ' Leave the loop after RemoveAt, since the later items shift down and
                             ' the upper bound was fixed when the loop began.
@@ -367,10 +367,10 @@ Reentry:
             ' On Yes the list file is deleted, so the next load skips reading it because the
             ' File.Exists check fails.
             If ListBox1.Items.Count = 0 Then
-                Dim m1000 As DialogResult = MessageBox.Show("SQL Server list is empty. Is this correct?", "Save SQL Server Warning", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-                If m1000 = System.Windows.Forms.DialogResult.No Then
+                Dim emptyListAnswer As DialogResult = MessageBox.Show("SQL Server list is empty. Is this correct?", "Save SQL Server Warning", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+                If emptyListAnswer = System.Windows.Forms.DialogResult.No Then
                     Exit Sub
-                ElseIf m1000 = System.Windows.Forms.DialogResult.Yes Then
+                ElseIf emptyListAnswer = System.Windows.Forms.DialogResult.Yes Then
                     If File.Exists(sAppPAth & My.Settings.odregfilepath.ToString) = True Then
                         Kill(sAppPAth & My.Settings.odregfilepath)
                     End If
@@ -557,9 +557,9 @@ Reentry:
 
                 sServerItem = ListBox1.Items.Item(i).ToString
 
-                Dim m1000 As MsgBoxResult = MsgBox("Remove " & sServerItem & " from list?", MsgBoxStyle.YesNo, "Warning")
+                Dim removeAnswer As MsgBoxResult = MsgBox("Remove " & sServerItem & " from list?", MsgBoxStyle.YesNo, "Warning")
 
-                If m1000 = MsgBoxResult.Yes Then
+                If removeAnswer = MsgBoxResult.Yes Then
                     ListBox1.Items.RemoveAt(i)
                     ' The record passed here always carries version 0, not the server's saved
                     ' major version.
