@@ -5,7 +5,7 @@ Public Class registersql
 
     Private savestring As String = String.Empty
     Private sServerItem As String = String.Empty
-    Private xPs As Boolean = False
+    Private skipWinAuthChange As Boolean = False
     Private i As Integer = 0
 
 #Region " Windows Form Code "
@@ -332,10 +332,10 @@ Reentry:
 Reentry:
         Try
 
-            ' When xPs is True, one change event only resets the flag and leaves the text boxes
+            ' When skipWinAuthChange is True, one change event only resets the flag and leaves the text boxes
             ' untouched.
-            If xPs = True Then
-                xPs = False
+            If skipWinAuthChange = True Then
+                skipWinAuthChange = False
                 Exit Sub
             End If
 
