@@ -111,7 +111,7 @@ Public Class frmBarGraph
             'Case 2: Used to check if object tag is less than current parent tag
             'Case 3: Used to reduce the tag number by 1 across all objects in the application
             'Case 4: Used to evaluate if ProgressDialogue Box is escessary across child windows
-            Common.ManageChildTag((Me.Tag).ToString, 1)
+            Common.ManageChildTag((Me.Tag).ToString, Common.ChildAction.RemoveFromChildrenArray)
 
             ' After this, CreateDataTable is the only place in this class that makes a new table.
             mObjHashTable.Clear()

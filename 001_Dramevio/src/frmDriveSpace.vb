@@ -112,7 +112,7 @@ Public Class frmDriveSpace
         Try
             ' Both Closing and Disposed release this window's tag, so the child-window bookkeeping
             ' runs on either path.
-            ManageChildTag(Me.Tag.ToString, 1)
+            ManageChildTag(Me.Tag.ToString, Common.ChildAction.RemoveFromChildrenArray)
             SelectParentNode()
             If CountChildWindows(frmMain) <= 1 Then
                 arrChildren.Clear()
@@ -181,7 +181,7 @@ Public Class frmDriveSpace
 
     Private Sub frmDriveSpace_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Try
-            ManageChildTag(Me.Tag.ToString(), 1)
+            ManageChildTag(Me.Tag.ToString(), Common.ChildAction.RemoveFromChildrenArray)
             ' Closing resets the active node only when no child windows remain. Disposed clears
             ' the list while one is still counted.
             If CountChildWindows(frmMain) <= 0 Then

@@ -127,7 +127,7 @@ Public Class frmGauge
     Private Sub frmGauge_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Try
             Common.SetActiveNodeToRoot()
-            Common.ManageChildTag(Me.Tag.ToString, 1)
+            Common.ManageChildTag(Me.Tag.ToString, Common.ChildAction.RemoveFromChildrenArray)
             If Common.CountChildWindows(frmMain) <= 0 Then
                 Common.SetActiveNodeToRoot()
                 Common.arrChildren.Clear()
@@ -163,7 +163,7 @@ Public Class frmGauge
 
     Private Sub CleanWindowTag()
         Try
-            Common.ManageChildTag(Me.Tag.ToString, 1)
+            Common.ManageChildTag(Me.Tag.ToString, Common.ChildAction.RemoveFromChildrenArray)
             Common.SelectParentNode()
             If Common.CountChildWindows(frmMain) <= 1 Then
                 Common.arrChildren.Clear()
