@@ -108,12 +108,12 @@ Public Class frmGraphPic
     ''' This is called only while threshold monitoring is on, once per tick.
     ''' </summary>
     Private Sub CheckThreshold()
-        Dim mDate As String = Now.ToLongDateString.ToString
+        Dim mDate As String = Now.ToLongDateString
         Dim mSpace As String = " "
         Dim mTime As Date = Now
         ' The time is rebuilt from the long date and short time strings, so seconds are dropped
         ' from the mail text.
-        Dim CurDateTime As Date = CDate(mDate + mSpace + mTime.ToShortTimeString.ToString)
+        Dim CurDateTime As Date = CDate(mDate + mSpace + mTime.ToShortTimeString)
         Dim mBody As String()
         Try
             If arrSent.Count = 0 Then
@@ -121,7 +121,7 @@ Public Class frmGraphPic
                 ' counts as reached.
                 If EnableTh = True And CInt(GraphPoint) >= iThresholdValue Then
                     Dim mSubject As String = "Overall Workload Theshold Reached at " & CurDateTime.ToString
-                    mBody = New String() {"SQL Server: " & sServer.ToString & vbNewLine & _
+                    mBody = New String() {"SQL Server: " & sServer & vbNewLine & _
                                           "Overall Workload Theshold Value is set at : " & iThresholdValue.ToString & vbNewLine & _
                                           " Overall Workload Value was: " & GraphPoint.ToString & vbNewLine & _
                                           "DateTime: " & CurDateTime & vbNewLine}
@@ -227,7 +227,7 @@ Public Class frmGraphPic
     Private Function GetFinalValue() As Integer
         Try
             Dim spid As String = String.Empty
-            Dim cmdSPids As New SqlClient.SqlCommand(sSPIDQueryText.ToString, cnn)
+            Dim cmdSPids As New SqlClient.SqlCommand(sSPIDQueryText, cnn)
             With cmdSPids
                 .CommandType = CommandType.Text
                 ' This runs on the UI thread, so a stalled server may hold it only as long as
@@ -276,7 +276,7 @@ Public Class frmGraphPic
 
     Private Sub CleanWindowTag()
         Try
-            Common.ManageChildTag(CStr(Me.Tag.ToString), Common.ChildAction.RemoveFromChildrenArray)
+            Common.ManageChildTag(Me.Tag.ToString, Common.ChildAction.RemoveFromChildrenArray)
             Common.SelectParentNode()
             If Common.CountChildWindows(frmMain) <= 1 Then
                 Common.arrChildren.Clear()
@@ -435,9 +435,9 @@ Public Class frmGraphPic
             Dim p As Pen
             p = New Pen(Color.White)
             Dim i As Integer = 0
-            g.DrawString("[" & sServer.ToString & "] " & Format(Date.Now, "dd\-MMM\-yyyy HH:mm:ss"), Me.Font, Brushes.Orange, picGraph.Left, picGraph.Height - 20)
-            Dim x As String = picGraph.BackColor.Name.ToString
-            Dim y As String = GLPen.Color.Name.ToString
+            g.DrawString("[" & sServer & "] " & Format(Date.Now, "dd\-MMM\-yyyy HH:mm:ss"), Me.Font, Brushes.Orange, picGraph.Left, picGraph.Height - 20)
+            Dim x As String = picGraph.BackColor.Name
+            Dim y As String = GLPen.Color.Name
             ' Grid lines are skipped when the grid colour matches the background. The test
             ' compares Color.Name, so the same colour given once as a named colour and once as an
             ' ARGB value counts as different.
@@ -504,11 +504,11 @@ Public Class frmGraphPic
                     ' right edge.
                     mPosition = picGraph.Width - (2 * (MoveList.Count - 1))
                     mTimeStamp = Format(Now, "HH:mm:ss")
-                    g.DrawString(mTimeStamp.ToString, Me.Font, Brushes.LightGray, mPosition, CInt(picGraph.Height / 2))
+                    g.DrawString(mTimeStamp, Me.Font, Brushes.LightGray, mPosition, CInt(picGraph.Height / 2))
                     g.DrawLine(p, mPosition, 1, mPosition, Me.Height - 1)
                 Else
                     mPosition = picGraph.Width - (2 * (MoveList.Count - 1))
-                    g.DrawString(mTimeStamp.ToString, Me.Font, Brushes.LightGray, mPosition, CInt(picGraph.Height / 2))
+                    g.DrawString(mTimeStamp, Me.Font, Brushes.LightGray, mPosition, CInt(picGraph.Height / 2))
                     g.DrawLine(p, mPosition, 1, mPosition, Me.Height - 1)
                 End If
             End If
@@ -584,7 +584,7 @@ Public Class frmGraphPic
             End If
         Catch ex As Exception
             tmrGarbageCollector.Enabled = False
-            ErrHandler(333, ex.ToString, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString.ToString)
+            ErrHandler(333, ex.ToString, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
         End Try
     End Sub
 
@@ -710,7 +710,7 @@ Public Class frmGraphPic
     Private Sub frmGraphPic_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Try
             ' The same removal runs again from Disposed through CleanWindowTag.
-            Common.ManageChildTag(CStr(Me.Tag.ToString), Common.ChildAction.RemoveFromChildrenArray)
+            Common.ManageChildTag(Me.Tag.ToString, Common.ChildAction.RemoveFromChildrenArray)
             Common.SetActiveNodeToRoot()
             If Common.CountChildWindows(frmMain) <= 0 Then
                 Common.SetActiveNodeToRoot()
@@ -908,7 +908,7 @@ Public Class frmGraphPic
             GraphStyle = 1
             ' This raises the refresh rate to at least 10 s. Setting Text selects the item and
             ' raises SelectedIndexChanged, which applies 10000 ms.
-            If CDbl(FlatComboBox1.Text) < 10 Then FlatComboBox1.Text = CStr(10)
+            If CDbl(FlatComboBox1.Text) < 10 Then FlatComboBox1.Text = "10"
         Catch ex As Exception
             If Err.Number <> 0 Then ErrHandler(Err.Number, ex.Message, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
         End Try
