@@ -214,12 +214,12 @@ Public Class frmBarGraph
                 strTitle = mServer & ":Percentage of Activity by Database"
             End If
             If mQueryType = 1 Then
-                Text = mServer & ":Percentage of Table Size to " & mDB.ToString
-                strTitle = mServer & ":Percentage of Table Size to " & mDB.ToString
+                Text = mServer & ":Percentage of Table Size to " & mDB
+                strTitle = mServer & ":Percentage of Table Size to " & mDB
             End If
             If mQueryType = 2 Then
-                Text = mServer & ":Percentage of Database Size to " & mServer.ToString
-                strTitle = mServer & ":Percentage of Database Size to " & mServer.ToString
+                Text = mServer & ":Percentage of Database Size to " & mServer
+                strTitle = mServer & ":Percentage of Database Size to " & mServer
             End If
 
             ' Set on the first paint. It gates DrawIt for resize and focus, and drawBarChart
