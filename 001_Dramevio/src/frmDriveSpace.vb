@@ -61,7 +61,7 @@ Public Class frmDriveSpace
                 Exit Sub
             End If
 
-            sTime = Now.ToLongDateString.ToString & " " & Now.ToLongTimeString.ToString
+            sTime = Now.ToLongDateString & " " & Now.ToLongTimeString
 
             iThreshold = My.Settings.thDriveSpace
 
@@ -80,13 +80,13 @@ Public Class frmDriveSpace
                         ' below reports it.
                         If CInt(sDriveSpace) <= iThreshold Then
                             ThresholdEmail("SQL SPY Alert: (" & _
-                                                sServer.ToString & ") Drive Space is below threshold", _
-                                                sTime.ToString & _
+                                                sServer & ") Drive Space is below threshold", _
+                                                sTime & _
                                                         vbCrLf & _
-                                                        sServer.ToString & _
-                                                        vbCrLf & " Drive: " & sDriveName.ToString & _
+                                                        sServer & _
+                                                        vbCrLf & " Drive: " & sDriveName & _
                                                         vbCrLf & _
-                                                        "Free Space: " & sDriveSpace.ToString & _
+                                                        "Free Space: " & sDriveSpace & _
                                                         vbCrLf & _
                                                         "Threshold: " & iThreshold)
                             arrDT.Add(sDriveName & "-" & sDriveSpace)
@@ -102,7 +102,7 @@ Public Class frmDriveSpace
             End If
         Catch ex As Exception
             If Err.Number Then
-                ErrHandler(Err.Number, ex.Message.ToString, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
+                ErrHandler(Err.Number, ex.Message, System.Reflection.MethodInfo.GetCurrentMethod.Name.ToString)
             End If
             Exit Sub
         End Try
@@ -401,7 +401,7 @@ Public Class frmDriveSpace
                     .DataSource = DSM_ds
                     ' The first table is the one QueryString filled under the name "SPIDS", the
                     ' name CheckDriveSpace looks up.
-                    .DataMember = DSM_ds.Tables(0).TableName.ToString
+                    .DataMember = DSM_ds.Tables(0).TableName
                 End With
             End If
         Catch ex As Exception
