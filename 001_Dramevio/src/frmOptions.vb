@@ -292,10 +292,10 @@ Public Class frmOptions
 			Dim bwait_time, MyPattern As String
 			Dim Myresult As Boolean
 			If Me.txtBioPath.Text.Length > 0 Then
-				My.Settings.biosavepath = Me.txtBioPath.Text.ToString
+				My.Settings.biosavepath = Me.txtBioPath.Text
 				My.Settings.Save()
 			Else
-				My.Settings.biosavepath = defaultBioPath.ToString
+				My.Settings.biosavepath = defaultBioPath
 				My.Settings.Save()
 			End If
 			If Me.chkUseSavePath.CheckState = CheckState.Checked Then
@@ -413,8 +413,8 @@ Public Class frmOptions
 				' passed. ValidPattern is used with the VB Like operator, so it holds wildcards,
 				' not a regular expression.
 				If bUAction Then
-					MyPattern = My.Settings.ValidPattern.ToString
-					Myresult = CBool(txtSendTo.Text.ToString Like MyPattern)
+					MyPattern = My.Settings.ValidPattern
+					Myresult = txtSendTo.Text Like MyPattern
 					If Not Myresult Then
 						MsgBox("Invalid format for Threshold Send To, enter Email address with this Format: myEmail@myServer.com, Please Try again")
 						Return False
@@ -563,12 +563,12 @@ Public Class frmOptions
 				Dim WordList() As String
 				bExactMatch = False
 				Do While sr.Peek() > -1
-					WordList = Split((sr.ReadLine.ToString), "~")
+					WordList = Split(sr.ReadLine, "~")
 					pCustDataRow = pCustsDataTable.NewRow
-					pCustDataRow("Word") = WordList(0).ToString
+					pCustDataRow("Word") = WordList(0)
 					' Only "False", in any case, clears Exact Match. Any other text after the "~"
 					' reads as True.
-					If String.Compare(WordList(1).ToString, "False", True) = 0 Then
+					If String.Compare(WordList(1), "False", True) = 0 Then
 						bExactMatch = False
 					Else
 						bExactMatch = True
@@ -621,7 +621,7 @@ Public Class frmOptions
 		Try
 
 			Me.rbDefault.Checked = True
-			Me.txtBioPath.Text = defaultBioPath.ToString
+			Me.txtBioPath.Text = defaultBioPath
 			Me.txtSMTP.Text = String.Empty
 			Me.txtFrom.Text = String.Empty
 			Me.txtFrom.Enabled = False
