@@ -136,7 +136,7 @@ Reentry:
             fnt = srv & "~" & login & "~" & nt
 
             ''''''''''''''''''''''''''''''''''''''''''
-            If File.Exists(lfilePath.ToString) Then
+            If File.Exists(lfilePath) Then
                 ' Opening an existing file with StreamWriter overwrites it, so each save leaves
                 ' exactly one line in the file.
                 Dim w As StreamWriter = New StreamWriter(lfilePath)
@@ -154,7 +154,7 @@ Reentry:
             If String.Compare(nt, "false", True, CultureInfo.InvariantCulture) = 0 Then
                 ' The password file is written only for login authentication. With Windows
                 ' authentication no pconfig file is written or removed.
-                If File.Exists(pfilePath.ToString) Then
+                If File.Exists(pfilePath) Then
                     Dim pw As StreamWriter = New StreamWriter(pfilePath)
                     pw.WriteLine(pwdx)
                     pw.Close()
@@ -190,7 +190,7 @@ Reentry:
                 For i = 0 To ListBox1.Items.Count - 1
                     ' Server names are compared without regard to case, so "host" and "HOST" count
                     ' as the same entry.
-                    If String.Compare(ListBox1.Items.Item(i).ToString(), txtServer.Text.ToString(), True, CultureInfo.InvariantCulture) = 0 Then
+                    If String.Compare(ListBox1.Items.Item(i).ToString(), txtServer.Text, True, CultureInfo.InvariantCulture) = 0 Then
 
                         Dim overwriteAnswer As DialogResult = MessageBox.Show("SQL Server already exists. Do you wish to overwrite this entry?", "SQL Server Duplicate Found", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                         ' On No the list and the connection files are left as they were.
@@ -206,13 +206,13 @@ Reentry:
                 Next
             End If
 
-            If Len(txtServer.Text.ToString()) > 0 Then
+            If Len(txtServer.Text) > 0 Then
                 ' 11/2/2006
                 'Add the listbox add before the connection string info is written to file
-                ListBox1.Items.Add(txtServer.Text.ToString())
+                ListBox1.Items.Add(txtServer.Text)
                 ListBox1.Refresh()
 
-                WriteConnectionInfo(txtServer.Text.ToString(), txtUID.Text, txtPassword.Text, chkWinAuth.CheckState.ToString())
+                WriteConnectionInfo(txtServer.Text, txtUID.Text, txtPassword.Text, chkWinAuth.CheckState.ToString())
                 txtServer.Text = String.Empty
                 txtUID.Text = String.Empty
                 txtPassword.Text = String.Empty
@@ -249,10 +249,10 @@ Reentry:
                 pList = Split(readstring, "~")
                 i = 0
                 For i = 0 To pList.GetUpperBound(0)
-                    lb = Len(pList(i).ToString())
+                    lb = Len(pList(i))
                     If lb > 0 Then
                         ListBox1.BeginUpdate()
-                        ListBox1.Items.Add(pList(i).ToString())
+                        ListBox1.Items.Add(pList(i))
                         ListBox1.EndUpdate()
                     End If
                 Next
@@ -283,7 +283,7 @@ Reentry:
 Reentry:
         Try
             If ListBox1.Items.Count > 0 Then
-                If File.Exists(sAppPAth & My.Settings.odregfilepath.ToString) = True Then
+                If File.Exists(sAppPAth & My.Settings.odregfilepath) = True Then
                     Kill(sAppPAth & My.Settings.odregfilepath)
                 End If
                 Dim fs2 As FileStream = New FileStream(sAppPAth & My.Settings.odregfilepath, FileMode.Create)
@@ -371,7 +371,7 @@ Reentry:
                 If emptyListAnswer = System.Windows.Forms.DialogResult.No Then
                     Exit Sub
                 ElseIf emptyListAnswer = System.Windows.Forms.DialogResult.Yes Then
-                    If File.Exists(sAppPAth & My.Settings.odregfilepath.ToString) = True Then
+                    If File.Exists(sAppPAth & My.Settings.odregfilepath) = True Then
                         Kill(sAppPAth & My.Settings.odregfilepath)
                     End If
 
@@ -471,7 +471,7 @@ Reentry:
                     Exit Sub
                 Case 18456
                     Cursor.Current = Cursors.Default
-                    MsgBox("Login failed for " & txtUID.Text.ToString, MsgBoxStyle.Exclamation, "Connection Error 18456")
+                    MsgBox("Login failed for " & txtUID.Text, MsgBoxStyle.Exclamation, "Connection Error 18456")
                     ErrCode = 0
                     msg.Close()
                     Exit Sub
@@ -521,9 +521,9 @@ Reentry:
                 SaveLoginInfoToReg()
                 ' The hidden Label1 holds the same record given to SaveSQLVersionInfo,
                 ' "server~major^", e.g. "HOST~9^".
-                Label1.Text = sSRX.ToString() & "~" & mScriptObj.MajorVersionSQL.ToString & "^"
+                Label1.Text = sSRX & "~" & mScriptObj.MajorVersionSQL.ToString & "^"
 
-                SaveSQLVersionInfo(sSRX.ToString() & "~" & mScriptObj.MajorVersionSQL.ToString & "^")
+                SaveSQLVersionInfo(sSRX & "~" & mScriptObj.MajorVersionSQL.ToString & "^")
                 sSRX = String.Empty
                 sUIDx = String.Empty
                 sPWDX = String.Empty
