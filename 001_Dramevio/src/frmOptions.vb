@@ -463,11 +463,11 @@ Public Class frmOptions
 			' This schema must stay identical to the one in ReadWords: Word is a non-null string
 			' of at most 25 characters, and Exact Match is a non-null Boolean defaulting to False.
 			' One row with an empty word is added and replaces whatever list the grid held.
-			Dim CustomersDataTable As DataTable = New DataTable("words")
-			Dim myCustomerRow As DataRow = CustomersDataTable.NewRow()
+			Dim wordsTable As DataTable = New DataTable("words")
+			Dim wordRow As DataRow = wordsTable.NewRow()
 
-			Dim DCID As DataColumn = New DataColumn()
-			With DCID
+			Dim DCWord As DataColumn = New DataColumn()
+			With DCWord
 				.DataType = System.Type.GetType("System.String")
 				.AllowDBNull = False
 				.Caption = "Word"
@@ -475,7 +475,7 @@ Public Class frmOptions
 				.MaxLength = 25
 			End With
 
-			CustomersDataTable.Columns.Add(DCID)
+			wordsTable.Columns.Add(DCWord)
 
 			Dim DCBool As DataColumn = New DataColumn()
 
@@ -487,12 +487,12 @@ Public Class frmOptions
 				.DefaultValue = 0
 			End With
 
-			CustomersDataTable.Columns.Add(DCBool)
+			wordsTable.Columns.Add(DCBool)
 
 			DefVal = String.Empty
-			myCustomerRow(0) = DefVal
-			CustomersDataTable.Rows.Add(myCustomerRow)
-			Me.DataGrid1.DataSource = CustomersDataTable
+			wordRow(0) = DefVal
+			wordsTable.Rows.Add(wordRow)
+			Me.DataGrid1.DataSource = wordsTable
 		Catch ex As Exception
 			If Err.Number <> 0 Then mxErrorHandler.ErrHandler(Err.Number, ex.Message, System.Reflection.MethodBase.GetCurrentMethod.Name.ToString)
 		End Try
@@ -533,8 +533,8 @@ Public Class frmOptions
 		Try
 			Dim bExactMatch As Boolean
 			If System.IO.File.Exists(Common.sAppPAth & "\words.txt") Then
-				Dim pCustsDataTable As DataTable = New DataTable("words")
-				Dim pCustDataRow As DataRow
+				Dim wordsTable As DataTable = New DataTable("words")
+				Dim wordRow As DataRow
 
 				Dim DCWord As DataColumn = New DataColumn()
 				With DCWord
@@ -545,7 +545,7 @@ Public Class frmOptions
 					.MaxLength = 25
 				End With
 
-				pCustsDataTable.Columns.Add(DCWord)
+				wordsTable.Columns.Add(DCWord)
 
 				Dim DCBool As DataColumn = New DataColumn()
 
@@ -557,15 +557,15 @@ Public Class frmOptions
 					.DefaultValue = 0
 				End With
 
-				pCustsDataTable.Columns.Add(DCBool)
+				wordsTable.Columns.Add(DCBool)
 
 				Dim sr As New StreamReader(Common.sAppPAth & "\words.txt")
 				Dim WordList() As String
 				bExactMatch = False
 				Do While sr.Peek() > -1
 					WordList = Split(sr.ReadLine, "~")
-					pCustDataRow = pCustsDataTable.NewRow
-					pCustDataRow("Word") = WordList(0)
+					wordRow = wordsTable.NewRow
+					wordRow("Word") = WordList(0)
 					' Only "False", in any case, clears Exact Match. Any other text after the "~"
 					' reads as True.
 					If String.Compare(WordList(1), "False", True) = 0 Then
@@ -573,13 +573,13 @@ Public Class frmOptions
 					Else
 						bExactMatch = True
 					End If
-					pCustDataRow("Exact Match") = bExactMatch
-					pCustsDataTable.Rows.Add(pCustDataRow)
+					wordRow("Exact Match") = bExactMatch
+					wordsTable.Rows.Add(wordRow)
 
 				Loop
 				sr.Close()
 				sr = Nothing
-				Me.DataGrid1.DataSource = pCustsDataTable
+				Me.DataGrid1.DataSource = wordsTable
 			End If
 
 		Catch ex As FileNotFoundException
