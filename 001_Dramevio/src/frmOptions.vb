@@ -484,7 +484,7 @@ Public Class frmOptions
 				.AllowDBNull = False
 				.Caption = "Exact Match"
 				.ColumnName = "Exact Match"
-				.DefaultValue = 0
+				.DefaultValue = False
 			End With
 
 			wordsTable.Columns.Add(DCBool)
@@ -554,7 +554,7 @@ Public Class frmOptions
 					.AllowDBNull = False
 					.Caption = "Exact Match"
 					.ColumnName = "Exact Match"
-					.DefaultValue = 0
+					.DefaultValue = False
 				End With
 
 				wordsTable.Columns.Add(DCBool)
