@@ -166,7 +166,7 @@ Module mScripts
         sSql = ReadSQLScript("TransactionLogSizes.sql", "srv")
         Return sSql
     End Function
-    Friend Function hx_CachedObjects() As String
+    Friend Function CachedObjects() As String
         ' Plan Cache objects
         Dim sSql As String = String.Empty
         sSql = ReadSQLScript("CachedObjects.sql", "srv")
