@@ -19,7 +19,7 @@ Module Common
     Friend err446 As Boolean
     Friend cColorArray(150) As Color
     Friend blnCloseFlag As Boolean = False
-    Friend Uni8 As New System.Text.UnicodeEncoding
+    Friend UnicodeEnc As New System.Text.UnicodeEncoding
     Friend AnsiX As New System.Text.ASCIIEncoding
     Friend OdessaHeader As String = String.Empty
     Friend arrSelectedRows As New ArrayList()

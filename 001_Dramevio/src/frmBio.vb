@@ -767,13 +767,13 @@ Public Class frmBio
             If System.IO.File.Exists(SavePath & "/" & TOC) Then
                 Kill(SavePath & "/" & TOC)
             End If
-            ' Uni8 is a shared encoding created on first use and picked when xUNICODE is set.
+            ' UnicodeEnc is a shared encoding created on first use and picked when xUNICODE is set.
             ' Otherwise StreamWriter's default UTF-8 is used.
-            If Uni8 Is Nothing Then Uni8 = New UnicodeEncoding
+            If UnicodeEnc Is Nothing Then UnicodeEnc = New UnicodeEncoding
             Dim fstream As New FileStream(SavePath & "/" & TOC, FileMode.Append)
             Dim sw As StreamWriter
             If mScriptObj.xUNICODE = True Then
-                sw = New StreamWriter(fstream, Uni8)
+                sw = New StreamWriter(fstream, UnicodeEnc)
             Else
                 sw = New StreamWriter(fstream)
             End If

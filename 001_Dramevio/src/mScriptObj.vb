@@ -1119,8 +1119,8 @@ Friend Module mScriptObj
         Try
             ' UnicodeEncoding() is UTF-16 little-endian. StreamWriter writes its byte-order mark
             ' only at the start of an empty file, so appending does not add a second mark.
-            If Uni8 Is Nothing Then
-                Uni8 = New UnicodeEncoding()
+            If UnicodeEnc Is Nothing Then
+                UnicodeEnc = New UnicodeEncoding()
             End If
             If AnsiX Is Nothing Then
                 AnsiX = New ASCIIEncoding()
@@ -1131,7 +1131,7 @@ Friend Module mScriptObj
             If Appned = False Then
                 ' Encoding.ASCII writes any character outside 0–127 as '?'.
                 If xUNICODE = True Then
-                    sw = New StreamWriter(path, False, Uni8)
+                    sw = New StreamWriter(path, False, UnicodeEnc)
                 Else : sw = New StreamWriter(path, False, System.Text.Encoding.ASCII)
                 End If
 
@@ -1143,7 +1143,7 @@ Friend Module mScriptObj
             ' created if it does not exist.
             If Appned = True Then
                 If xUNICODE = True Then
-                    sw = New StreamWriter(path & "\" & FileName & ".sql", True, Uni8)
+                    sw = New StreamWriter(path & "\" & FileName & ".sql", True, UnicodeEnc)
                 Else : sw = New StreamWriter(path & "\" & FileName & ".sql", True, System.Text.Encoding.ASCII)
                 End If
                 sw.Write(str)
@@ -1215,14 +1215,14 @@ Friend Module mScriptObj
             If Not System.IO.Directory.Exists(path & "\" & NewFolder) Then
                 System.IO.Directory.CreateDirectory(path & "\" & NewFolder)
             End If
-            If Uni8 Is Nothing Then
-                Uni8 = New UnicodeEncoding()
+            If UnicodeEnc Is Nothing Then
+                UnicodeEnc = New UnicodeEncoding()
             End If
 
             ' The non-Unicode branch uses Encoding.Default, the system ANSI code page, not the
             ' ASCII encoding WriteScripts uses. The file is always overwritten.
             If xUNICODE = True Then
-                sw = New StreamWriter(path & "\" & NewFolder & "\" & FileName & NewExt, False, Uni8)
+                sw = New StreamWriter(path & "\" & NewFolder & "\" & FileName & NewExt, False, UnicodeEnc)
             Else : sw = New StreamWriter(path & "\" & NewFolder & "\" & FileName & NewExt, False, System.Text.Encoding.Default)
             End If
 
