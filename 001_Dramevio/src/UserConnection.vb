@@ -1218,7 +1218,7 @@ Partial Public Class UserConn
         End Try
     End Sub
 
-    Private Sub DataGridView2_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ucGrid.MouseDown
+    Private Sub ucGrid_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ucGrid.MouseDown
         Try
             Dim hti As DataGridView.HitTestInfo
             hti = ucGrid.HitTest(e.X, e.Y)

@@ -59,7 +59,7 @@ Public Class LiveTests
             Invoke(uc, "ProcessDialogKey", Keys.Pause)
             Assert.True(uc.tmrScan.Enabled)
             Dim header As Rectangle = uc.ucGrid.GetCellDisplayRectangle(-1, 0, False)
-            Invoke(uc, "DataGridView2_MouseDown", uc.ucGrid, New MouseEventArgs(MouseButtons.Left, 1, header.X + 3, header.Y + 3, 0))
+            Invoke(uc, "ucGrid_MouseDown", uc.ucGrid, New MouseEventArgs(MouseButtons.Left, 1, header.X + 3, header.Y + 3, 0))
             Assert.False(uc.tmrScan.Enabled)
             Assert.Equal("Start", uc.tbPause.ToolTipText)
             Assert.True(Ui.Messages.Count = 0, String.Join("|", Ui.Messages))
