@@ -415,6 +415,7 @@ Public Class frmBarGraph
         Dim i As Integer = 1
         Dim txt As String = String.Empty
         Dim g2 As Graphics = Nothing
+        Dim chartFont As Font = Nothing
         Try
             ' A zero row count shows a message per report type at (50, 50). Any other mQueryType
             ' draws nothing here.
@@ -448,9 +449,9 @@ Public Class frmBarGraph
                 barHt = 1
             End If
             ' The title and time go 5 px below the baseline, under the lowest bar.
-            Using titleFont As New Font("VERDANA", 7, FontStyle.Regular, GraphicsUnit.Point)
-                g2.DrawString(strTitle & " " & mDate, titleFont, Brushes.Gray, mXAxis, mYAxis + 5)
-            End Using
+            ' One font serves the title and every bar's label.
+            chartFont = New Font("VERDANA", 7, FontStyle.Regular, GraphicsUnit.Point)
+            g2.DrawString(strTitle & " " & mDate, chartFont, Brushes.Gray, mXAxis, mYAxis + 5)
             If Not objEnum Is Nothing Then
                 For Each row1 As DataRow In objEnum.Rows
                     ' Column 1 is read as a number through CInt, so it must hold numeric text.
@@ -478,9 +479,7 @@ Public Class frmBarGraph
                         g2.FillRectangle(myGradientBrush, New Rectangle(mXAxis, mYAxis, gHt, barHt))
                     End Using
                     txt = row2.Item(0).ToString & " " & (CStr(row2.Item(1))) & "%"
-                    Using barFont As New Font("VERDANA", 7, FontStyle.Regular, GraphicsUnit.Point)
-                        g2.DrawString(txt, barFont, Brushes.Black, mXAxis + 5, mYAxis + 5)
-                    End Using
+                    g2.DrawString(txt, chartFont, Brushes.Black, mXAxis + 5, mYAxis + 5)
                     i = i + 1
                     mYAxis = mYAxis - 2
                     ' Colors cycle through indexes 1 to one below the upper bound of cColorArray.
@@ -505,8 +504,9 @@ Public Class frmBarGraph
                 mxErrorHandler.ErrHandler(Err.Number, ex.Message, System.Reflection.MethodBase.GetCurrentMethod.Name.ToString)
             End If
         Finally
-            ' The chart's Graphics is released on every exit, including a failed row.
+            ' The chart's Graphics and font are released on every exit, including a failed row.
             If g2 IsNot Nothing Then g2.Dispose()
+            If chartFont IsNot Nothing Then chartFont.Dispose()
         End Try
     End Sub
 
