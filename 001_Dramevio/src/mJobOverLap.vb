@@ -1,5 +1,7 @@
 Module mJobOverlap
 
+    ' The start and end times are stored as text in this format and parsed back with it.
+    Private Const TimeFormat As String = "MM/dd/yyyy HH:mm:ss"
 
     Friend Function LoadRawDS(ByVal mDate As String) As DataSet
         Try
@@ -72,9 +74,9 @@ Module mJobOverlap
                     newRow = datTable.NewRow
                     ' Times are stored as text and parsed back with the same format when
                     ' checking overlaps.
-                    newRow("StartTime") = Format(startDateTime, "MM/dd/yyyy HH:mm:ss")
+                    newRow("StartTime") = Format(startDateTime, TimeFormat)
                     newRow("Job") = objRow("job")
-                    newRow("EndTime") = Format(endDateTime, "MM/dd/yyyy HH:mm:ss")
+                    newRow("EndTime") = Format(endDateTime, TimeFormat)
                     ' The column rejects nulls, and FindOverLaps builds its marks onto this
                     ' empty string.
                     newRow("Overlapped Job Number") = ""
@@ -116,11 +118,11 @@ Module mJobOverlap
                 ' The last row has no following run to compare against.
                 If CurrentRowid + 1 >= dv.Table.Rows.Count Then Exit For
                 'Check if current job endtime insert into nextjob's starttime else nothing to do 
-                If Date.ParseExact(CStr(dv(CurrentRowid)(3)), "MM/dd/yyyy HH:mm:ss", Nothing) >= Date.ParseExact(CStr(dv(CurrentRowid + 1)(2)), "MM/dd/yyyy HH:mm:ss", Nothing) Then  'row(3)EndTime
+                If Date.ParseExact(CStr(dv(CurrentRowid)(3)), TimeFormat, Nothing) >= Date.ParseExact(CStr(dv(CurrentRowid + 1)(2)), TimeFormat, Nothing) Then  'row(3)EndTime
                     i = CurrentRowid + 1
                     ' Marks every following run that starts at or before this run's end,
                     ' stopping at the first that starts later.
-                    While CurrentRowid + 1 < dv.Table.Rows.Count AndAlso i < dv.Table.Rows.Count AndAlso Date.ParseExact(CStr(dv(CurrentRowid)(3)), "MM/dd/yyyy HH:mm:ss", Nothing) >= Date.ParseExact(CStr(dv(i)(2)), "MM/dd/yyyy HH:mm:ss", Nothing) 'row(2) Starttime
+                    While CurrentRowid + 1 < dv.Table.Rows.Count AndAlso i < dv.Table.Rows.Count AndAlso Date.ParseExact(CStr(dv(CurrentRowid)(3)), TimeFormat, Nothing) >= Date.ParseExact(CStr(dv(i)(2)), TimeFormat, Nothing) 'row(2) Starttime
                         ' Prepends the overlapped row's ID, so entries read newest first: if
                         ' ID 1 overlaps IDs 2 and 3, it ends up as "#3 #2".
                         dv(CurrentRowid)(4) = "#" & Trim(CStr(i + 1) & " " & dv(CurrentRowid)(4).ToString)
