@@ -703,7 +703,7 @@ Public Class frmBio
     ''' </summary>
     Private Sub CleanWindowTag()
         Try
-            ManageChildTag(Me.Tag.ToString, 1)
+            ManageChildTag(Me.Tag.ToString, ChildAction.RemoveFromChildrenArray)
             SelectParentNode()
             If CountChildWindows(My.Forms.frmMain) <= 1 Then ' Clear the treeview if no other child windows are open
                 arrChildren.Clear()

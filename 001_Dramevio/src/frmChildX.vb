@@ -724,7 +724,7 @@ Public Class frmChildX
             'when window closes
             'so child windows mgr
             'is an accurate count
-            ManageChildTag(dTag, 1)
+            ManageChildTag(dTag, ChildAction.RemoveFromChildrenArray)
             SelectParentNode()
             If CountChildWindows(frmMain) <= 1 Then arrChildren.Clear()
         Catch ex As Exception

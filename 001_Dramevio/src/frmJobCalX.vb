@@ -54,7 +54,7 @@ Public Class frmJobCalX
     ''' </summary>
     Private Sub frmJobCalX_Disposed(sender As Object, e As System.EventArgs) Handles Me.Disposed
         Try
-            Common.ManageChildTag(Me.Tag.ToString, 1)
+            Common.ManageChildTag(Me.Tag.ToString, ChildAction.RemoveFromChildrenArray)
             Common.SelectParentNode()
             If CountChildWindows(frmMain) <= 1 Then
                 Common.arrChildren.Clear()
@@ -242,7 +242,7 @@ Public Class frmJobCalX
     ''' </summary>
     Private Sub CleanWindowTag()
         Try
-            Common.ManageChildTag(Me.Tag.ToString, 1)
+            Common.ManageChildTag(Me.Tag.ToString, ChildAction.RemoveFromChildrenArray)
             If CountChildWindows(frmMain) <= 0 Then
                 Common.SetActiveNodeToRoot()
                 Common.arrChildren.Clear()

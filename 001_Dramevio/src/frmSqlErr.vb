@@ -83,7 +83,7 @@ Partial Public Class frmSQLErr
     End Sub
 
     Private Sub CleanWindowTag()
-        ManageChildTag(Me.Tag.ToString, 1)
+        ManageChildTag(Me.Tag.ToString, ChildAction.RemoveFromChildrenArray)
         ' Once no child windows remain, the tree goes back to its root and arrChildren is emptied.
         If Not (Common.CountChildWindows(frmMain) > 0) Then
             Common.SetActiveNodeToRoot()
