@@ -73,7 +73,7 @@ Public Class BioTests
     End Sub
 
     ''' <summary>One file (with drops, permissions, a separate drop file, user types and biographies),
-    ''' then separate folders in Unicode: each writes where its option says (issue 9 item 1).</summary>
+    ''' then separate folders in Unicode: each writes where its option says.</summary>
     <Fact>
     Public Sub Generate_SQL_Scripts_writes_one_file_or_separate_folders_as_chosen()
         Ui.WatchDialogs()
@@ -238,7 +238,7 @@ Public Class BioTests
     End Sub
 
     ''' <summary>SQL Server 2000: the version 8 lists and the bound columns of GenerateBoundColumnsReport
-    ''' (issue 9 item 2: the count is read from its table boundcols).</summary>
+    ''' (the count is read from its table boundcols).</summary>
     <Fact>
     Public Sub Version_8_lists_and_bound_columns_report()
         Ui.WatchDialogs()

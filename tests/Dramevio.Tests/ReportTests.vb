@@ -115,7 +115,7 @@ Public Class ReportTests
         Assert.Contains("DBCC CHECKDB", File.ReadAllText(page))
 
         Dim mails As Integer = Outside.Mails().Length
-        Ui.Answers.Enqueue("oncall@example.com;dba@example.com") ' issue 19: a ';'-separated list
+        Ui.Answers.Enqueue("oncall@example.com;dba@example.com") ' a ';'-separated list
         frm.tbEmail.PerformClick()
         Assert.True(Ui.PumpUntil(Function() Outside.Mails().Length > mails, 10000), String.Join("|", Ui.Messages))
         Dim mail As String = Outside.Mails().Last()
